@@ -1,0 +1,51 @@
+Partial Class frmProject
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuAppointment As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DailyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WorkWeekToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WeeklyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MonthlyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents bsAppointment As System.Windows.Forms.BindingSource
+    Private WithEvents tblToday As System.Windows.Forms.ToolBarButton
+    Friend WithEvents imgMain As System.Windows.Forms.ImageList
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents dtpEndDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtpStartDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents grdTime As Janus.Windows.GridEX.GridEX
+    Friend WithEvents OpenTaskToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents OpenLatestFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents ToolStripMenuItem12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents uiPanelMain As Janus.Windows.UI.Dock.UIPanelGroup
+    Friend WithEvents uiPanelTop As Janus.Windows.UI.Dock.UIPanelGroup
+    Friend WithEvents uiPanelTasks As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uiPanelTasksContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents uiPanelAppointments As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uiPanelAppointmentsContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents uiPanelMiddle As Janus.Windows.UI.Dock.UIPanelGroup
+    Friend WithEvents uiPanelFiles As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uiPanelFilesContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents uiPanelContacts As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uiPanelContactsContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents uiPanelEmail As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uiPanelEmailContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents grdTask As Janus.Windows.GridEX.GridEX
+    Friend WithEvents schAppointment As Janus.Windows.Schedule.Schedule
+    Private WithEvents toolBar1 As System.Windows.Forms.ToolBar
+    Private WithEvents tlbPrev As System.Windows.Forms.ToolBarButton
+    Private WithEvents tlbNext As System.Windows.Forms.ToolBarButton
+    Private WithEvents tlbSep1 As System.Windows.Forms.ToolBarButton
+    Private WithEvents tlbDelete As System.Windows.Forms.ToolBarButton
+End Class

@@ -1,0 +1,264 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmRptProjectApptListing
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.tvwProject = New System.Windows.Forms.TreeView
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox
+        Me.radBoth = New System.Windows.Forms.RadioButton
+        Me.radInactive = New System.Windows.Forms.RadioButton
+        Me.radActive = New System.Windows.Forms.RadioButton
+        Me.radSelectProject = New System.Windows.Forms.RadioButton
+        Me.radAllProjects = New System.Windows.Forms.RadioButton
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel
+        Me.Print_Button = New System.Windows.Forms.Button
+        Me.Cancel_Button = New System.Windows.Forms.Button
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox
+        Me.dtpEndDate = New System.Windows.Forms.DateTimePicker
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.dtpStartDate = New System.Windows.Forms.DateTimePicker
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.cmbDate = New System.Windows.Forms.ComboBox
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.GroupBox1.SuspendLayout()
+        Me.TableLayoutPanel1.SuspendLayout()
+        Me.GroupBox2.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'tvwProject
+        '
+        Me.tvwProject.CheckBoxes = True
+        Me.tvwProject.Location = New System.Drawing.Point(181, 132)
+        Me.tvwProject.Name = "tvwProject"
+        Me.tvwProject.Size = New System.Drawing.Size(248, 175)
+        Me.tvwProject.TabIndex = 13
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.radBoth)
+        Me.GroupBox1.Controls.Add(Me.radInactive)
+        Me.GroupBox1.Controls.Add(Me.radActive)
+        Me.GroupBox1.Location = New System.Drawing.Point(181, 25)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(248, 100)
+        Me.GroupBox1.TabIndex = 12
+        Me.GroupBox1.TabStop = False
+        '
+        'radBoth
+        '
+        Me.radBoth.AutoSize = True
+        Me.radBoth.Checked = True
+        Me.radBoth.Location = New System.Drawing.Point(40, 65)
+        Me.radBoth.Name = "radBoth"
+        Me.radBoth.Size = New System.Drawing.Size(149, 17)
+        Me.radBoth.TabIndex = 9
+        Me.radBoth.TabStop = True
+        Me.radBoth.Text = "Active && Inactive projects"
+        Me.radBoth.UseVisualStyleBackColor = True
+        '
+        'radInactive
+        '
+        Me.radInactive.AutoSize = True
+        Me.radInactive.Location = New System.Drawing.Point(39, 42)
+        Me.radInactive.Name = "radInactive"
+        Me.radInactive.Size = New System.Drawing.Size(132, 17)
+        Me.radInactive.TabIndex = 8
+        Me.radInactive.Text = "InActive Projects Only"
+        Me.radInactive.UseVisualStyleBackColor = True
+        '
+        'radActive
+        '
+        Me.radActive.AutoSize = True
+        Me.radActive.Location = New System.Drawing.Point(40, 21)
+        Me.radActive.Name = "radActive"
+        Me.radActive.Size = New System.Drawing.Size(122, 17)
+        Me.radActive.TabIndex = 7
+        Me.radActive.Text = "Active Projects Only"
+        Me.radActive.UseVisualStyleBackColor = True
+        '
+        'radSelectProject
+        '
+        Me.radSelectProject.AutoSize = True
+        Me.radSelectProject.Location = New System.Drawing.Point(55, 132)
+        Me.radSelectProject.Name = "radSelectProject"
+        Me.radSelectProject.Size = New System.Drawing.Size(96, 17)
+        Me.radSelectProject.TabIndex = 11
+        Me.radSelectProject.Text = "Select Projects"
+        Me.radSelectProject.UseVisualStyleBackColor = True
+        '
+        'radAllProjects
+        '
+        Me.radAllProjects.AutoSize = True
+        Me.radAllProjects.Checked = True
+        Me.radAllProjects.Location = New System.Drawing.Point(55, 34)
+        Me.radAllProjects.Name = "radAllProjects"
+        Me.radAllProjects.Size = New System.Drawing.Size(78, 17)
+        Me.radAllProjects.TabIndex = 10
+        Me.radAllProjects.TabStop = True
+        Me.radAllProjects.Text = "All Projects"
+        Me.radAllProjects.UseVisualStyleBackColor = True
+        '
+        'TableLayoutPanel1
+        '
+        Me.TableLayoutPanel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.TableLayoutPanel1.ColumnCount = 2
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Controls.Add(Me.Print_Button, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.Cancel_Button, 1, 0)
+        Me.TableLayoutPanel1.Location = New System.Drawing.Point(283, 431)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        Me.TableLayoutPanel1.RowCount = 1
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Size = New System.Drawing.Size(146, 29)
+        Me.TableLayoutPanel1.TabIndex = 9
+        '
+        'Print_Button
+        '
+        Me.Print_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.Print_Button.Location = New System.Drawing.Point(3, 3)
+        Me.Print_Button.Name = "Print_Button"
+        Me.Print_Button.Size = New System.Drawing.Size(67, 23)
+        Me.Print_Button.TabIndex = 0
+        Me.Print_Button.Text = "&Print"
+        '
+        'Cancel_Button
+        '
+        Me.Cancel_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Cancel_Button.Location = New System.Drawing.Point(76, 3)
+        Me.Cancel_Button.Name = "Cancel_Button"
+        Me.Cancel_Button.Size = New System.Drawing.Size(67, 23)
+        Me.Cancel_Button.TabIndex = 1
+        Me.Cancel_Button.Text = "&Close"
+        '
+        'GroupBox2
+        '
+        Me.GroupBox2.Controls.Add(Me.dtpEndDate)
+        Me.GroupBox2.Controls.Add(Me.Label3)
+        Me.GroupBox2.Controls.Add(Me.dtpStartDate)
+        Me.GroupBox2.Controls.Add(Me.Label2)
+        Me.GroupBox2.Controls.Add(Me.cmbDate)
+        Me.GroupBox2.Location = New System.Drawing.Point(181, 313)
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.Size = New System.Drawing.Size(248, 100)
+        Me.GroupBox2.TabIndex = 14
+        Me.GroupBox2.TabStop = False
+        '
+        'dtpEndDate
+        '
+        Me.dtpEndDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.dtpEndDate.Location = New System.Drawing.Point(87, 69)
+        Me.dtpEndDate.Name = "dtpEndDate"
+        Me.dtpEndDate.Size = New System.Drawing.Size(113, 21)
+        Me.dtpEndDate.TabIndex = 4
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(15, 73)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(29, 13)
+        Me.Label3.TabIndex = 3
+        Me.Label3.Text = "and:"
+        '
+        'dtpStartDate
+        '
+        Me.dtpStartDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.dtpStartDate.Location = New System.Drawing.Point(87, 43)
+        Me.dtpStartDate.Name = "dtpStartDate"
+        Me.dtpStartDate.Size = New System.Drawing.Size(113, 21)
+        Me.dtpStartDate.TabIndex = 2
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(15, 47)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(53, 13)
+        Me.Label2.TabIndex = 1
+        Me.Label2.Text = "Between:"
+        '
+        'cmbDate
+        '
+        Me.cmbDate.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbDate.FormattingEnabled = True
+        Me.cmbDate.Items.AddRange(New Object() {"Start Date", "End Date"})
+        Me.cmbDate.Location = New System.Drawing.Point(87, 20)
+        Me.cmbDate.Name = "cmbDate"
+        Me.cmbDate.Size = New System.Drawing.Size(113, 21)
+        Me.cmbDate.TabIndex = 0
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(52, 325)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(68, 13)
+        Me.Label1.TabIndex = 15
+        Me.Label1.Text = "Date Range:"
+        '
+        'frmRptProjectApptListing
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(444, 472)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.GroupBox2)
+        Me.Controls.Add(Me.tvwProject)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.radSelectProject)
+        Me.Controls.Add(Me.radAllProjects)
+        Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmRptProjectApptListing"
+        Me.Text = "Project Appointment Listing Report"
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.GroupBox2.ResumeLayout(False)
+        Me.GroupBox2.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents tvwProject As System.Windows.Forms.TreeView
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents radBoth As System.Windows.Forms.RadioButton
+    Friend WithEvents radInactive As System.Windows.Forms.RadioButton
+    Friend WithEvents radActive As System.Windows.Forms.RadioButton
+    Friend WithEvents radSelectProject As System.Windows.Forms.RadioButton
+    Friend WithEvents radAllProjects As System.Windows.Forms.RadioButton
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Print_Button As System.Windows.Forms.Button
+    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents dtpEndDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents dtpStartDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cmbDate As System.Windows.Forms.ComboBox
+End Class

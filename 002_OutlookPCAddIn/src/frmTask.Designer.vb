@@ -1,0 +1,344 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmTask
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
+        Me.OK_Button = New System.Windows.Forms.Button()
+        Me.Cancel_Button = New System.Windows.Forms.Button()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.cmbImportance = New System.Windows.Forms.ComboBox()
+        Me.txtDateCreated = New System.Windows.Forms.TextBox()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.txtLongFileDesc = New System.Windows.Forms.TextBox()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.txtTaskSubject = New System.Windows.Forms.TextBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.HelpProvider1 = New System.Windows.Forms.HelpProvider()
+        Me.txtProject = New System.Windows.Forms.TextBox()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.btnRemoveitem = New System.Windows.Forms.Button()
+        Me.btnAddItem = New System.Windows.Forms.Button()
+        Me.lstSelectedTags = New System.Windows.Forms.ListBox()
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.lstAvailableTags = New System.Windows.Forms.ListBox()
+        Me.Label11 = New System.Windows.Forms.Label()
+        Me.chkCompleted = New System.Windows.Forms.CheckBox()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.dtpStartDate = New System.Windows.Forms.DateTimePicker()
+        Me.dtpDueDate = New System.Windows.Forms.DateTimePicker()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.TableLayoutPanel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'TableLayoutPanel1
+        '
+        Me.TableLayoutPanel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.TableLayoutPanel1.ColumnCount = 2
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Controls.Add(Me.OK_Button, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.Cancel_Button, 1, 0)
+        Me.TableLayoutPanel1.Location = New System.Drawing.Point(576, 355)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        Me.TableLayoutPanel1.RowCount = 1
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Size = New System.Drawing.Size(146, 29)
+        Me.TableLayoutPanel1.TabIndex = 19
+        '
+        'OK_Button
+        '
+        Me.OK_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.OK_Button.Location = New System.Drawing.Point(3, 3)
+        Me.OK_Button.Name = "OK_Button"
+        Me.OK_Button.Size = New System.Drawing.Size(67, 23)
+        Me.OK_Button.TabIndex = 0
+        Me.OK_Button.Text = "OK"
+        '
+        'Cancel_Button
+        '
+        Me.Cancel_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Cancel_Button.Location = New System.Drawing.Point(76, 3)
+        Me.Cancel_Button.Name = "Cancel_Button"
+        Me.Cancel_Button.Size = New System.Drawing.Size(67, 23)
+        Me.Cancel_Button.TabIndex = 1
+        Me.Cancel_Button.Text = "Cancel"
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Location = New System.Drawing.Point(12, 172)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(107, 13)
+        Me.Label5.TabIndex = 6
+        Me.Label5.Text = "Level of Importance:"
+        '
+        'cmbImportance
+        '
+        Me.cmbImportance.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbImportance.FormattingEnabled = True
+        Me.cmbImportance.Location = New System.Drawing.Point(139, 168)
+        Me.cmbImportance.Name = "cmbImportance"
+        Me.cmbImportance.Size = New System.Drawing.Size(162, 21)
+        Me.cmbImportance.TabIndex = 7
+        '
+        'txtDateCreated
+        '
+        Me.txtDateCreated.Enabled = False
+        Me.txtDateCreated.Location = New System.Drawing.Point(139, 140)
+        Me.txtDateCreated.MaxLength = 50
+        Me.txtDateCreated.Name = "txtDateCreated"
+        Me.txtDateCreated.Size = New System.Drawing.Size(162, 21)
+        Me.txtDateCreated.TabIndex = 3
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(12, 140)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(76, 13)
+        Me.Label3.TabIndex = 2
+        Me.Label3.Text = "Date Created:"
+        '
+        'txtLongFileDesc
+        '
+        Me.txtLongFileDesc.Location = New System.Drawing.Point(139, 33)
+        Me.txtLongFileDesc.MaxLength = 1000
+        Me.txtLongFileDesc.Multiline = True
+        Me.txtLongFileDesc.Name = "txtLongFileDesc"
+        Me.txtLongFileDesc.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.txtLongFileDesc.Size = New System.Drawing.Size(558, 101)
+        Me.txtLongFileDesc.TabIndex = 1
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(12, 33)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(64, 13)
+        Me.Label2.TabIndex = 0
+        Me.Label2.Text = "Task Notes:"
+        '
+        'txtTaskSubject
+        '
+        Me.txtTaskSubject.Location = New System.Drawing.Point(139, 302)
+        Me.txtTaskSubject.MaxLength = 50
+        Me.txtTaskSubject.Name = "txtTaskSubject"
+        Me.txtTaskSubject.ReadOnly = True
+        Me.txtTaskSubject.Size = New System.Drawing.Size(558, 21)
+        Me.txtTaskSubject.TabIndex = 17
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(12, 302)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(72, 13)
+        Me.Label1.TabIndex = 16
+        Me.Label1.Text = "Task Subject:"
+        '
+        'txtProject
+        '
+        Me.txtProject.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.txtProject.Location = New System.Drawing.Point(139, 6)
+        Me.txtProject.Name = "txtProject"
+        Me.txtProject.ReadOnly = True
+        Me.txtProject.Size = New System.Drawing.Size(558, 21)
+        Me.txtProject.TabIndex = 21
+        '
+        'Label9
+        '
+        Me.Label9.AutoSize = True
+        Me.Label9.Location = New System.Drawing.Point(12, 9)
+        Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(45, 13)
+        Me.Label9.TabIndex = 20
+        Me.Label9.Text = "Project:"
+        '
+        'btnRemoveitem
+        '
+        Me.btnRemoveitem.Location = New System.Drawing.Point(396, 247)
+        Me.btnRemoveitem.Name = "btnRemoveitem"
+        Me.btnRemoveitem.Size = New System.Drawing.Size(37, 23)
+        Me.btnRemoveitem.TabIndex = 13
+        Me.btnRemoveitem.Text = "<<"
+        Me.btnRemoveitem.UseVisualStyleBackColor = True
+        '
+        'btnAddItem
+        '
+        Me.btnAddItem.Location = New System.Drawing.Point(396, 218)
+        Me.btnAddItem.Name = "btnAddItem"
+        Me.btnAddItem.Size = New System.Drawing.Size(37, 23)
+        Me.btnAddItem.TabIndex = 12
+        Me.btnAddItem.Text = ">>"
+        Me.btnAddItem.UseVisualStyleBackColor = True
+        '
+        'lstSelectedTags
+        '
+        Me.lstSelectedTags.FormattingEnabled = True
+        Me.lstSelectedTags.Location = New System.Drawing.Point(469, 199)
+        Me.lstSelectedTags.Name = "lstSelectedTags"
+        Me.lstSelectedTags.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
+        Me.lstSelectedTags.Size = New System.Drawing.Size(228, 95)
+        Me.lstSelectedTags.TabIndex = 15
+        '
+        'Label10
+        '
+        Me.Label10.AutoSize = True
+        Me.Label10.Location = New System.Drawing.Point(393, 199)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(74, 13)
+        Me.Label10.TabIndex = 14
+        Me.Label10.Text = "Selected Tags"
+        '
+        'lstAvailableTags
+        '
+        Me.lstAvailableTags.FormattingEnabled = True
+        Me.lstAvailableTags.Location = New System.Drawing.Point(138, 199)
+        Me.lstAvailableTags.Name = "lstAvailableTags"
+        Me.lstAvailableTags.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
+        Me.lstAvailableTags.Size = New System.Drawing.Size(226, 95)
+        Me.lstAvailableTags.TabIndex = 11
+        '
+        'Label11
+        '
+        Me.Label11.AutoSize = True
+        Me.Label11.Location = New System.Drawing.Point(12, 199)
+        Me.Label11.Name = "Label11"
+        Me.Label11.Size = New System.Drawing.Size(76, 13)
+        Me.Label11.TabIndex = 10
+        Me.Label11.Text = "Available Tags"
+        '
+        'chkCompleted
+        '
+        Me.chkCompleted.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.chkCompleted.Location = New System.Drawing.Point(11, 330)
+        Me.chkCompleted.Name = "chkCompleted"
+        Me.chkCompleted.Size = New System.Drawing.Size(138, 17)
+        Me.chkCompleted.TabIndex = 18
+        Me.chkCompleted.Text = "Completed:"
+        Me.chkCompleted.UseVisualStyleBackColor = True
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Location = New System.Drawing.Point(466, 144)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(61, 13)
+        Me.Label4.TabIndex = 4
+        Me.Label4.Text = "Start Date:"
+        '
+        'dtpStartDate
+        '
+        Me.dtpStartDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.dtpStartDate.Location = New System.Drawing.Point(554, 140)
+        Me.dtpStartDate.Name = "dtpStartDate"
+        Me.dtpStartDate.ShowCheckBox = True
+        Me.dtpStartDate.Size = New System.Drawing.Size(143, 21)
+        Me.dtpStartDate.TabIndex = 5
+        '
+        'dtpDueDate
+        '
+        Me.dtpDueDate.Format = System.Windows.Forms.DateTimePickerFormat.[Short]
+        Me.dtpDueDate.Location = New System.Drawing.Point(554, 168)
+        Me.dtpDueDate.Name = "dtpDueDate"
+        Me.dtpDueDate.ShowCheckBox = True
+        Me.dtpDueDate.Size = New System.Drawing.Size(143, 21)
+        Me.dtpDueDate.TabIndex = 9
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = True
+        Me.Label6.Location = New System.Drawing.Point(466, 172)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(56, 13)
+        Me.Label6.TabIndex = 8
+        Me.Label6.Text = "Due Date:"
+        '
+        'frmTask
+        '
+        Me.AcceptButton = Me.OK_Button
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.Cancel_Button
+        Me.ClientSize = New System.Drawing.Size(734, 396)
+        Me.Controls.Add(Me.dtpDueDate)
+        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.dtpStartDate)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.chkCompleted)
+        Me.Controls.Add(Me.btnRemoveitem)
+        Me.Controls.Add(Me.btnAddItem)
+        Me.Controls.Add(Me.lstSelectedTags)
+        Me.Controls.Add(Me.Label10)
+        Me.Controls.Add(Me.lstAvailableTags)
+        Me.Controls.Add(Me.Label11)
+        Me.Controls.Add(Me.txtProject)
+        Me.Controls.Add(Me.Label9)
+        Me.Controls.Add(Me.txtTaskSubject)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.cmbImportance)
+        Me.Controls.Add(Me.txtDateCreated)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.txtLongFileDesc)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Name = "frmTask"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Missing Link Task Information"
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents OK_Button As System.Windows.Forms.Button
+    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents cmbImportance As System.Windows.Forms.ComboBox
+    Friend WithEvents txtDateCreated As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents txtLongFileDesc As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtTaskSubject As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
+    Friend WithEvents txtProject As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents btnRemoveitem As System.Windows.Forms.Button
+    Friend WithEvents btnAddItem As System.Windows.Forms.Button
+    Friend WithEvents lstSelectedTags As System.Windows.Forms.ListBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents lstAvailableTags As System.Windows.Forms.ListBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents chkCompleted As System.Windows.Forms.CheckBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents dtpStartDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtpDueDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+
+End Class
