@@ -291,6 +291,15 @@ Public Class AddinModule
     If Not (itemEvents Is Nothing) Then _
         itemEvents.RemoveConnection()
   End Sub
+
+  ''' <summary>
+  ''' Drops the sink's current item connection when an explorer closes, as InspectorClose does for
+  ''' inspectors, so no item of that window stays watched. Sub New attaches it with AddHandler.
+  ''' </summary>
+  Private Sub adxOutlookEvents_ExplorerClose(ByVal sender As Object, ByVal explorer As Object)
+    If Not (itemEvents Is Nothing) Then _
+        itemEvents.RemoveConnection()
+  End Sub
 #End Region
 
   ''' <summary>
@@ -403,6 +412,7 @@ Public Class AddinModule
       System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\MissingLink\")
 
       System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\MissingLinkProjectCenter\")
+      System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\SyreZaProjectCenter\")
       ' After a successful conversion the .sdf is renamed to .sdf.old. File.Exists then fails on
       ' the next start, so the migration runs only once.
       If (ConvertLicenseInfo()) Then
@@ -1313,8 +1323,8 @@ Public Class AddinModule
         sSQL = Fld(oTable.Rows(0)("strValue"), "")
         If InStr(sSQL, ";") > 0 Then
           ' The stored value is cut at fixed character counts. For example,
-          ' "AAAAAAAAA1;BBBBBBBuser;CCCCdom;DDDDDDDpw;EEEEEEEES;" gives proxy flag "1", user
-          ' "user", domain "dom", password "pw" and server "S".
+          ' "AAAAAAAAA1;BBBBBBBuser;CCCCpw;DDDDDDDdom;EEEEEEEES;" gives proxy flag "1", user
+          ' "user", password "pw", domain "dom" and server "S".
           sSQL = Mid(sSQL, 10)
           ' Only a "1" in the tenth character turns the proxy on; any other character leaves the
           ' request without one.
@@ -1332,11 +1342,11 @@ Public Class AddinModule
 
           sSQL = Mid(sSQL, (InStr(sSQL, ";") + 1))
           sSQL = Mid(sSQL, 5)
-          sDomain = Mid(sSQL, 1, InStr(sSQL, ";") - 1)
+          sPassword = Mid(sSQL, 1, InStr(sSQL, ";") - 1)
 
           sSQL = Mid(sSQL, (InStr(sSQL, ";") + 1))
           sSQL = Mid(sSQL, 8)
-          sPassword = Mid(sSQL, 1, InStr(sSQL, ";") - 1)
+          sDomain = Mid(sSQL, 1, InStr(sSQL, ";") - 1)
 
           sSQL = Mid(sSQL, (InStr(sSQL, ";") + 1))
 

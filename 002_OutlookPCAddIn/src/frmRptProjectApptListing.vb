@@ -78,6 +78,8 @@ Public Class frmRptProjectApptListing
           lSQL &= " WHERE P.IsActive = 1 "
         ElseIf Me.radInactive.Checked = True Then
           lSQL &= " WHERE P.IsActive = 0 "
+        Else
+          lSQL &= " WHERE 1=1 "
         End If
       Else
 

@@ -68,6 +68,8 @@ Public Class frmRptTimeSummary
                     lsSQL &= " WHERE P.IsActive = 1 "
                 ElseIf radInactive.Checked = True Then
                     lsSQL &= " WHERE P.IsActive = 0 "
+                Else
+                    lsSQL &= " WHERE 1=1 "
                 End If
             Else
                 lsSQL &= " WHERE ("

@@ -1,0 +1,130 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmFileDoubleClickSelection
+  Inherits System.Windows.Forms.Form
+
+  'Form overrides dispose to clean up the component list.
+  <System.Diagnostics.DebuggerNonUserCode()> _
+  Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+    Try
+      If disposing AndAlso components IsNot Nothing Then
+        components.Dispose()
+      End If
+    Finally
+      MyBase.Dispose(disposing)
+    End Try
+  End Sub
+
+  'Required by the Windows Form Designer
+  Private components As System.ComponentModel.IContainer
+
+  'NOTE: The following procedure is required by the Windows Form Designer
+  'It can be modified using the Windows Form Designer.  
+  'Do not modify it using the code editor.
+  <System.Diagnostics.DebuggerStepThrough()> _
+  Private Sub InitializeComponent()
+    Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel
+    Me.OK_Button = New System.Windows.Forms.Button
+    Me.Cancel_Button = New System.Windows.Forms.Button
+    Me.Label1 = New System.Windows.Forms.Label
+    Me.radOpenDetails = New System.Windows.Forms.RadioButton
+    Me.radOpenFile = New System.Windows.Forms.RadioButton
+    Me.TableLayoutPanel1.SuspendLayout()
+    Me.SuspendLayout()
+    '
+    'TableLayoutPanel1
+    '
+    Me.TableLayoutPanel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+    Me.TableLayoutPanel1.ColumnCount = 2
+    Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+    Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+    Me.TableLayoutPanel1.Controls.Add(Me.OK_Button, 0, 0)
+    Me.TableLayoutPanel1.Controls.Add(Me.Cancel_Button, 1, 0)
+    Me.TableLayoutPanel1.Location = New System.Drawing.Point(277, 138)
+    Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+    Me.TableLayoutPanel1.RowCount = 1
+    Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+    Me.TableLayoutPanel1.Size = New System.Drawing.Size(146, 29)
+    Me.TableLayoutPanel1.TabIndex = 0
+    '
+    'OK_Button
+    '
+    Me.OK_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+    Me.OK_Button.Location = New System.Drawing.Point(3, 3)
+    Me.OK_Button.Name = "OK_Button"
+    Me.OK_Button.Size = New System.Drawing.Size(67, 23)
+    Me.OK_Button.TabIndex = 0
+    Me.OK_Button.Text = "OK"
+    '
+    'Cancel_Button
+    '
+    Me.Cancel_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+    Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+    Me.Cancel_Button.Location = New System.Drawing.Point(76, 3)
+    Me.Cancel_Button.Name = "Cancel_Button"
+    Me.Cancel_Button.Size = New System.Drawing.Size(67, 23)
+    Me.Cancel_Button.TabIndex = 1
+    Me.Cancel_Button.Text = "Cancel"
+    '
+    'Label1
+    '
+    Me.Label1.Location = New System.Drawing.Point(42, 30)
+    Me.Label1.Name = "Label1"
+    Me.Label1.Size = New System.Drawing.Size(362, 13)
+    Me.Label1.TabIndex = 1
+    Me.Label1.Text = "What would you like to open:"
+    Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+    '
+    'radOpenDetails
+    '
+    Me.radOpenDetails.AutoSize = True
+    Me.radOpenDetails.Location = New System.Drawing.Point(112, 88)
+    Me.radOpenDetails.Name = "radOpenDetails"
+    Me.radOpenDetails.Size = New System.Drawing.Size(173, 17)
+    Me.radOpenDetails.TabIndex = 12
+    Me.radOpenDetails.Text = "Open the file's information"
+    Me.radOpenDetails.UseVisualStyleBackColor = True
+    '
+    'radOpenFile
+    '
+    Me.radOpenFile.AutoSize = True
+    Me.radOpenFile.Checked = True
+    Me.radOpenFile.Location = New System.Drawing.Point(112, 65)
+    Me.radOpenFile.Name = "radOpenFile"
+    Me.radOpenFile.Size = New System.Drawing.Size(92, 17)
+    Me.radOpenFile.TabIndex = 11
+    Me.radOpenFile.TabStop = True
+    Me.radOpenFile.Text = "Open the file"
+    Me.radOpenFile.UseVisualStyleBackColor = True
+    '
+    'frmFileDoubleClickSelection
+    '
+    Me.AcceptButton = Me.OK_Button
+    Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+    Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+    Me.CancelButton = Me.Cancel_Button
+    Me.ClientSize = New System.Drawing.Size(435, 179)
+    Me.Controls.Add(Me.radOpenDetails)
+    Me.Controls.Add(Me.radOpenFile)
+    Me.Controls.Add(Me.Label1)
+    Me.Controls.Add(Me.TableLayoutPanel1)
+    Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+    Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+    Me.MaximizeBox = False
+    Me.MinimizeBox = False
+    Me.Name = "frmFileDoubleClickSelection"
+    Me.ShowInTaskbar = False
+    Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+    Me.Text = "MissingLink Project Management"
+    Me.TableLayoutPanel1.ResumeLayout(False)
+    Me.ResumeLayout(False)
+    Me.PerformLayout()
+
+  End Sub
+  Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+  Friend WithEvents OK_Button As System.Windows.Forms.Button
+  Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+  Friend WithEvents Label1 As System.Windows.Forms.Label
+  Friend WithEvents radOpenDetails As System.Windows.Forms.RadioButton
+  Friend WithEvents radOpenFile As System.Windows.Forms.RadioButton
+
+End Class

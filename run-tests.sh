@@ -1,0 +1,29 @@
+#!/usr/bin/env bash
+# Builds everything and runs all tests from a clean checkout (Debian, dotnet SDK; run as root).
+# Installs what a new machine lacks, installs the add-in's data files, and ends with "N passed, N failed".
+set -u
+cd "$(dirname "$0")"
+need=""
+for p in mono-devel libgdiplus xvfb xauth libmono-sqlite4.0-cil sqlite3; do
+  dpkg -s "$p" >/dev/null 2>&1 || need="$need $p"
+done
+if [ -n "$need" ]; then
+  apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq --no-install-recommends $need >/dev/null || exit 1
+fi
+export MONO_IOMAP=all
+export XDG_DATA_HOME="$(mktemp -d)"          # this run's own LocalApplicationData and user.config
+[ -f 002_OutlookPCAddIn/install-data.sh ] && { bash 002_OutlookPCAddIn/install-data.sh || exit 1; }
+dotnet build OutlookPCAddIn.sln -nologo -v q -clp:ErrorsOnly || exit 1
+results="$(mktemp -d)"
+xvfb-run -a dotnet test OutlookPCAddIn.sln --no-build -nologo --logger trx --results-directory "$results" \
+  --blame-hang-timeout 4m
+rc=$?
+passed=0; failed=0
+for f in "$results"/*.trx; do
+  [ -f "$f" ] || continue
+  c=$(grep -o '<Counters [^>]*' "$f")
+  p=$(echo "$c" | sed -n 's/.* passed="\([0-9]*\)".*/\1/p'); f2=$(echo "$c" | sed -n 's/.* failed="\([0-9]*\)".*/\1/p')
+  passed=$((passed + ${p:-0})); failed=$((failed + ${f2:-0}))
+done
+echo "$passed passed, $failed failed"
+[ "$rc" -eq 0 ] && [ "$failed" -eq 0 ] && [ "$passed" -gt 0 ]

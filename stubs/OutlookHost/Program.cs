@@ -1,0 +1,81 @@
+// Host example (stands in for Outlook loading a COM add-in): starts the Outlook stand-in with a mailbox file,
+// creates the add-in by its ProgId from OutlookPCAddIn.dll (no COM), connects it through the ObroVik stand-in,
+// runs the explorer and disconnects the add-in when the explorer closes. See README.md.
+using System;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Runtime.InteropServices;
+using Microsoft.Office.Interop.Outlook;
+using ObroVik.MSO;
+
+namespace OutlookHost
+{
+    internal static class Program
+    {
+        private const string AddinProgId = "OutlookPCAddIn.AddinModule";
+        private const string AddinFile = "OutlookPCAddIn.dll";
+
+        /// <summary>mono OutlookHost.exe &lt;mailbox file&gt; [path to OutlookPCAddIn.dll]</summary>
+        [STAThread]
+        private static int Main(string[] args)
+        {
+            if (args.Length < 1)
+            {
+                Console.Error.WriteLine("usage: mono OutlookHost.exe <mailbox file> [path to " + AddinFile + "]");
+                return 2;
+            }
+            string dll = args.Length > 1 ? Path.GetFullPath(args[1]) : FindAddin();
+            if (dll == null || !File.Exists(dll))
+            {
+                Console.Error.WriteLine("OutlookHost: " + AddinFile + " not found (build the add-in or give its path).");
+                return 2;
+            }
+
+            // The add-in's own references (the other stand-ins) sit beside it.
+            string dir = Path.GetDirectoryName(dll);
+            AppDomain.CurrentDomain.AssemblyResolve += (s, e) =>
+            {
+                string p = Path.Combine(dir, new AssemblyName(e.Name).Name + ".dll");
+                return File.Exists(p) ? Assembly.LoadFrom(p) : null;
+            };
+
+            ApplicationClass outlook = OutlookStandIn.Start(args[0]);
+            Type moduleType = FindByProgId(Assembly.LoadFrom(dll), AddinProgId);
+            if (moduleType == null)
+            {
+                Console.Error.WriteLine("OutlookHost: no class with ProgId " + AddinProgId + " in " + dll);
+                return 2;
+            }
+            var module = (ADXAddinModule)Activator.CreateInstance(moduleType);
+            module.ConnectToHost(outlook);
+            OutlookStandIn.Run();
+            module.Disconnect();
+            OutlookStandIn.Quit();
+            return 0;
+        }
+
+        /// <summary>Beside the host, else the add-in project's build output.</summary>
+        private static string FindAddin()
+        {
+            string exeDir = AppDomain.CurrentDomain.BaseDirectory;
+            string repo = Path.GetFullPath(Path.Combine(exeDir, "..", "..", "..", ".."));
+            return new[]
+            {
+                Path.Combine(exeDir, AddinFile),
+                Path.Combine(repo, "002_OutlookPCAddIn", "src", "bin", "Debug", AddinFile),
+                Path.Combine(repo, "002_OutlookPCAddIn", "src", "bin", "Release", AddinFile),
+            }.FirstOrDefault(File.Exists);
+        }
+
+        /// <summary>The class marked [ProgId(progId)], as COM registration would find it.</summary>
+        private static Type FindByProgId(Assembly assembly, string progId)
+        {
+            Type[] types;
+            try { types = assembly.GetTypes(); }
+            catch (ReflectionTypeLoadException e) { types = e.Types.Where(t => t != null).ToArray(); }
+            return types.FirstOrDefault(t =>
+                t.GetCustomAttributes(typeof(ProgIdAttribute), false).Cast<ProgIdAttribute>().Any(a => a.Value == progId));
+        }
+    }
+}
