@@ -1021,7 +1021,7 @@ Public Class AddinModule
       Finally
 
         If Not (myFolder Is Nothing) Then
-          Marshal.ReleaseComObject(myFolder)
+          ReleaseComObject(myFolder)
           myFolder = Nothing
         End If
       End Try
@@ -1193,7 +1193,7 @@ Public Class AddinModule
       End If
       ' The mail COM reference taken from e.Item is released in every path.
       If Not oMail Is Nothing Then
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oMail)
+        ReleaseComObject(oMail)
         oMail = Nothing
       End If
     End Try
@@ -1537,11 +1537,11 @@ Public Class AddinModule
               itemEvents.ConnectTo(oSelection.Item(1), True)
             End If
 
-            Marshal.ReleaseComObject(oSelection)
+            ReleaseComObject(oSelection)
             oSelection = Nothing
           End If
 
-          Marshal.ReleaseComObject(oExplorer)
+          ReleaseComObject(oExplorer)
           oExplorer = Nothing
 
         End If

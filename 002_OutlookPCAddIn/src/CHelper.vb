@@ -692,7 +692,7 @@ Public Class CHelper
 
                         sBackup = sFile & "." & Format(Now, "yyMMddhhmm")
 
-                        My.Computer.FileSystem.CopyFile(sFile, sBackup, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing)
+                        My.Computer.FileSystem.CopyFile(sFile, sBackup)
 
                         oProgressData = New frmShowUpdates
                         oProgressData.Show() : oProgressData.Refresh()
@@ -846,7 +846,7 @@ Public Class CHelper
 
             Exit Sub
         Finally
-            If Not oNI Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oNI)
+            If Not oNI Is Nothing Then ReleaseComObject(oNI)
         End Try
     End Sub
 
@@ -915,7 +915,7 @@ Public Class CHelper
 
             Exit Sub
         Finally
-            If Not oNI Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oNI)
+            If Not oNI Is Nothing Then ReleaseComObject(oNI)
         End Try
     End Sub
 
@@ -1000,7 +1000,7 @@ Public Class CHelper
 
             Exit Sub
         Finally
-            If Not oNI Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oNI)
+            If Not oNI Is Nothing Then ReleaseComObject(oNI)
         End Try
     End Sub
 

@@ -173,4 +173,15 @@ Public Module ModHelper
     End Function
 #End Region
 
+#Region "Outlook Objects"
+    ''' <summary>
+    ''' Releases an Outlook object as Marshal.ReleaseComObject does. An object that is not a COM
+    ''' object (the Outlook stand-in under Mono) holds no COM reference, so there is nothing to
+    ''' release and 0 is returned instead of the ArgumentException Marshal would throw.
+    ''' </summary>
+    Public Function ReleaseComObject(ByVal pObject As Object) As Integer
+        If Not System.Runtime.InteropServices.Marshal.IsComObject(pObject) Then Return 0
+        Return System.Runtime.InteropServices.Marshal.ReleaseComObject(pObject)
+    End Function
+#End Region
 End Module

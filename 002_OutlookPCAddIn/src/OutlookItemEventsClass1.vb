@@ -235,41 +235,41 @@ Public Class OutlookItemEventsClass1
             ' this method holds is released here, and each save method also releases the item it
             ' was given in its own Finally.
             If Not lMail Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lMail)
+                ReleaseComObject(lMail)
                 lMail = Nothing
             End If
 
             If Not lContact Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lContact)
+                ReleaseComObject(lContact)
                 lContact = Nothing
             End If
 
             If Not lTask Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lTask)
+                ReleaseComObject(lTask)
                 lTask = Nothing
             End If
 
             If Not lAppt Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(lAppt)
+                ReleaseComObject(lAppt)
                 lAppt = Nothing
             End If
 
             If lstrFileName <> "" Then System.IO.File.Delete(lstrFileName)
 
             If Not oItem Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oItem)
+                ReleaseComObject(oItem)
                 oItem = Nothing
             End If
 
             If Not oSelection Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oSelection)
+                ReleaseComObject(oSelection)
                 oSelection = Nothing
             End If
 
             ' oExp is only assigned on the explorer path, so on the inspector path it is still
             ' Nothing here and is skipped.
             If Not oExp Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oExp)
+                ReleaseComObject(oExp)
                 oExp = Nothing
             End If
         End Try
@@ -480,7 +480,7 @@ Public Class OutlookItemEventsClass1
         Finally
             ' The contact passed in is released here, whether the save worked or not.
             If Not pContactItem Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(pContactItem)
+                ReleaseComObject(pContactItem)
                 pContactItem = Nothing
             End If
         End Try
@@ -614,7 +614,7 @@ Public Class OutlookItemEventsClass1
             MsgBox("The following error has occurred: " & vbCrLf & ex.Message & " in SaveMailItem" & vbCrLf & "Stack Trace:" & lstrMsg2, MsgBoxStyle.Information, "MissingLink Project Center")
         Finally
             If Not mailItem Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(mailItem)
+                ReleaseComObject(mailItem)
                 mailItem = Nothing
             End If
         End Try
@@ -845,7 +845,7 @@ Public Class OutlookItemEventsClass1
             MsgBox("The following error has occurred: " & vbCrLf & ex.Message & " in SaveTaskItem" & vbCrLf & "Stack trace:" & lstrMsg2, MsgBoxStyle.Information, "MissingLink Project Center")
         Finally
             If Not pTaskItem Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(pTaskItem)
+                ReleaseComObject(pTaskItem)
                 pTaskItem = Nothing
             End If
         End Try
@@ -1100,7 +1100,7 @@ Public Class OutlookItemEventsClass1
         Finally
             ' The appointment passed in is released here on every path.
             If Not apptItem Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(apptItem)
+                ReleaseComObject(apptItem)
                 apptItem = Nothing
             End If
         End Try

@@ -196,7 +196,7 @@ Public Class frmLogin
                         MsgBoxStyle.Information, "MissingLink Project Center")
         Finally
             If omail IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(omail)
+                ReleaseComObject(omail)
             End If
         End Try
     End Sub

@@ -566,7 +566,7 @@ Partial Public Class frmProject
             ' appointment. If CreateItem itself failed, appt is still Nothing and nothing is
             ' released.
             If Not (appt Is Nothing) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(appt)
+                ReleaseComObject(appt)
                 appt = Nothing
             End If
         End Try

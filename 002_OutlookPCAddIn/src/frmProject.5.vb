@@ -107,7 +107,7 @@ Partial Public Class frmProject
             ' Releasing the runtime callable wrapper here drops this method's reference to the
             ' TaskItem on both the success and the error path.
             If Not task Is Nothing Then
-                Marshal.ReleaseComObject(task)
+                ReleaseComObject(task)
                 task = Nothing
             End If
         End Try

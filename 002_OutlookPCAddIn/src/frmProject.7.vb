@@ -316,7 +316,7 @@ Partial Public Class frmProject
             ' Releasing the COM reference keeps Outlook from holding the task item after the
             ' handler ends.
             If Not (oTaskItem Is Nothing) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oTaskItem)
+                ReleaseComObject(oTaskItem)
                 oTaskItem = Nothing
             End If
         End Try
@@ -538,7 +538,7 @@ Partial Public Class frmProject
             ' The Outlook appointment's COM reference is released whether or not the update
             ' succeeded.
             If Not (appItem Is Nothing) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(appItem)
+                ReleaseComObject(appItem)
                 appItem = Nothing
             End If
         End Try

@@ -276,7 +276,7 @@ Public Class frmProjectDetail
             ' Releases the runtime wrapper for the item so this call leaves no extra COM reference
             ' to it.
             If Not oEntry Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oEntry)
+                ReleaseComObject(oEntry)
                 oEntry = Nothing
             End If
         Catch ex As Exception
@@ -892,7 +892,7 @@ Public Class frmProjectDetail
         Finally
             ' Runs on success and failure alike and releases the COM reference held in oEntry.
             If Not oEntry Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oEntry)
+                ReleaseComObject(oEntry)
                 oEntry = Nothing
             End If
         End Try

@@ -513,7 +513,7 @@ Public Class frmTask
             If task IsNot Nothing Then
                 ' The COM reference is released whether or not the update succeeded, so Outlook is
                 ' not left holding the item.
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(task)
+                ReleaseComObject(task)
             End If
         End Try
 

@@ -252,30 +252,36 @@ namespace DataDynamics.ActiveReports
                 foreach (var rowGroup in byRow)
                 {
                     int top = rowGroup.Key + shift, height = 1;
-                    foreach (ARControl c in rowGroup.OrderBy(c => c.Left))
+                    List<ARControl> texts = rowGroup.Where(c => !(c is Line)).OrderBy(c => c.Left).ToList();
+                    foreach (Line line in rowGroup.OfType<Line>())
                     {
-                        int col = Math.Max(0, (int)Math.Round(c.Left * Doc.Document.CharsPerInch));
-                        if (c is Line line)
-                        {
-                            int x1 = (int)Math.Round(Math.Min(line.X1, line.X2) * Doc.Document.CharsPerInch);
-                            int x2 = (int)Math.Round(Math.Max(line.X1, line.X2) * Doc.Document.CharsPerInch);
-                            Put(grid, top, Math.Max(0, x1), new string('-', Math.Max(1, x2 - x1)));
-                            continue;
-                        }
+                        int x1 = (int)Math.Round(Math.Min(line.X1, line.X2) * Doc.Document.CharsPerInch);
+                        int x2 = (int)Math.Round(Math.Max(line.X1, line.X2) * Doc.Document.CharsPerInch);
+                        Put(grid, top, Math.Max(0, x1), new string('-', Math.Max(1, x2 - x1)));
+                    }
+                    for (int n = 0; n < texts.Count; n++)
+                    {
+                        ARControl c = texts[n];
                         string text = c.GetPrintText();
-                        var item = new Doc.DocumentItem
+                        rec.Items.Add(new Doc.DocumentItem
                         {
                             Control = c.Name, Text = text, Left = c.Left, Line = top,
                             DataField = (c as TextBox)?.DataField ?? (c as CheckBox)?.DataField,
-                        };
-                        rec.Items.Add(item);
-                        int span = Math.Max(1, (int)Math.Round(c.Width * Doc.Document.CharsPerInch) - 1);
-                        List<string> parts = Wrap(text, span);
+                        });
+                        // The control's own columns, widened into the free space up to its neighbours,
+                        // since the fixed pitch is coarser than the proportional fonts it stands for.
+                        int col = Col(c.Left), end = Math.Max(col + 1, Col(c.Left + c.Width) - 1);
+                        int leftBound = n > 0 ? Col(texts[n - 1].Left + texts[n - 1].Width) : 0;
+                        int rightBound = n < texts.Count - 1 ? Col(texts[n + 1].Left) : Math.Max(end, columns);
+                        bool right = c.TextAlign == "right", center = c.TextAlign == "center";
+                        int width = right ? end - Math.Min(col, leftBound) : Math.Max(end, rightBound) - col;
+                        List<string> parts = Wrap(text, Math.Max(1, width));
                         for (int k = 0; k < parts.Count; k++)
                         {
                             string p = parts[k];
-                            int pad = c.TextAlign == "right" ? span - p.Length : c.TextAlign == "center" ? (span - p.Length) / 2 : 0;
-                            Put(grid, top + k, col + Math.Max(0, pad), p);
+                            int at = right ? end - p.Length : center ? col + (end - col - p.Length) / 2 : col;
+                            if (center && at < col) at = col;
+                            Put(grid, top + k, Math.Max(0, at), p);
                         }
                         height = Math.Max(height, parts.Count);
                     }
@@ -285,6 +291,8 @@ namespace DataDynamics.ActiveReports
                 while (rec.Lines.Count > 0 && rec.Lines[rec.Lines.Count - 1].Length == 0) rec.Lines.RemoveAt(rec.Lines.Count - 1);
                 return rec;
             }
+
+            private static int Col(float inches) => Math.Max(0, (int)Math.Round(inches * Doc.Document.CharsPerInch));
 
             private void Put(List<char[]> grid, int line, int col, string text)
             {

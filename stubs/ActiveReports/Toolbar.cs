@@ -100,7 +100,7 @@ namespace DataDynamics.ActiveReports.Toolbar
         public ToolsCollection Tools { get; }
 
         /// <summary>The WinForms strip that shows the visible tools.</summary>
-        public ToolStrip Strip { get; } = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden };
+        public ToolStrip Strip { get; } = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, CanOverflow = false, LayoutStyle = ToolStripLayoutStyle.Flow };
 
         public Font Font { get => Strip.Font; set => Strip.Font = value; }
         public bool Visible { get => Strip.Visible; set => Strip.Visible = value; }

@@ -190,7 +190,8 @@ namespace DataDynamics.ActiveReports.Viewer
                 if (p > first) lines.Add(new string('=', 40) + " Page " + (p + 1) + " " + new string('=', 40));
                 lines.AddRange(document.Pages[p].Lines);
             }
-            PageBox.Font = new Font(FontFamily.GenericMonospace, 10f * ReportViewer.Zoom);
+            if (Math.Abs(PageBox.Font.Size - 10f * ReportViewer.Zoom) > 0.01f || PageBox.Font.FontFamily.Name != FontFamily.GenericMonospace.Name)
+                PageBox.Font = new Font(FontFamily.GenericMonospace, 10f * ReportViewer.Zoom);
             PageBox.Text = string.Join(Environment.NewLine, lines);
             PageBox.Select(0, 0);
             pageTool.Caption = count == 0 ? "0 / 0" : (first + 1) + " / " + count;

@@ -32,24 +32,24 @@ namespace Microsoft.Office.Interop.Outlook
         public string Caption => folder.Name + " - Outlook";
 
         /// <summary>Setting it (also to the same folder) raises BeforeFolderSwitch (Cancel keeps the folder),
-        /// switches the list, then raises FolderSwitch. A selection is cleared (SelectionChange).</summary>
+        /// switches the list, then raises FolderSwitch; a selection is cleared (then SelectionChange).</summary>
         public MAPIFolder CurrentFolder
         {
             get => folder;
             set
             {
-                bool cancel = false;
-                BeforeFolderSwitch?.Invoke(value, ref cancel);
-                if (cancel) { ShowFolderInTree(); return; }
+                if (Handlers.Cancelled(BeforeFolderSwitch, value, false)) { ShowFolderInTree(); return; }
                 folder = (MAPIFolderClass)value;
+                bool hadSelection = selection.Count > 0;
+                selection = new List<object>();
                 if (window != null)
                 {
                     window.Text = Caption;
                     ShowFolderInTree();
                     FillList();
                 }
-                FolderSwitch?.Invoke();
-                if (selection.Count > 0) SetSelection(new object[0]);
+                Handlers.Call(FolderSwitch);
+                if (hadSelection) Handlers.Call(SelectionChange);
             }
         }
 
@@ -70,7 +70,7 @@ namespace Microsoft.Office.Interop.Outlook
         void SetSelection(object[] items)
         {
             selection = items.ToList();
-            SelectionChange?.Invoke();
+            Handlers.Call(SelectionChange);
         }
 
         // ---- window ----
@@ -133,9 +133,9 @@ namespace Microsoft.Office.Interop.Outlook
                 if (!switching && e.Node.Tag is MAPIFolderClass f) CurrentFolder = f;
             };
             list = new ListView { Dock = DockStyle.Fill, View = View.Details, FullRowSelect = true, MultiSelect = true, HideSelection = false };
-            list.Columns.Add("Subject", 420);
-            list.Columns.Add("", 220);
-            list.Columns.Add("Date", 150);
+            list.Columns.Add("Subject", 340);
+            list.Columns.Add("", 200);
+            list.Columns.Add("Date", 140);
             list.SelectedIndexChanged += (s, e) =>
             {
                 // One SelectionChange per user action, after the list has settled.
@@ -148,11 +148,14 @@ namespace Microsoft.Office.Interop.Outlook
                     if (!now.SequenceEqual(selection)) SetSelection(now);
                 }));
             };
-            list.DoubleClick += (s, e) => { if (list.SelectedItems.Count > 0) ((OutlookItemBase)list.SelectedItems[0].Tag).Display(); };
+            // Double-click or Enter opens the item; Delete deletes the selection.
+            // (Both events may come for one double-click; Display re-activates an open inspector.)
+            EventHandler open = (s, e) => { if (list.SelectedItems.Count > 0) ((OutlookItemBase)list.SelectedItems[0].Tag).Display(); };
+            list.ItemActivate += open;
+            list.DoubleClick += open;
             list.KeyDown += (s, e) =>
             {
                 if (e.KeyCode == Keys.Delete) foreach (var i in selection.ToList()) ((OutlookItemBase)i).Delete();
-                if (e.KeyCode == Keys.Enter && selection.Count > 0) ((OutlookItemBase)selection[0]).Display();
             };
             contextMenu = new ContextMenuStrip();
             list.ContextMenuStrip = contextMenu;
@@ -248,7 +251,7 @@ namespace Microsoft.Office.Interop.Outlook
         {
             if (closed) return;
             closed = true;
-            Close?.Invoke();
+            Handlers.Call(Close);
             if (OutlookStandIn.State?.Explorer == this) OutlookStandIn.State.Explorer = null;
         }
 

@@ -12,7 +12,7 @@ namespace Microsoft.Office.Interop.Outlook
         readonly OutlookItemBase item;
         readonly Dictionary<string, Control> fields = new Dictionary<string, Control>();
         System.Xml.Linq.XElement snapshot;
-        bool activated, applying, noPrompt;
+        bool activated, applying, noPrompt, regionShown;
 
         public event InspectorEvents_ActivateEventHandler Activate;
         public event InspectorEvents_CloseEventHandler Close;
@@ -32,7 +32,7 @@ namespace Microsoft.Office.Interop.Outlook
             if (!item.RaiseOpen()) return;
             var insp = new InspectorClass(item);
             OutlookStandIn.State.Inspectors.Add(insp);
-            OutlookStandIn.State.NewInspector?.Invoke(insp);
+            Handlers.Call(OutlookStandIn.State.NewInspector, insp);
             insp.Window.Show();
             if (!insp.activated) insp.OnActivated();
         }
@@ -45,10 +45,15 @@ namespace Microsoft.Office.Interop.Outlook
         {
             this.item = item;
             snapshot = Snapshot();
-            Window = new Form { Width = 780, Height = 620, StartPosition = FormStartPosition.CenterScreen };
+            Window = new Form { Width = 780, Height = 540, StartPosition = FormStartPosition.CenterScreen };
             var bar = new ToolStrip { Dock = DockStyle.Top, GripStyle = ToolStripGripStyle.Hidden };
             bar.Items.Add("Save", null, (s, e) => { Apply(); item.Save(); snapshot = Snapshot(); UpdateTitle(); });
-            if (item is MailItemClass mail) bar.Items.Add("Send", null, (s, e) => { Apply(); mail.Send(); });
+            if (item is MailItemClass mail && !mail.Sent) bar.Items.Add("Send", null, (s, e) =>
+            {
+                Apply();
+                try { mail.Send(); }
+                catch (System.Runtime.InteropServices.COMException ex) { MessageBox.Show(Window, ex.Message, "Outlook"); }
+            });
             bar.Items.Add("Delete", null, (s, e) => { item.Delete(); if (item.Folder == null || item.Folder == OutlookStandIn.State.GetFolder(OlDefaultFolders.olFolderDeletedItems)) CloseWindow(false); });
 
             var grid = new TableLayoutPanel { Dock = DockStyle.Top, AutoSize = true, ColumnCount = 2, Padding = new Padding(6) };
@@ -75,10 +80,16 @@ namespace Microsoft.Office.Interop.Outlook
             }
             body.Validated += (s, e) => Apply();
             AddInfo(grid);
-            RegionPanel = new Panel { Dock = DockStyle.Bottom, Height = 300, Visible = false };
-            RegionPanel.ControlAdded += (s, e) => RegionPanel.Visible = true;
-            RegionPanel.ControlRemoved += (s, e) => RegionPanel.Visible = RegionPanel.Controls.Count > 0;
+            RegionPanel = new Panel { Dock = DockStyle.Bottom, Height = 280, Visible = false };
+            RegionPanel.ControlAdded += (s, e) =>
+            {
+                if (!regionShown) Window.Height += RegionPanel.Height;
+                RegionPanel.Visible = regionShown = true;
+            };
+            RegionPanel.ControlRemoved += (s, e) => RegionPanel.Visible = regionShown = RegionPanel.Controls.Count > 0;
             Window.Controls.AddRange(new[] { body, RegionPanel, grid, bar });
+            grid.TabIndex = 0;
+            body.TabIndex = 1;
             ShowFields();
             UpdateTitle();
             item.PropertyChange += OnPropertyChange;
@@ -88,7 +99,7 @@ namespace Microsoft.Office.Interop.Outlook
             {
                 item.PropertyChange -= OnPropertyChange;
                 OutlookStandIn.State?.Inspectors.Remove(this);
-                Close?.Invoke();
+                Handlers.Call(Close);
             };
         }
 
@@ -126,7 +137,7 @@ namespace Microsoft.Office.Interop.Outlook
             if (list == null || !list.Contains(this)) return;
             list.Remove(this);
             list.Add(this);
-            Activate?.Invoke();
+            Handlers.Call(Activate);
         }
 
         System.Xml.Linq.XElement Snapshot() => ItemFile.ToXml(item);

@@ -30,7 +30,8 @@ namespace Microsoft.Office.Interop.Outlook
 
         internal static void Write(OutlookItemBase item, string path)
         {
-            using (var fs = File.Create(path)) new XDocument(ToXml(item)).Save(fs);
+            using (var w = XmlWriter.Create(path, new XmlWriterSettings { Indent = true, NewLineHandling = NewLineHandling.Entitize }))
+                ToXml(item).Save(w);
         }
 
         internal static XElement ToXml(OutlookItemBase item)

@@ -39,7 +39,7 @@ namespace Microsoft.Office.Interop.Outlook
         protected void Changed(string name)
         {
             Dirty = true;
-            PropertyChange?.Invoke(name);
+            Handlers.Call(PropertyChange, name);
         }
 
         public event ItemEvents_10_WriteEventHandler Write;
@@ -57,13 +57,13 @@ namespace Microsoft.Office.Interop.Outlook
         {
             if (!inWrite)
             {
-                bool cancel = false;
+                bool cancel;
                 inWrite = true;
-                try { Write?.Invoke(ref cancel); } finally { inWrite = false; }
+                try { cancel = Handlers.Cancelled(Write, false); } finally { inWrite = false; }
                 if (cancel) return;
             }
             Store(Folder ?? SaveFolder ?? OutlookStandIn.State.DefaultFolderFor(ItemType));
-            AfterWrite?.Invoke();
+            Handlers.Call(AfterWrite);
         }
 
         internal void Store(MAPIFolderClass folder)
@@ -93,9 +93,7 @@ namespace Microsoft.Office.Interop.Outlook
         /// <summary>Raises BeforeDelete; moves the item to Deleted Items, or removes it when it is already there.</summary>
         public void Delete()
         {
-            bool cancel = false;
-            BeforeDelete?.Invoke(this, ref cancel);
-            if (cancel) return;
+            if (Handlers.Cancelled(BeforeDelete, this, false)) return;
             var deleted = OutlookStandIn.State.GetFolder(OlDefaultFolders.olFolderDeletedItems);
             if (Folder == deleted || Folder == null)
             {
@@ -106,9 +104,9 @@ namespace Microsoft.Office.Interop.Outlook
             else Store(deleted);
         }
 
-        internal bool RaiseOpen() { bool c = false; Open?.Invoke(ref c); return !c; }
-        internal bool RaiseClose() { bool c = false; Close?.Invoke(ref c); return !c; }
-        internal bool RaiseSend() { bool c = false; send?.Invoke(ref c); return !c; }
+        internal bool RaiseOpen() => !Handlers.Cancelled(Open, false);
+        internal bool RaiseClose() => !Handlers.Cancelled(Close, false);
+        internal bool RaiseSend() => !Handlers.Cancelled(send, false);
 
         /// <summary>Title, detail and date columns of the explorer's item list.</summary>
         internal abstract string[] ListColumns();

@@ -62,10 +62,30 @@ namespace Microsoft.Office.Interop.Outlook
 
         internal bool RaiseItemSend(object item)
         {
-            bool cancel = false;
-            ItemSend?.Invoke(item, ref cancel);
-            return !cancel;
+            return !Handlers.Cancelled(ItemSend, item, false);
         }
+    }
+
+    /// <summary>Raises events to outside handlers, as Outlook does to add-ins' event sinks: each handler in turn;
+    /// one that throws is reported on stderr and the others still run (the exception does not reach Outlook).</summary>
+    internal static class Handlers
+    {
+        internal static object[] Call(Delegate d, params object[] args)
+        {
+            if (d != null)
+                foreach (var h in d.GetInvocationList())
+                {
+                    try { h.DynamicInvoke(args); }
+                    catch (System.Reflection.TargetInvocationException e)
+                    {
+                        Console.Error.WriteLine("Outlook stand-in: a " + d.GetType().Name + " handler failed: " + e.InnerException);
+                    }
+                }
+            return args;
+        }
+
+        /// <summary>Calls the handlers with a last ref bool Cancel (given as false); true when one set it.</summary>
+        internal static bool Cancelled(Delegate d, params object[] args) => (bool)Call(d, args)[args.Length - 1];
     }
 
     /// <summary>The application object. Every instance (also `New Outlook.Application` in VB) reaches the one

@@ -36,7 +36,7 @@ namespace VistaDB.Provider
             @"^(\s*INSERT\s+INTO\s+)(\[[^\]]+\]|[\w.]+)\s*\(([^()]*)\)\s*VALUES\s*\((.*)\)(\s*;?\s*)$", Opt | RegexOptions.Singleline);
         private static readonly Regex InsertTableName = new Regex(@"^\s*INSERT\s+(?:INTO\s+)?(\[[^\]]+\]|[\w.]+)", Opt);
         private static readonly Regex Parameter = new Regex(@"(?<![@\w])@\w+", Opt);
-        private static readonly Regex ColumnThenParameter = new Regex(@"\[?([A-Za-z_]\w*)\]?\s*(?:=|<>|!=|<=|>=|<|>)\s*(@\w+)", Opt);
+        private static readonly Regex ColumnThenParameter = new Regex(@"(?<![@\w])\[?([A-Za-z_]\w*)\]?\s*(?:=|<>|!=|<=|>=|<|>)\s*(@\w+)", Opt);
         private static readonly Regex ParameterThenColumn = new Regex(@"(@\w+)\s*(?:=|<>|!=|<=|>=|<|>)\s*(?:\w+\.)?\[?([A-Za-z_]\w*)", Opt);
         private static readonly Regex FirstWord = new Regex(@"^\s*(\w+)", Opt);
 

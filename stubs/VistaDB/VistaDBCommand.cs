@@ -77,18 +77,15 @@ namespace VistaDB.Provider
         public new VistaDBDataReader ExecuteReader(CommandBehavior behavior)
         {
             var translated = SqlTranslator.Translate(CommandText, OpenConnection());
-            var cmd = Build(translated);
-            try
+            using (var cmd = Build(translated))
             {
-                var reader = new VistaDBDataReader(cmd.ExecuteReader(behavior & ~CommandBehavior.CloseConnection), cmd,
-                    (behavior & CommandBehavior.CloseConnection) != 0 ? _connection : null);
-                if (translated.ChangesSchema) _connection.SchemaChanged();
-                return reader;
-            }
-            catch (SqliteException ex)
-            {
-                cmd.Dispose();
-                throw VistaDBErrors.Map(ex, translated.Kind);
+                try
+                {
+                    return new VistaDBDataReader(cmd.ExecuteReader(behavior & ~CommandBehavior.CloseConnection), behavior,
+                        (behavior & CommandBehavior.CloseConnection) != 0 ? _connection : null);
+                }
+                catch (SqliteException ex) { throw VistaDBErrors.Map(ex, translated.Kind); }
+                finally { if (translated.ChangesSchema) _connection.SchemaChanged(); }
             }
         }
 

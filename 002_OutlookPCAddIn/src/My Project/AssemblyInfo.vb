@@ -21,3 +21,6 @@ Imports System.Runtime.InteropServices
 
 <Assembly: AssemblyVersion("3.0.0.0")>
 <Assembly: AssemblyFileVersion("3.0.0.0")>
+
+' The tests set My.Settings (a Friend class) to a database of their own.
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("OutlookPCAddIn.Tests")>

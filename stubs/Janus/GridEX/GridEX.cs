@@ -77,9 +77,9 @@ namespace Janus.Windows.GridEX
         public GridEXControlStyle EditorsControlStyle { get; } = new GridEXControlStyle();
         public GridEXFormatStyle FocusCellFormatStyle { get; } = new GridEXFormatStyle();
 
-        public InheritableBoolean AllowAddNew { get => allowAddNew; set { allowAddNew = value; ApplyInnerSettings(); } }
+        public InheritableBoolean AllowAddNew { get => allowAddNew; set { allowAddNew = value; ApplyInnerSettings(); RefreshDisplay(); } }
         public InheritableBoolean AllowDelete { get => allowDelete; set { allowDelete = value; ApplyInnerSettings(); } }
-        public InheritableBoolean AllowEdit { get => allowEdit; set { allowEdit = value; ApplyInnerSettings(); } }
+        public InheritableBoolean AllowEdit { get => allowEdit; set { allowEdit = value; ApplyInnerSettings(); RefreshDisplay(); } }
         public InheritableBoolean RowHeaders { get => rowHeaders; set { rowHeaders = value; ApplyInnerSettings(); } }
         public SelectionMode SelectionMode { get => selectionMode; set { selectionMode = value; ApplyInnerSettings(); } }
         public bool ColumnAutoResize { get => inner.AutoSizeColumnsMode == DataGridViewAutoSizeColumnsMode.Fill; set => inner.AutoSizeColumnsMode = value ? DataGridViewAutoSizeColumnsMode.Fill : DataGridViewAutoSizeColumnsMode.None; }
@@ -319,14 +319,15 @@ namespace Janus.Windows.GridEX
         private void ApplyInnerSettings()
         {
             if (inner == null) return;
-            bool edit = IB.Get(allowEdit, true);
-            inner.ReadOnly = !edit;
-            inner.AllowUserToAddRows = IB.Get(allowAddNew, false) && edit && list != null && list.AllowNew;
-            inner.AllowUserToDeleteRows = false; // deletion goes through DeleteItems (Delete key)
-            inner.RowHeadersVisible = IB.Get(rowHeaders, false);
-            inner.MultiSelect = selectionMode == SelectionMode.MultipleSelection;
-            if (!FocusCellFormatStyle.BackColor.IsEmpty) inner.DefaultCellStyle.SelectionBackColor = FocusCellFormatStyle.BackColor;
-            if (!FocusCellFormatStyle.ForeColor.IsEmpty) inner.DefaultCellStyle.SelectionForeColor = FocusCellFormatStyle.ForeColor;
+            // assign only what changed: Mono's DataGridView resets the current cell on some of these
+            bool readOnly = !IB.Get(allowEdit, true), headers = IB.Get(rowHeaders, false), multi = selectionMode == SelectionMode.MultipleSelection;
+            if (inner.ReadOnly != readOnly) inner.ReadOnly = readOnly;
+            if (inner.AllowUserToAddRows) inner.AllowUserToAddRows = false; // the grid keeps its own new-row line (see NewRowLine)
+            if (inner.AllowUserToDeleteRows) inner.AllowUserToDeleteRows = false; // deletion goes through DeleteItems (Delete key)
+            if (inner.RowHeadersVisible != headers) inner.RowHeadersVisible = headers;
+            if (inner.MultiSelect != multi) inner.MultiSelect = multi;
+            if (!FocusCellFormatStyle.BackColor.IsEmpty && inner.DefaultCellStyle.SelectionBackColor != FocusCellFormatStyle.BackColor) inner.DefaultCellStyle.SelectionBackColor = FocusCellFormatStyle.BackColor;
+            if (!FocusCellFormatStyle.ForeColor.IsEmpty && inner.DefaultCellStyle.SelectionForeColor != FocusCellFormatStyle.ForeColor) inner.DefaultCellStyle.SelectionForeColor = FocusCellFormatStyle.ForeColor;
         }
 
         private void HookInner()
@@ -341,9 +342,7 @@ namespace Janus.Windows.GridEX
                 if (inner.IsCurrentCellDirty && (inner.CurrentCell is DataGridViewCheckBoxCell || inner.CurrentCell is DataGridViewComboBoxCell))
                     inner.CommitEdit(DataGridViewDataErrorContexts.Commit);
             });
-            inner.UserAddedRow += (s, e) => Guarded(() => OnInnerUserAddedRow(e));
             inner.RowValidating += (s, e) => Guarded(() => OnInnerRowValidating(e));
-            inner.RowsRemoved += (s, e) => Guarded(() => { if (!populating && pendingNew != null && FindGridRow(pendingNew) == null) CancelPendingNew(); });
             inner.DataError += (s, e) => { e.ThrowException = false; };
             inner.CellDoubleClick += (s, e) => { if (e.RowIndex >= 0) OnDoubleClick(EventArgs.Empty); };
             inner.KeyDown += (s, e) => Guarded(() =>
@@ -377,6 +376,7 @@ namespace Janus.Windows.GridEX
         {
             var hit = inner.HitTest(e.X, e.Y);
             object tag = hit.RowIndex >= 0 && hit.RowIndex < inner.Rows.Count ? inner.Rows[hit.RowIndex].Tag : null;
+            if (tag == NewRowLine) tag = null;
             if (e.Button == MouseButtons.Right && tag != null && !inner.Rows[hit.RowIndex].Selected)
                 SelectPosition(IndexOfItem(tag), false);
             if (e.Button == MouseButtons.Left && tag != null && hit.Type == DataGridViewHitTestType.Cell)
@@ -524,6 +524,11 @@ namespace Janus.Windows.GridEX
             if (!SameItem(old, current)) RaiseSelectionChangedIfNew(true);
         }
 
+        /// <summary>Tag of the empty last line through which the user adds a record (AllowAddNew).</summary>
+        private static readonly object NewRowLine = new object();
+
+        private bool ShowNewRowLine => IB.Get(allowAddNew, false) && IB.Get(allowEdit, true) && list != null && list.AllowNew && inner.Columns.Count > 0;
+
         private bool IsTree => Hierarchical && !string.IsNullOrEmpty(root.SelfReferencingParentMember) && !string.IsNullOrEmpty(root.SelfReferencingChildMember);
 
         /// <summary>Recomputes the rows in display order from the bound list.</summary>
@@ -657,7 +662,9 @@ namespace Janus.Windows.GridEX
         private void SyncCurrentFromInner()
         {
             var r = inner.CurrentRow;
-            if (r == null || r.Tag == null) return;
+            // leaving a row added through the new-row line commits it (Mono raises no RowValidating)
+            if (pendingNew != null && r != null && !SameItem(r.Tag, pendingNew) && FindGridRow(pendingNew) != null) CommitPendingNew();
+            if (r == null || r.Tag == null || r.Tag == NewRowLine) return;
             if (!SameItem(r.Tag, current))
             {
                 current = r.Tag;
@@ -783,18 +790,22 @@ namespace Janus.Windows.GridEX
             int n = 0;
             foreach (DataGridViewRow r in inner.Rows)
             {
-                if (r.IsNewRow) continue;
+                if (r.Tag == NewRowLine) continue;
                 if (n >= rows.Count || !SameItem(r.Tag, rows[n])) { same = false; break; }
                 n++;
             }
             same = same && n == rows.Count;
+            int lines = 0;
+            foreach (DataGridViewRow r in inner.Rows) if (r.Tag == NewRowLine) lines++;
+            bool wantLine = ShowNewRowLine;
+            if (same && (wantLine ? lines != 1 || inner.Rows[inner.Rows.Count - 1].Tag != NewRowLine : lines != 0)) same = false;
             bool p = populating;
             populating = true;
             try
             {
                 if (same)
                 {
-                    foreach (DataGridViewRow r in inner.Rows) if (!r.IsNewRow) FillRow(r, r.Tag);
+                    foreach (DataGridViewRow r in inner.Rows) if (r.Tag != NewRowLine) FillRow(r, r.Tag);
                 }
                 else
                 {
@@ -806,6 +817,12 @@ namespace Janus.Windows.GridEX
                         var r = inner.Rows[i];
                         r.Tag = it;
                         FillRow(r, it);
+                    }
+                    if (wantLine)
+                    {
+                        var r = inner.Rows[inner.Rows.Add()];
+                        r.Tag = NewRowLine;
+                        r.HeaderCell.Value = "*";
                     }
                 }
                 var gr = FindGridRow(current);
@@ -901,22 +918,20 @@ namespace Janus.Windows.GridEX
             CurrentCellChanging?.Invoke(this, args);
         }
 
-        private void OnInnerUserAddedRow(DataGridViewRowEventArgs e)
+        /// <summary>A value typed into the new-row line starts a pending new record of the data source.</summary>
+        private void StartNewRecord(DataGridViewRow r)
         {
-            if (list == null || !list.AllowNew) return;
-            // the row the user began typing in becomes a pending new record of the data source
-            // e.Row is the fresh new-row line; the row being typed in is the one above it
-            int idx = e.Row.IsNewRow ? e.Row.Index - 1 : e.Row.Index;
-            var r = idx >= 0 && idx < inner.Rows.Count ? inner.Rows[idx] : null;
-            if (r == null || r.IsNewRow) return;
+            if (pendingNew != null) CommitPendingNew();
             addingNew = true;
             try { pendingNew = list.AddNew() as DataRowView; }
             finally { addingNew = false; }
+            if (pendingNew == null) return;
             r.Tag = pendingNew;
+            r.HeaderCell.Value = null;
             current = pendingNew;
-            // take over the values typed so far
             foreach (DataGridViewCell cell in r.Cells)
-                if (cell.Value != null && cell.OwningColumn.Tag is GridEXColumn c) TryWrite(pendingNew, c, cell.Value);
+                if (cell.Value != null && cell.OwningColumn.Tag is GridEXColumn c && !(cell.Value is bool b && !b)) TryWrite(pendingNew, c, cell.Value);
+            RequestDisplayRefresh(); // adds a fresh new-row line
         }
 
         private void OnInnerCellValueChanged(DataGridViewCellEventArgs e)
@@ -927,6 +942,13 @@ namespace Janus.Windows.GridEX
             var c = inner.Columns[e.ColumnIndex].Tag as GridEXColumn;
             if (item == null || c == null) return;
             object cellValue = r.Cells[e.ColumnIndex].Value;
+            if (item == NewRowLine)
+            {
+                if (list == null || !list.AllowNew) return;
+                StartNewRecord(r);
+                if (pendingNew != null) CellValueChanged?.Invoke(this, new ColumnActionEventArgs(c));
+                return;
+            }
             if (item is DataRowView v && v == pendingNew)
             {
                 if (TryWrite(v, c, cellValue)) CellValueChanged?.Invoke(this, new ColumnActionEventArgs(c));
@@ -1106,6 +1128,10 @@ namespace Janus.Windows.GridEX
                 ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing;
                 ColumnHeadersHeight = 20;
             }
+
+            // The grid is filled by GridEX, never data-bound: a binding context arriving later (Mono creates the
+            // form's lazily, e.g. when a drop-down cell starts editing) must not re-bind it and move the current cell.
+            protected override void OnBindingContextChanged(EventArgs e) { }
         }
     }
 }

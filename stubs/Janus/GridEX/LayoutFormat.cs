@@ -5,7 +5,8 @@
 //           a row whose ParentMember equals another row's ChildMember is shown under it when Hierarchical = True)
 //   Column: Key, DataMember (default Key), Caption (default Key), Visible (True/False), Width (pixels),
 //           Type (Text/CheckBox), Edit (False = read-only), Format (a .NET format string, e.g. d),
-//           ShowInFieldChooser (True/False), ValueList (value=text|value=text)
+//           ShowInFieldChooser (True/False), HasValueList (True: shown as a drop-down of the column's ValueList,
+//           which the code fills), ValueList (value=text|value=text: a fixed list, implies HasValueList)
 using System;
 using System.Globalization;
 
@@ -52,6 +53,7 @@ namespace Janus.Windows.GridEX
                         case "edit": col.EditEnabled = Bool(value); break;
                         case "format": col.FormatString = value; col.FormatMode = FormatMode.UseIFormattable; break;
                         case "showinfieldchooser": col.ShowInFieldChooser = Bool(value); break;
+                        case "hasvaluelist": col.HasValueList = Bool(value); break;
                         case "valuelist":
                             foreach (string item in value.Split('|'))
                             {

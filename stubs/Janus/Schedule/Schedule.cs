@@ -111,7 +111,7 @@ namespace Janus.Windows.Schedule
         IEnumerator IEnumerable.GetEnumerator() => list.GetEnumerator();
     }
 
-    public class Schedule : Control
+    public class Schedule : Control, ISupportInitialize
     {
         private const int HeaderHeight = 20, TimeColumnWidth = 44, SlotHeight = 18, SlotsPerDay = 48;
         private object dataSource;
@@ -202,15 +202,11 @@ namespace Janus.Windows.Schedule
                 DateTime first = selectedDays.FirstDay;
                 switch (view)
                 {
-                    case ScheduleView.WorkWeek: { var m = MondayOf(first); return new DateRange(m, m.AddDays(4)); }
-                    case ScheduleView.Week: { var m = MondayOf(first); return new DateRange(m, m.AddDays(6)); }
-                    case ScheduleView.Month:
-                    {
-                        var m = MondayOf(new DateTime(first.Year, first.Month, 1));
-                        return new DateRange(m, m.AddDays(41));
-                    }
-                    case ScheduleView.Agenda: return new DateRange(first, first.AddDays(Math.Max(7, selectedDays.DayCount) - 1));
-                    default: return new DateRange(first, first.AddDays(Math.Min(7, selectedDays.DayCount) - 1));
+                    case ScheduleView.WorkWeek: return Days(MondayOf(first), 5);
+                    case ScheduleView.Week: return Days(MondayOf(first), 7);
+                    case ScheduleView.Month: return Days(MondayOf(new DateTime(first.Year, first.Month, 1)), 42);
+                    case ScheduleView.Agenda: return Days(first, Math.Max(7, selectedDays.DayCount));
+                    default: return Days(first, Math.Min(7, selectedDays.DayCount));
                 }
             }
         }
@@ -221,6 +217,9 @@ namespace Janus.Windows.Schedule
         public event AppointmentEventHandler AppointmentDoubleClick;
         public event EventHandler SelectedDaysChanged;
         public event EventHandler SelectionChanged;
+
+        public void BeginInit() { }
+        public void EndInit() { Invalidate(); }
 
         /// <summary>Goes back one period of the view (a day, a week or a month).</summary>
         public void MovePrevious() { Shift(-1); }
@@ -257,7 +256,7 @@ namespace Janus.Windows.Schedule
                 default: n = first.AddDays(7 * dir); break;
             }
             date = n;
-            SetSelectedDays(view == ScheduleView.Day ? new DateRange(n, n.AddDays(days - 1)) : new DateRange(n, n));
+            SetSelectedDays(view == ScheduleView.Day ? Days(n, days) : new DateRange(n, n));
         }
 
         private void SetSelectedDays(DateRange r)
@@ -268,6 +267,9 @@ namespace Janus.Windows.Schedule
             Invalidate();
             if (changed) SelectedDaysChanged?.Invoke(this, EventArgs.Empty);
         }
+
+        /// <summary><paramref name="count"/> days from <paramref name="first"/> (the range's End is the exclusive midnight after them).</summary>
+        private static DateRange Days(DateTime first, int count) => new DateRange(first.Date, first.Date.AddDays(Math.Max(1, count)));
 
         private static DateTime MondayOf(DateTime d) => d.Date.AddDays(-(((int)d.DayOfWeek + 6) % 7));
 

@@ -150,7 +150,9 @@ namespace ObroVik.MSO
 
         internal override ToolStripItem CreateItem(bool inMenu, object explorer)
         {
-            return new ToolStripLabel { ForeColor = SystemColors.GrayText };
+            var label = new ToolStripLabel();
+            label.Font = new Font(label.Font, FontStyle.Italic);
+            return label;
         }
 
         internal override void RemoveShown()

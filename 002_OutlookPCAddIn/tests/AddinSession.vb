@@ -1,0 +1,149 @@
+Imports System.Reflection
+Imports ObroVik.MSO
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test helper: starts the Outlook stand-in with a mailbox file and connects the add-in to it the
+''' way the host example does (the class found by its ProgId, ConnectToHost), on a fresh copy of
+''' the shipped empty database. Modal dialogs and message boxes that the add-in shows are answered
+''' by the handlers queued with Answer, else closed with Cancel; every message box text is kept in
+''' Messages.
+''' </summary>
+Public NotInheritable Class AddinSession
+  Implements IDisposable
+
+  Public Shared ReadOnly DataFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "OutlookProjectCenter")
+  Public Shared ReadOnly MailboxFile As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Outlook", "example.mailbox"))
+
+  Public ReadOnly Outlook As Outlook.ApplicationClass
+  Public ReadOnly Addin As OutlookPCAddIn.AddinModule
+  Public ReadOnly DatabaseFile As String
+  Public ReadOnly Messages As New List(Of String)
+  Private ReadOnly answers As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
+  Private ReadOnly handled As New HashSet(Of Form)
+  Private WithEvents dialogTimer As New Timer With {.Interval = 50}
+
+  ''' <summary>Starts Outlook and the add-in. The first start of the add-in asks for a licence
+  ''' (Personal is chosen: the licence library makes no key) and shows the release notes.</summary>
+  Public Sub New(Optional mailbox As String = Nothing, Optional answerStartup As Boolean = True)
+    DatabaseFile = Path.Combine(Path.GetTempPath(), "opc-" & Guid.NewGuid().ToString("N") & ".vdb4")
+    File.Copy(Path.Combine(DataFolder, "Default.vdb4"), DatabaseFile)
+    OutlookPCAddIn.My.Settings.DefaultConnectionString = "Data Source=" & DatabaseFile
+    OutlookPCAddIn.My.Settings.ShowReleaseNotes = True
+    Outlook = Microsoft.Office.Interop.Outlook.OutlookStandIn.Start(If(mailbox, MailboxFile))
+    dialogTimer.Start()
+    If answerStartup Then
+      Answer(Of OutlookPCAddIn.frmChooseLicense)(Sub(f) f.DialogResult = DialogResult.OK)
+      Answer(Of OutlookPCAddIn.frmReleaseNotes)(Sub(f) f.Close())
+    End If
+    Addin = CType(Activator.CreateInstance(FindByProgId("OutlookPCAddIn.AddinModule")), OutlookPCAddIn.AddinModule)
+    Addin.ConnectToHost(Outlook)
+    Pump()
+  End Sub
+
+  Private Shared Function FindByProgId(progId As String) As Type
+    Return GetType(OutlookPCAddIn.AddinModule).Assembly.GetTypes().First(
+      Function(t) t.GetCustomAttributes(GetType(Runtime.InteropServices.ProgIdAttribute), False).
+        Cast(Of Runtime.InteropServices.ProgIdAttribute)().Any(Function(a) a.Value = progId))
+  End Function
+
+  ''' <summary>The explorer of the running Outlook stand-in.</summary>
+  Public ReadOnly Property Explorer As Microsoft.Office.Interop.Outlook.ExplorerClass
+    Get
+      Return CType(Outlook.ActiveExplorer(), Microsoft.Office.Interop.Outlook.ExplorerClass)
+    End Get
+  End Property
+
+  ''' <summary>Queues the answer for the next modal form of type T.</summary>
+  Public Sub Answer(Of T As Form)(action As Action(Of T))
+    answers.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(
+      Function(f) TypeOf f Is T, Sub(f) action(CType(f, T))))
+  End Sub
+
+  ''' <summary>Queues the answer for the next message box whose text contains the given part.</summary>
+  Public Sub AnswerMessage(textPart As String, result As DialogResult)
+    answers.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(
+      Function(f) MessageText(f) IsNot Nothing AndAlso MessageText(f).Contains(textPart), Sub(f) f.DialogResult = result))
+  End Sub
+
+  Private Shared Function MessageText(f As Form) As String
+    Dim fi = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+    Return If(fi Is Nothing, Nothing, CStr(fi.GetValue(f)))
+  End Function
+
+  Private Sub dialogTimer_Tick(sender As Object, e As EventArgs) Handles dialogTimer.Tick
+    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+      If Not f.Modal OrElse handled.Contains(f) Then Continue For
+      handled.Add(f)
+      Dim text = MessageText(f)
+      If text IsNot Nothing Then Messages.Add(text)
+      Dim i = answers.FindIndex(Function(a) a.Key(f))
+      If i >= 0 Then
+        Dim a = answers(i).Value
+        answers.RemoveAt(i)
+        a(f)
+      Else
+        f.DialogResult = If(text Is Nothing, DialogResult.Cancel, DialogResult.OK)
+      End If
+    Next
+  End Sub
+
+  ''' <summary>Lets queued window messages and timers run.</summary>
+  Public Shared Sub Pump(Optional times As Integer = 5)
+    For i = 1 To times
+      Application.DoEvents()
+      Threading.Thread.Sleep(10)
+    Next
+  End Sub
+
+  ''' <summary>Clicks the add-in's button or menu item with this caption in the explorer (command
+  ''' bar, menu bar, item context menu or ribbon).</summary>
+  Public Sub Click(caption As String)
+    Dim found = Items(Explorer.CommandBarStrip.Items).Concat(Items(Explorer.MainMenuStrip.Items)).
+      Concat(Items(Explorer.ItemContextMenu.Items)).Concat(Items(Explorer.RibbonStrip.Items)).
+      First(Function(i) i.Text.Replace("&", "") = caption)
+    found.PerformClick()
+    Pump()
+  End Sub
+
+  Private Shared Iterator Function Items(list As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
+    For Each i As ToolStripItem In list
+      Yield i
+      If TypeOf i Is ToolStripDropDownItem Then
+        For Each c In Items(CType(i, ToolStripDropDownItem).DropDownItems)
+          Yield c
+        Next
+      End If
+    Next
+  End Function
+
+  ''' <summary>Runs a query against the session's database and returns the first column of the
+  ''' first row.</summary>
+  Public Function Scalar(sql As String) As Object
+    Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & DatabaseFile)
+      conn.Open()
+      Using cmd As New Mono.Data.Sqlite.SqliteCommand(sql, conn)
+        Return cmd.ExecuteScalar()
+      End Using
+    End Using
+  End Function
+
+  ''' <summary>Open forms of type T.</summary>
+  Public Shared Function OpenForms(Of T As Form)() As List(Of T)
+    Return Application.OpenForms.OfType(Of T)().ToList()
+  End Function
+
+  Public Sub Dispose() Implements IDisposable.Dispose
+    Try
+      Addin.Disconnect()
+    Finally
+      For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+        f.Dispose()
+      Next
+      Microsoft.Office.Interop.Outlook.OutlookStandIn.Quit()
+      dialogTimer.Stop()
+      OutlookPCAddIn.My.Settings.DefaultConnectionString = ""
+    End Try
+  End Sub
+End Class
