@@ -23,4 +23,9 @@ build "$data/Default.sql" "$target/Default.vdb4"
 build "$data/DBUpdates.sql" "$target/DBUpdates.vdb4"
 build "$data/LicenseInfo.sql" "$target/LicenseInfo.vdb4"
 cp -f "$data/ReleaseNotes.txt" "$target/ReleaseNotes.txt"
+# The update check asks its update site through the add-in's own proxy setting (tblCode PROXY/SETTINGS, as
+# "Configure Updates" writes it), which points at the local update site (stubs/UpdateServer) on this machine.
+proxy=${UPDATE_PROXY:-http://127.0.0.1:8765/}
+sqlite3 "$target/Default.vdb4" ".parameter set @v 'UseProxy=1;UserID=;Pwd=;Domain=;Address=$proxy;'" \
+  "INSERT INTO tblCode (CodeID, SystemID, strValue) VALUES ('PROXY', 'SETTINGS', @v);"
 echo "Installed Default.vdb4, DBUpdates.vdb4, LicenseInfo.vdb4 and ReleaseNotes.txt in $target"

@@ -70,7 +70,7 @@ namespace Janus.Windows.ExplorerBar
     /// <summary>A column of groups; a click on a group's header expands or collapses it.</summary>
     public class ExplorerBar : Control, ISupportInitialize
     {
-        internal const int HeaderHeight = 24, Margin = 7;
+        internal const int HeaderHeight = 24, GroupMargin = 7;
         private readonly List<KeyValuePair<ExplorerBarGroup, Rectangle>> headers = new List<KeyValuePair<ExplorerBarGroup, Rectangle>>();
 
         public ExplorerBar()
@@ -104,11 +104,11 @@ namespace Janus.Windows.ExplorerBar
         {
             base.OnLayout(levent);
             headers.Clear();
-            int y = Margin;
+            int y = GroupMargin;
             foreach (var g in Groups)
             {
                 if (!g.Visible) { if (g.ContainerControl != null) g.ContainerControl.Visible = false; continue; }
-                headers.Add(new KeyValuePair<ExplorerBarGroup, Rectangle>(g, new Rectangle(Margin, y, Math.Max(0, Width - 2 * Margin), HeaderHeight)));
+                headers.Add(new KeyValuePair<ExplorerBarGroup, Rectangle>(g, new Rectangle(GroupMargin, y, Math.Max(0, Width - 2 * GroupMargin), HeaderHeight)));
                 y += HeaderHeight;
                 var c = g.ContainerControl;
                 if (c != null)
@@ -118,11 +118,11 @@ namespace Janus.Windows.ExplorerBar
                     c.Visible = show;
                     if (show)
                     {
-                        c.Bounds = new Rectangle(Margin, y, Math.Max(0, Width - 2 * Margin), g.ContainerHeight);
+                        c.Bounds = new Rectangle(GroupMargin, y, Math.Max(0, Width - 2 * GroupMargin), g.ContainerHeight);
                         y += g.ContainerHeight;
                     }
                 }
-                y += Margin;
+                y += GroupMargin;
             }
         }
 

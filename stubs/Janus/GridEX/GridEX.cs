@@ -120,7 +120,14 @@ namespace Janus.Windows.GridEX
         }
 
         /// <summary>True while a cell edit or a row added through the new-row line has not been written to the data source.</summary>
-        public bool DataChanged => inner.IsCurrentCellDirty || pendingNew != null;
+        public bool DataChanged => EditPending() || pendingNew != null;
+
+        private bool EditPending()
+        {
+            if (inner.IsCurrentCellDirty) return true;
+            if (!inner.IsCurrentCellInEditMode || !(inner.EditingControl is IDataGridViewEditingControl ec) || inner.CurrentCell == null) return false;
+            return Convert.ToString(ec.EditingControlFormattedValue) != Convert.ToString(inner.CurrentCell.FormattedValue);
+        }
 
         #endregion
 
@@ -167,19 +174,11 @@ namespace Janus.Windows.GridEX
         public object GetValue(GridEXColumn column)
         {
             if (current == null || column == null) return null;
-            if (inner.IsCurrentCellDirty && ReferenceEquals(CurrentColumn, column)) inner.CommitEdit(DataGridViewDataErrorContexts.Commit);
+            if (ReferenceEquals(CurrentColumn, column) && EditPending()) { inner.NotifyCurrentCellDirty(true); inner.CommitEdit(DataGridViewDataErrorContexts.Commit); }
             return ReadMember(current, column.DataMember);
         }
 
         public object GetValue(string columnKey) => GetValue(root.Columns[columnKey] ?? new GridEXColumn { Key = columnKey });
-
-        public void SetValue(string columnKey, object value)
-        {
-            if (current == null) return;
-            var col = root.Columns[columnKey];
-            WriteMember(current, col?.DataMember ?? columnKey, value);
-            RefreshRow(current);
-        }
 
         /// <summary>Makes <paramref name="row"/> the current (and only selected) row.</summary>
         public void MoveTo(GridEXRow row)
@@ -188,9 +187,6 @@ namespace Janus.Windows.GridEX
             int i = IndexOfItem(row.DataRow);
             if (i >= 0) SelectPosition(i, false);
         }
-
-        public void MoveFirst() { if (rows.Count > 0) SelectPosition(0, false); }
-        public void MoveLast() { if (rows.Count > 0) SelectPosition(rows.Count - 1, false); }
 
         /// <summary>Position of the row under the mouse pointer, -1 when it is over no row.</summary>
         public int RowPositionFromPoint()
@@ -214,7 +210,11 @@ namespace Janus.Windows.GridEX
             innerEventDepth++;
             try
             {
-                if (inner.IsCurrentCellInEditMode || inner.IsCurrentCellDirty) inner.EndEdit();
+                if (inner.IsCurrentCellInEditMode || inner.IsCurrentCellDirty)
+                {
+                    if (EditPending()) inner.NotifyCurrentCellDirty(true);
+                    inner.EndEdit();
+                }
                 return pendingNew == null || CommitPendingNew();
             }
             finally { innerEventDepth--; }
@@ -227,9 +227,6 @@ namespace Janus.Windows.GridEX
             foreach (var r in GetSelectedRows()) items.Add(r.DataRow);
             DeleteItems(items);
         }
-
-        /// <summary>Re-reads the rows from the data source.</summary>
-        public void Refetch() { RebuildModel(); }
 
         #endregion
 
@@ -344,6 +341,7 @@ namespace Janus.Windows.GridEX
             });
             inner.RowValidating += (s, e) => Guarded(() => OnInnerRowValidating(e));
             inner.DataError += (s, e) => { e.ThrowException = false; };
+            inner.ColumnHeaderMouseClick += (s, e) => { if (e.Button == MouseButtons.Left) SortBy(inner.Columns[e.ColumnIndex].Tag as GridEXColumn); };
             inner.CellDoubleClick += (s, e) => { if (e.RowIndex >= 0) OnDoubleClick(EventArgs.Empty); };
             inner.KeyDown += (s, e) => Guarded(() =>
             {
@@ -580,15 +578,6 @@ namespace Janus.Windows.GridEX
             return l.ToArray();
         }
 
-        internal GridEXRow GetParentRow(object item)
-        {
-            if (!IsTree || item == null) return null;
-            string p = Key(ReadMember(item, root.SelfReferencingParentMember));
-            if (p == null) return null;
-            foreach (var it in rows) if (Key(ReadMember(it, root.SelfReferencingChildMember)) == p && !SameItem(it, item)) return new GridEXRow(this, it);
-            return null;
-        }
-
         internal int IndexOfItem(object item)
         {
             if (item == null) return -1;
@@ -611,6 +600,16 @@ namespace Janus.Windows.GridEX
         }
 
         #endregion
+
+        /// <summary>A click on a column header sorts a DataTable-bound grid by that column (again: descending).</summary>
+        private void SortBy(GridEXColumn c)
+        {
+            if (c == null || IsTree || externalSource != null || !(list is DataView v) || !v.Table.Columns.Contains(c.DataMember)) return;
+            string asc = "[" + v.Table.Columns[c.DataMember].ColumnName + "]";
+            if (inner.IsCurrentCellInEditMode) inner.EndEdit();
+            if (pendingNew != null) CommitPendingNew();
+            v.Sort = v.Sort == asc ? asc + " DESC" : asc;
+        }
 
         #region current row and selection
 
@@ -777,7 +776,7 @@ namespace Janus.Windows.GridEX
             {
                 if (refreshPosted) return;
                 refreshPosted = true;
-                BeginInvoke(new Action(() => { refreshPosted = false; RefreshDisplay(); }));
+                BeginInvoke(new Action(() => { refreshPosted = false; if (!IsDisposed) RefreshDisplay(); }));
             }
             else RefreshDisplay();
         }

@@ -208,7 +208,6 @@ namespace Janus.Windows.GridEX
         public void Delete() { grid.DeleteItems(new[] { item }); }
         /// <summary>The direct child rows of this row in a hierarchical grid (empty otherwise).</summary>
         public GridEXRow[] GetChildRecords() => grid.GetChildRows(item);
-        public GridEXRow Parent => grid.GetParentRow(item);
 
         public override bool Equals(object obj) => obj is GridEXRow r && ReferenceEquals(r.grid, grid) && GridEX.SameItem(r.item, item);
         public override int GetHashCode() => item == null ? 0 : (item is DataRowView v ? v.Row.GetHashCode() : item.GetHashCode());
@@ -224,7 +223,6 @@ namespace Janus.Windows.GridEX
             get => GridEX.ReadMember(row.DataRow, Column.DataMember);
             set { GridEX.WriteMember(row.DataRow, Column.DataMember, value); row.GridEX.RefreshRow(row.DataRow); }
         }
-        public string Text => row.GridEX.FormatValue(Column, Value) as string ?? Convert.ToString(Value);
     }
 
     public class GridEXCellCollection

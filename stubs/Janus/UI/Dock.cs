@@ -62,21 +62,38 @@ namespace Janus.Windows.UI.Dock
             }
         }
 
-        public void BeginInit() { }
-        public void EndInit() { PerformLayout(); }
+        internal int initDepth;
+
+        public void BeginInit() { initDepth++; }
+        public void EndInit() { if (initDepth > 0) initDepth--; PerformLayout(); }
 
         protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
         {
             var g = ParentGroup;
+            if (g != null && !g.layingOut && specified != BoundsSpecified.None && (g.initDepth > 0 || initDepth > 0))
+            {
+                // the designer's sizes: they become the tile's share of its group
+                if (g.GroupStyle == PanelGroupStyle.HorizontalTiles && (specified & BoundsSpecified.Height) != 0) weight = Math.Max(20, height);
+                if (g.GroupStyle == PanelGroupStyle.VerticalTiles && (specified & BoundsSpecified.Width) != 0) weight = Math.Max(20, width);
+                base.SetBoundsCore(x, y, width, height, specified);
+                return;
+            }
             if (g != null && !g.layingOut && specified != BoundsSpecified.None && g.GroupStyle != PanelGroupStyle.Tab)
             {
                 // a size given from code: this tile takes it, its neighbour gives or takes the difference
-                if (g.GroupStyle == PanelGroupStyle.HorizontalTiles && (specified & BoundsSpecified.Height) != 0 && height != Height) g.Resize(this, height);
-                else if (g.GroupStyle == PanelGroupStyle.VerticalTiles && (specified & BoundsSpecified.Width) != 0 && width != Width) g.Resize(this, width);
+                if (g.GroupStyle == PanelGroupStyle.HorizontalTiles && (specified & BoundsSpecified.Height) != 0 && height != Height) g.ResizeTile(this, height);
+                else if (g.GroupStyle == PanelGroupStyle.VerticalTiles && (specified & BoundsSpecified.Width) != 0 && width != Width) g.ResizeTile(this, width);
                 return;
             }
             base.SetBoundsCore(x, y, width, height, specified);
         }
+
+        // A panel in a group is sized by the group: the form's automatic scaling must not move it (it would take the
+        // difference from the neighbouring tile).
+        protected override void ScaleControl(SizeF factor, BoundsSpecified specified) { if (ParentGroup == null) base.ScaleControl(factor, specified); }
+#pragma warning disable 618, 672 // ScaleCore: the old scaling path that Form.AutoScaleBaseSize still takes
+        protected override void ScaleCore(float dx, float dy) { if (ParentGroup == null) base.ScaleCore(dx, dy); }
+#pragma warning restore 618, 672
 
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); Invalidate(); ParentGroup?.Invalidate(); }
 
@@ -170,7 +187,7 @@ namespace Janus.Windows.UI.Dock
         private int Extent(Control c) => Horizontal ? c.Height : c.Width;
 
         /// <summary>Gives <paramref name="p"/> the size <paramref name="size"/> and its neighbour the difference.</summary>
-        internal void Resize(UIPanelBase p, int size)
+        internal void ResizeTile(UIPanelBase p, int size)
         {
             var tiles = new List<UIPanelBase>(Panels);
             int i = tiles.IndexOf(p);
@@ -196,7 +213,7 @@ namespace Janus.Windows.UI.Dock
             base.OnLayout(levent);
             var area = ContentBounds;
             var tiles = new List<UIPanelBase>(Panels);
-            if (tiles.Count == 0) return;
+            if (tiles.Count == 0 || initDepth > 0) return;
             layingOut = true;
             try
             {
