@@ -47,6 +47,17 @@ namespace VistaDB.Provider
 
         internal VistaDBTransaction CurrentTransaction { get; set; }
 
+        /// <summary>
+        /// The open connection of each file (full path) whose transaction is in progress. VistaDB let the other
+        /// connections of the process read and write while it ran, where SQLite would lock them out; their
+        /// commands run on that connection instead, so they take part in its transaction.
+        /// </summary>
+        private static readonly Dictionary<string, VistaDBConnection> openTransactions = new Dictionary<string, VistaDBConnection>();
+
+        /// <summary>The connection this one's commands run on: itself, or the one with a transaction open on its file.</summary>
+        internal VistaDBConnection Runner =>
+            CurrentTransaction == null && openTransactions.TryGetValue(Path.GetFullPath(DataSource), out var owner) && owner != this ? owner : this;
+
         internal SqliteConnection Inner =>
             _inner ?? throw new InvalidOperationException("The connection is not open.");
 
@@ -99,7 +110,16 @@ namespace VistaDB.Provider
         {
             if (CurrentTransaction != null) throw new InvalidOperationException("A transaction is already active on this connection.");
             CurrentTransaction = new VistaDBTransaction(this, Inner.BeginTransaction());
+            string key = Path.GetFullPath(DataSource);
+            if (!openTransactions.ContainsKey(key)) openTransactions[key] = this;
             return CurrentTransaction;
+        }
+
+        internal void TransactionEnded()
+        {
+            CurrentTransaction = null;
+            string key = Path.GetFullPath(DataSource);
+            if (openTransactions.TryGetValue(key, out var owner) && owner == this) openTransactions.Remove(key);
         }
 
         public new VistaDBTransaction BeginTransaction(IsolationLevel isolationLevel) => BeginTransaction();
@@ -253,7 +273,7 @@ namespace VistaDB.Provider
 
         private void Finish()
         {
-            if (_connection != null && _connection.CurrentTransaction == this) _connection.CurrentTransaction = null;
+            if (_connection != null && _connection.CurrentTransaction == this) _connection.TransactionEnded();
             _connection = null;
         }
 
