@@ -23,8 +23,9 @@ Public Class ProjectWindowTests
                                     f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(projectID.ToString, True)(0)
                                     f.OK_Button.PerformClick()
                                   End Sub)
-    s.AnswerMessage("successfully added", DialogResult.OK)
     s.Click("Add to MissingLink")
+    Assert.Equal("You have successfully added " & items.Length & " items.", s.Messages.Last())
+    s.Messages.Clear()
   End Sub
 
   Private Shared Function Folder(s As AddinSession, kind As Outlook.OlDefaultFolders) As Outlook.MAPIFolder
@@ -125,6 +126,119 @@ Public Class ProjectWindowTests
       p.grdTime.GetRow(1).Delete()
       Dashboard(p).SaveToolStripButton.PerformClick()
       Assert.Equal("Site visit|3.0", s.Scalar("SELECT group_concat(Description || '|' || Duration) FROM tblProjectTime"))
+    End Using
+  End Sub
+
+  ''' <summary>Double-clicks a control (raises its DoubleClick as the mouse would).</summary>
+  Private Shared Sub DoubleClick(c As Control)
+    GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    AddinSession.Pump(1)
+  End Sub
+
+  ''' <summary>Queues the choice of the target project in frmSelectProjectToMove.</summary>
+  Private Shared Sub AnswerMoveTo(s As AddinSession, projectID As Integer)
+    s.Answer(Of frmSelectProjectToMove)(Sub(f)
+                                          f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(projectID.ToString, True)(0)
+                                          f.OK_Button.PerformClick()
+                                        End Sub)
+  End Sub
+
+  Private Shared Function Mail(s As AddinSession, folderKind As Outlook.OlDefaultFolders, index As Integer) As Object
+    Return Folder(s, folderKind).Items.Item(index)
+  End Function
+
+  <Fact>
+  Public Sub D3_ProjectUserAccessIsSavedWithTheProject()
+    Using s As New AddinSession()
+      ModHelper.gbIsProfessionalVersion = True
+      ModHelper.gbIsDBOwner = True
+      OutlookPCAddIn.My.Settings.ProUserID = "sam"
+      Try
+        s.Scalar("INSERT INTO tblUsers (UserID, UserName, IsDBOwner) VALUES ('sam', 'Sam Carter', 1), ('tom', 'Tom Hill', 0)")
+        Dim id = NewProject("Harbour")
+        Dim p = OpenProject(s, id)
+        Assert.Equal(4, p.TabControl1.TabPages.Count)
+        p.TabControl1.SelectedIndex = 3
+        Assert.Equal(2, p.grdUsers.RowCount)
+        Dim tom = Enumerable.Range(0, 2).First(Function(i) CStr(p.grdUsers.GetRow(i).Cells("UserID").Value) = "tom")
+        Dim dgv = CType(p.grdUsers.Controls(0), DataGridView)
+        dgv.CurrentCell = dgv.Rows(tom).Cells(1)
+        dgv.CurrentCell.Value = True
+        p.txtLongDesc.Text = "Quay walls"
+        Dashboard(p).SaveToolStripButton.PerformClick()
+        Assert.Empty(s.Messages)
+        Assert.Equal("sam=0,tom=1", s.Scalar("SELECT group_concat(UserID || '=' || CanAccess) FROM (SELECT * FROM tblProjectUsers WHERE ProjectID = " & id & " ORDER BY UserID)"))
+      Finally
+        ModHelper.gbIsProfessionalVersion = False
+        ModHelper.gbIsDBOwner = False
+        OutlookPCAddIn.My.Settings.ProUserID = ""
+      End Try
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub D4_EmailsPanelOpensDeletesUnlessDoNotDeleteAndMovesEmails()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      Dim other = NewProject("Lighthouse")
+      FileItems(s, id, Mail(s, Outlook.OlDefaultFolders.olFolderInbox, 1), Mail(s, Outlook.OlDefaultFolders.olFolderSentMail, 1))
+      Dim p = OpenProject(s, id)
+      Assert.Equal(2, p.grdEmail.RowCount)
+      Dim kickOff = Enumerable.Range(0, 2).First(Function(i) CStr(p.grdEmail.GetRow(i).Cells("Subject").Value).StartsWith("Kick-off"))
+      p.grdEmail.MoveTo(p.grdEmail.GetRow(kickOff))
+      p.OpenToolStripMenuItem.PerformClick()
+      DoubleClick(p.grdEmail)
+      Dim opened = AddinSession.OpenForms(Of frmEmail)()
+      Assert.Equal(1, opened.Count)
+      Assert.Equal("Kick-off for the Harbour project", opened(0).txtSubject.Text)
+      opened(0).Close()
+
+      Dim kickOffID = p.grdEmail.GetRow(kickOff).Cells("EmailID").Value
+      s.Scalar("INSERT INTO tblEmailTag (EmailID, TagID) VALUES (" & kickOffID & ", 'DoNotDelete')")
+      s.AnswerMessage("delete this email", DialogResult.Yes)
+      p.DeleteToolStripMenuItem.PerformClick()
+      Assert.Contains(s.Messages, Function(m) m.Contains("'DoNotDelete' tag"))
+      Assert.Equal(2L, s.Scalar("SELECT COUNT(*) FROM tblEmail"))
+
+      p.grdEmail.MoveTo(p.grdEmail.GetRow(1 - kickOff))
+      AnswerMoveTo(s, other)
+      p.MoveToProjectToolStripMenuItem.PerformClick()
+      Assert.Equal(1, p.grdEmail.RowCount)
+      Assert.Equal(CLng(other), s.Scalar("SELECT ProjectID FROM tblEmail WHERE Subject LIKE 'Re:%'"))
+
+      s.Scalar("DELETE FROM tblEmailTag")
+      p.grdEmail.MoveTo(p.grdEmail.GetRow(0))
+      s.AnswerMessage("delete this email", DialogResult.Yes)
+      p.DeleteToolStripMenuItem.PerformClick()
+      Assert.Equal(0, p.grdEmail.RowCount)
+      Assert.Equal(1L, s.Scalar("SELECT COUNT(*) FROM tblEmail"))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub E1_EmailWindowShowsTheStoredEmailAndSavesNotesImportanceAndTags()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      FileItems(s, id, Mail(s, Outlook.OlDefaultFolders.olFolderInbox, 1))
+      Dim p = OpenProject(s, id)
+      p.OpenToolStripMenuItem.PerformClick()
+      Dim f = AddinSession.OpenForms(Of frmEmail)().Single()
+      Assert.Equal("Anna Berg", f.txtFrom.Text)
+      Assert.Contains("tom@example.com", f.txtTo.Text)
+      Assert.Contains("the agenda is attached", f.rtbBody.Text)
+      Assert.Equal("Harbour", f.txtProject.Text)
+      f.txtLongFileDesc.Text = "Agenda for Monday"
+      f.cmbImportance.SelectedValue = "High"
+      f.lstAvailableTags.SelectedItem = "DoNotDelete"
+      f.btnAddItem.PerformClick()
+      f.cmdViewEmail.PerformClick()
+      Assert.Equal("Kick-off for the Harbour project", CType(s.Outlook.ActiveInspector().CurrentItem, Outlook.MailItem).Subject)
+      f.OK_Button.PerformClick()
+      Assert.Empty(s.Messages)
+      Assert.True(f.IsDisposed)
+      Assert.Equal("Agenda for Monday|High", s.Scalar("SELECT EmailDesc || '|' || ImportanceID FROM tblEmail"))
+      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblEmailTag"))
+      Assert.Equal("High", p.grdEmail.GetRow(0).Cells("ImportanceID").Value)
     End Using
   End Sub
 
