@@ -143,7 +143,7 @@ Public Class ProjectWindowTests
                                         End Sub)
   End Sub
 
-  Private Shared Function Mail(s As AddinSession, folderKind As Outlook.OlDefaultFolders, index As Integer) As Object
+  Private Shared Function OutlookItem(s As AddinSession, folderKind As Outlook.OlDefaultFolders, index As Integer) As Object
     Return Folder(s, folderKind).Items.Item(index)
   End Function
 
@@ -181,7 +181,7 @@ Public Class ProjectWindowTests
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
       Dim other = NewProject("Lighthouse")
-      FileItems(s, id, Mail(s, Outlook.OlDefaultFolders.olFolderInbox, 1), Mail(s, Outlook.OlDefaultFolders.olFolderSentMail, 1))
+      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderSentMail, 1))
       Dim p = OpenProject(s, id)
       Assert.Equal(2, p.grdEmail.RowCount)
       Dim kickOff = Enumerable.Range(0, 2).First(Function(i) CStr(p.grdEmail.GetRow(i).Cells("Subject").Value).StartsWith("Kick-off"))
@@ -219,7 +219,7 @@ Public Class ProjectWindowTests
   Public Sub E1_EmailWindowShowsTheStoredEmailAndSavesNotesImportanceAndTags()
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
-      FileItems(s, id, Mail(s, Outlook.OlDefaultFolders.olFolderInbox, 1))
+      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1))
       Dim p = OpenProject(s, id)
       p.OpenToolStripMenuItem.PerformClick()
       Dim f = AddinSession.OpenForms(Of frmEmail)().Single()
@@ -239,6 +239,65 @@ Public Class ProjectWindowTests
       Assert.Equal("Agenda for Monday|High", s.Scalar("SELECT EmailDesc || '|' || ImportanceID FROM tblEmail"))
       Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblEmailTag"))
       Assert.Equal("High", p.grdEmail.GetRow(0).Cells("ImportanceID").Value)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub D5_ContactsPanelOpensSendsEmailMovesAndDeletesContacts()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      Dim other = NewProject("Lighthouse")
+      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1))
+      Dim p = OpenProject(s, id)
+      Assert.Equal(1, p.grdContacts.RowCount)
+      p.grdContacts.MoveTo(p.grdContacts.GetRow(0))
+      p.OpenToolStripMenuItem3.PerformClick()
+      DoubleClick(p.grdContacts)
+      Assert.Equal("Berg", AddinSession.OpenForms(Of frmContact)().Single().txtLastName.Text)
+
+      p.SendEmailToolStripItem.PerformClick()
+      Dim mail = CType(s.Outlook.ActiveInspector().CurrentItem, Outlook.MailItem)
+      Assert.Equal("anna@example.com", mail.Recipients.Item(1).Name)
+      Dim region = CType(s.Outlook.ActiveInspector(), Outlook.InspectorClass).RegionPanel.Controls.OfType(Of frmProjectDetail)().Single()
+      Assert.Equal(id, region.iProjectID)
+
+      AnswerMoveTo(s, other)
+      p.MoveToProjectToolStripMenuItem3.PerformClick()
+      Assert.Equal(0, p.grdContacts.RowCount)
+      Assert.Equal(CLng(other), s.Scalar("SELECT ProjectID FROM tblContact"))
+
+      Dashboard(p).tvwProject.SelectedNode = Dashboard(p).tvwProject.Nodes.Find(other.ToString, True)(0)
+      Assert.Equal(1, p.grdContacts.RowCount)
+      s.AnswerMessage("delete this contact", DialogResult.Yes)
+      p.DeleteToolStripMenuItem3.PerformClick()
+      Assert.Equal(0, p.grdContacts.RowCount)
+      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblContact"))
+      Assert.Empty(s.Messages.Where(Function(m) m.Contains("error")))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub E2_ContactWindowShowsTheStoredContactAndSavesNotesImportanceAndTags()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1))
+      Dim p = OpenProject(s, id)
+      p.OpenToolStripMenuItem3.PerformClick()
+      Dim f = AddinSession.OpenForms(Of frmContact)().Single()
+      Assert.Equal("Anna", f.txtFirstName.Text)
+      Assert.Equal("Harbour", f.txtProject.Text)
+      f.txtLongFileDesc.Text = "Harbour Ltd project lead"
+      f.cmbImportance.SelectedValue = "Urgent"
+      f.lstAvailableTags.SelectedItem = "DoNotDelete"
+      DoubleClick(f.lstAvailableTags)
+      f.cmdViewContact.PerformClick()
+      Assert.Equal("Berg", CType(s.Outlook.ActiveInspector().CurrentItem, Outlook.ContactItem).LastName)
+      f.OK_Button.PerformClick()
+      Assert.Empty(s.Messages)
+      Assert.True(f.IsDisposed)
+      Assert.Equal("Harbour Ltd project lead|Urgent", s.Scalar("SELECT ContactDesc || '|' || ImportanceID FROM tblContact"))
+      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblContactTag"))
+      Assert.Equal("Urgent", p.grdContacts.GetRow(0).Cells("ImportanceID").Value)
     End Using
   End Sub
 
