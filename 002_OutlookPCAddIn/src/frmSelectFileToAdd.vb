@@ -204,7 +204,7 @@ Public Class frmSelectFileToAdd
     ''' returns True when OK stored the file in the row and False when the dialog was cancelled.
     ''' </summary>
     Public Function AddNew() As Boolean
-        Me.my_BS.AddNew()
+        Me.my_BS.Position = Me.my_BS.IndexOf(Me.my_BS.AddNew()) ' Mono's BindingSource.AddNew leaves Position on the old row
         my_BS.Current("FileID") = mi_FileID
         my_BS.Current("DateAdded") = Now
         Me.ShowDialog()

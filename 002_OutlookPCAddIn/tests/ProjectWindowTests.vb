@@ -301,18 +301,168 @@ Public Class ProjectWindowTests
     End Using
   End Sub
 
+  ''' <summary>Queues the answer for the next file dialog (Mono's save/open dialog): types the path
+  ''' into its file-name box and presses its accept button.</summary>
+  Private Shared Sub AnswerFileDialog(s As AddinSession, path As String)
+    s.Answer(Of Form)(Sub(d)
+                        d.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                        d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                      End Sub)
+  End Sub
+
+  ''' <summary>A path as the Windows shell hands it over (backslashes; MONO_IOMAP maps them).</summary>
+  Private Shared Function WindowsPath(path As String) As String
+    Return path.Replace("/", "\")
+  End Function
+
+  Private Shared Function RaiseDrop(target As Control, ParamArray files() As String) As DragEventArgs
+    Dim data As New DataObject(DataFormats.FileDrop, files)
+    Dim e As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy Or DragDropEffects.Link, DragDropEffects.None)
+    GetType(Control).GetMethod("OnDragEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
+    If e.Effect = DragDropEffects.Copy Then GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
+    Return e
+  End Function
+
   <Fact>
-  Public Sub Explore()
+  Public Sub D6_FilesPanelOpensNewDoubleClickMovesDeletesAndTakesDroppedFiles()
+    Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "opc-files-" & Guid.NewGuid().ToString("N"))).FullName
+    Dim linked = Path.Combine(folder, "linked.txt")
+    File.WriteAllText(linked, "Linked notes")
+    Using s As New AddinSession()
+      OutlookPCAddIn.My.Settings.FileStorageFolder = folder
+      Try
+        Dim id = NewProject("Harbour")
+        Dim other = NewProject("Lighthouse")
+        FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1))
+        Dim p = OpenProject(s, id)
+        Assert.Equal(1, p.grdFiles.RowCount)
+
+        p.NewStripMenuItem.PerformClick()
+        Dim blank = AddinSession.OpenForms(Of frmFile)().Single()
+        Assert.Equal("", blank.txtFileName.Text)
+        Assert.Equal("Harbour", blank.txtProject.Text)
+        s.AnswerMessage("save your changes", DialogResult.No)
+        blank.Cancel_Button.PerformClick()
+
+        p.grdFiles.MoveTo(p.grdFiles.GetRow(0))
+        p.OpenToolStripMenuItem2.PerformClick()
+        s.Answer(Of frmFileDoubleClickSelection)(Sub(f)
+                                                   f.radOpenDetails.Checked = True
+                                                   f.OK_Button.PerformClick()
+                                                 End Sub)
+        DoubleClick(p.grdFiles)
+        Assert.Equal("agenda.txt", AddinSession.OpenForms(Of frmFile)().Single().txtFileName.Text)
+        s.Answer(Of frmFileDoubleClickSelection)(Sub(f) f.OK_Button.PerformClick())
+        DoubleClick(p.grdFiles)
+        Dim written = Path.Combine(folder, "agenda.txt")
+        Assert.Equal(File.ReadAllBytes(Path.Combine(Path.GetDirectoryName(AddinSession.MailboxFile), "example-files", "agenda.txt")), File.ReadAllBytes(written))
+        ' Starting the written file with its program then fails here (Mono finds no desktop opener
+        ' under Xvfb) and the error box says so; the file itself is what the job stores.
+        s.Messages.Clear()
+
+        Dim plan = Path.Combine(folder, "plan.txt")
+        File.WriteAllText(plan, "Quay wall plan")
+        s.Answer(Of frmDragDropFile)(Sub(f) f.OK_Button.PerformClick())
+        s.Answer(Of frmDragDropFile)(Sub(f)
+                                       f.radLinkFile.Checked = True
+                                       f.OK_Button.PerformClick()
+                                     End Sub)
+        RaiseDrop(p, WindowsPath(plan), WindowsPath(linked))
+        Assert.Equal(3, p.grdFiles.RowCount)
+        Assert.Equal("Quay wall plan", Text.Encoding.ASCII.GetString(CType(s.Scalar("SELECT d.FileName FROM tblFileDetail d JOIN tblFile f ON f.FileID = d.FileID WHERE f.FileName = 'plan.txt' AND d.FileStorageType = 0"), Byte())))
+        Assert.Equal(WindowsPath(linked), s.Scalar("SELECT d.LinkedFileName FROM tblFileDetail d JOIN tblFile f ON f.FileID = d.FileID WHERE f.FileName = 'linked.txt' AND d.FileStorageType = 1"))
+
+        p.grdFiles.MoveTo(p.grdFiles.GetRows().First(Function(r) CStr(r.Cells("FileName").Value) = "agenda.txt"))
+        AnswerMoveTo(s, other)
+        p.MoveToProjectToolStripMenuItem2.PerformClick()
+        Assert.Equal(CLng(other), s.Scalar("SELECT ProjectID FROM tblFile WHERE FileName = 'agenda.txt'"))
+
+        p.grdFiles.MoveTo(p.grdFiles.GetRows().First(Function(r) CStr(r.Cells("FileName").Value) = "plan.txt"))
+        s.AnswerMessage("delete this file", DialogResult.Yes)
+        p.DeleteToolStripMenuItem2.PerformClick()
+        Assert.Equal(1, p.grdFiles.RowCount)
+        Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblFile WHERE FileName = 'plan.txt'"))
+        Assert.Equal(2L, s.Scalar("SELECT COUNT(*) FROM tblFileDetail"))
+        Assert.Empty(s.Messages.Where(Function(m) m.Contains("error")))
+      Finally
+        OutlookPCAddIn.My.Settings.FileStorageFolder = ""
+      End Try
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub E3_FileWindowAddsGetsAndDeletesVersionsAndSaves()
+    Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "opc-file-" & Guid.NewGuid().ToString("N"))).FullName
+    Dim plan = Path.Combine(folder, "plan.txt")
+    File.WriteAllText(plan, "Quay wall plan")
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
-      Dim ns = s.Outlook.GetNamespace("MAPI")
-      FileItems(s, id, Folder(s, Outlook.OlDefaultFolders.olFolderSentMail).Items.Item(1))
-      FileItems(s, id, Folder(s, Outlook.OlDefaultFolders.olFolderContacts).Items.Item(1))
-      FileItems(s, id, Folder(s, Outlook.OlDefaultFolders.olFolderTasks).Items.Item(1))
-      FileItems(s, id, Folder(s, Outlook.OlDefaultFolders.olFolderCalendar).Items.Item(2))
       Dim p = OpenProject(s, id)
-      Console.WriteLine(String.Join("|", s.Messages))
-      Console.WriteLine(p.grdEmail.RowCount & " " & p.grdContacts.RowCount & " " & p.grdTask.RowCount & " " & p.schAppointment.Appointments.Count & " " & p.txtProjectName.Text)
+      p.NewStripMenuItem.PerformClick()
+      Dim f = AddinSession.OpenForms(Of frmFile)().Single()
+      s.Answer(Of frmSelectFileToAdd)(Sub(d)
+                                        d.txtFileName.Text = WindowsPath(plan)
+                                        d.txtShortFileDesc.Text = "First draft"
+                                        d.BeginInvoke(New Action(AddressOf d.OK_Button.PerformClick))
+                                      End Sub)
+      f.cmdAddFile.PerformClick()
+      Assert.Equal("plan.txt", f.txtFileName.Text)
+      s.Answer(Of frmSelectFileToAdd)(Sub(d)
+                                        d.txtFileName.Text = WindowsPath(plan)
+                                        d.radLinkFile.Checked = True
+                                        d.BeginInvoke(New Action(AddressOf d.OK_Button.PerformClick))
+                                      End Sub)
+      f.cmdAddFile.PerformClick()
+      Assert.Equal(2, f.grdDetails.RowCount)
+      f.grdDetails.MoveTo(f.grdDetails.GetRow(1))
+      s.AnswerMessage("delete this file", DialogResult.Yes)
+      f.cmdDelete.PerformClick()
+      Assert.Equal(1, f.grdDetails.RowCount)
+      f.grdDetails.MoveTo(f.grdDetails.GetRow(0))
+      AnswerFileDialog(s, Path.Combine(folder, "copy.txt"))
+      f.cmdGetFile.PerformClick()
+      Assert.Equal("Quay wall plan", File.ReadAllText(Path.Combine(folder, "copy.txt")))
+      f.txtLongFileDesc.Text = "Drawings for the quay"
+      f.cmbImportance.SelectedValue = "High"
+      f.lstAvailableTags.SelectedItem = "DoNotDelete"
+      f.btnAddItem.PerformClick()
+      f.OK_Button.PerformClick()
+      Assert.True(f.IsDisposed)
+      Assert.Equal({"The file has been successfully added", "The file has been successfully added", "Are you sure you want to delete this file?", "The file was written successfully!"}, s.Messages)
+      Assert.Equal("plan.txt|Drawings for the quay|High|" & id, s.Scalar("SELECT FileName || '|' || LongDesc || '|' || ImportanceID || '|' || ProjectID FROM tblFile"))
+      Assert.Equal("First draft|0", s.Scalar("SELECT group_concat(ShortDesc || '|' || FileStorageType) FROM tblFileDetail"))
+      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblFileTag"))
+      Assert.Equal(1, p.grdFiles.RowCount)
     End Using
+  End Sub
+
+  <Fact>
+  Public Sub Explore()
+    Dim t As New DataTable
+    t.Columns.Add("A", GetType(Integer))
+    t.Columns.Add("B", GetType(String))
+    Dim bs As New BindingSource
+    Dim f As New Form
+    Dim g As New Janus.Windows.GridEX.GridEX
+    f.Controls.Add(g)
+    f.Show()
+    bs.DataSource = t
+    If Environment.GetEnvironmentVariable("NOGRID") Is Nothing Then g.DataSource = bs
+    For i = 1 To 2
+      bs.AddNew()
+      Console.WriteLine("after addnew " & i & ": pos " & bs.Position & " count " & bs.Count & " state " & CType(bs.Current, DataRowView).Row.RowState.ToString)
+      bs.Current("A") = i
+      bs.Current("B") = "x" & i
+      bs.EndEdit()
+      Console.WriteLine("after endedit " & i & ": pos " & bs.Position & " count " & bs.Count & " rows " & t.Rows.Count)
+    Next
+    f.Dispose()
+  End Sub
+
+  Private Shared Sub Dump(c As Control, indent As String)
+    For Each x As Control In c.Controls
+      Console.WriteLine(indent & x.GetType().Name & " " & x.Name & " '" & x.Text & "'")
+      Dump(x, indent & "  ")
+    Next
   End Sub
 End Class
