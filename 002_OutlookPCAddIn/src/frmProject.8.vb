@@ -153,11 +153,17 @@ Partial Public Class frmProject
                             lclsSQL &= " WHERE ParentTaskID = @PredefinedParentTaskID "
                             lclsSQL &= "   AND TaskID IN (" & strIDs & ")"
                             Using lclvdbcupdate As New VistaDBCommand(lclsSQL, lclvistadbconnection)
-                                lclvdbcupdate.Parameters.AddWithValue("@ParentTaskID", lllcTaskRel.iDatabaseTaskID)
+                                ' Written negated, so that a new TaskID equal to a later template
+                                ' DetailID is not remapped a second time; made positive below.
+                                lclvdbcupdate.Parameters.AddWithValue("@ParentTaskID", -lllcTaskRel.iDatabaseTaskID)
                                 lclvdbcupdate.Parameters.AddWithValue("@PredefinedParentTaskID", lllcTaskRel.iDatatableTaskID)
                                 lclvdbcupdate.ExecuteNonQuery()
                             End Using
                         Next
+                        Using lclvdbcupdate As New VistaDBCommand("UPDATE tblTask SET ParentTaskID = -ParentTaskID WHERE ParentTaskID < 0 AND ProjectID = @ProjectID", lclvistadbconnection)
+                            lclvdbcupdate.Parameters.AddWithValue("@ProjectID", mi_ProjectID)
+                            lclvdbcupdate.ExecuteNonQuery()
+                        End Using
 
                         ' Update the tasks not loaded for this project which are after to include these loaded tasks
                         lclsSQL = "UPDATE tblTask "

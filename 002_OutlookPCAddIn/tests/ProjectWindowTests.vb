@@ -437,6 +437,88 @@ Public Class ProjectWindowTests
   End Sub
 
   <Fact>
+  Public Sub D7_TasksPanelOpensLoadsPredefinedTasksEditsDoneMovesAndDeletes()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      Dim other = NewProject("Lighthouse")
+      s.Scalar("INSERT INTO tblPredefinedTasks (PredefinedDescription) VALUES ('Kick-off')")
+      s.Scalar("INSERT INTO tblPredefinedTasksDetail (PredefinedTaskID, TaskSubject, TaskDetails, TaskOrder, ParentTaskID) VALUES (1, 'Plan', 'Plan it', 0, NULL), (1, 'Book room', 'Room 2', 1, 1)")
+      Dim budget = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), Outlook.TaskItem)
+      FileItems(s, id, budget)
+      Dim p = OpenProject(s, id)
+      p.grdTask.MoveTo(p.grdTask.GetRow(0))
+      p.OpenToolStripMenuItem1.PerformClick()
+      DoubleClick(p.grdTask)
+      Assert.Equal("Send the budget draft", AddinSession.OpenForms(Of frmTask)().Single().txtTaskSubject.Text)
+
+      s.Answer(Of frmLoadTasks)(Sub(f) f.btnOK.PerformClick())
+      p.mnuLoadTasks.PerformClick()
+      Assert.Equal(3, p.grdTask.RowCount)
+      Assert.Equal("Plan|Book room|Send the budget draft", String.Join("|", p.grdTask.GetRows().Select(Function(r) CStr(r.Cells("TaskSummary").Value))))
+      Assert.Equal(CLng(s.Scalar("SELECT TaskID FROM tblTask WHERE TaskSummary = 'Plan'")), CLng(s.Scalar("SELECT ParentTaskID FROM tblTask WHERE TaskSummary = 'Book room'")))
+      Assert.Equal(3, Folder(s, Outlook.OlDefaultFolders.olFolderTasks).Items.Count)
+
+      p.ShowTaskFieldChooser.PerformClick()
+      Assert.True(p.grdTask.RootTable.Columns.Contains("DueDate"))
+      Dim chooser = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text = "Task Fields")
+      Dim list = chooser.Controls.OfType(Of CheckedListBox)().Single()
+      list.SetItemChecked(list.Items.IndexOf(list.Items.Cast(Of Object)().First(Function(i) i.ToString() = "Due Date")), True)
+      Assert.True(p.grdTask.RootTable.Columns("DueDate").Visible)
+      chooser.Close()
+
+      Dim row = p.grdTask.GetRows().First(Function(r) CStr(r.Cells("TaskSummary").Value) = "Send the budget draft")
+      p.grdTask.MoveTo(row)
+      Dim dgv = CType(p.grdTask.Controls(0), DataGridView)
+      dgv.CurrentCell = dgv.Rows(2).Cells(dgv.Columns.Cast(Of DataGridViewColumn)().First(Function(c) CType(c.Tag, Janus.Windows.GridEX.GridEXColumn).Key = "HasBeenCompleted").Index)
+      dgv.CurrentCell.Value = True
+      Assert.True(CBool(s.Scalar("SELECT HasBeenCompleted FROM tblTask WHERE TaskSummary = 'Send the budget draft'")))
+      Assert.True(budget.Complete)
+
+      p.grdTask.MoveTo(p.grdTask.GetRows().First(Function(r) CStr(r.Cells("TaskSummary").Value) = "Book room"))
+      AnswerMoveTo(s, other)
+      p.MoveToProjectToolStripMenuItem1.PerformClick()
+      Assert.Equal(CLng(other), s.Scalar("SELECT ProjectID FROM tblTask WHERE TaskSummary = 'Book room'"))
+      p.grdTask.MoveTo(p.grdTask.GetRows().First(Function(r) CStr(r.Cells("TaskSummary").Value) = "Plan"))
+      s.AnswerMessage("delete this task", DialogResult.Yes)
+      p.DeleteToolStripMenuItem1.PerformClick()
+      Assert.Equal("Send the budget draft", String.Join("|", p.grdTask.GetRows().Select(Function(r) CStr(r.Cells("TaskSummary").Value))))
+      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblTask WHERE TaskSummary = 'Plan'"))
+      Assert.Empty(s.Messages.Where(Function(m) m.Contains("error")))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub E4_TaskWindowRefusesDueBeforeStartAndSavesToTheDatabaseAndOutlook()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      Dim budget = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), Outlook.TaskItem)
+      FileItems(s, id, budget)
+      Dim p = OpenProject(s, id)
+      p.OpenToolStripMenuItem1.PerformClick()
+      Dim f = AddinSession.OpenForms(Of frmTask)().Single()
+      Assert.Equal(#3/12/2024#, f.dtpDueDate.Value.Date)
+      f.txtLongFileDesc.Text = "Rough numbers first"
+      f.cmbImportance.SelectedValue = "Urgent"
+      f.chkCompleted.Checked = True
+      f.lstAvailableTags.SelectedItem = "DoNotDelete"
+      f.btnAddItem.PerformClick()
+      f.dtpDueDate.Value = #3/1/2024#
+      f.OK_Button.PerformClick()
+      Assert.Equal({"The Due Date cannot be before the Start Date!"}, s.Messages)
+      Assert.False(f.IsDisposed)
+      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblTaskTag"))
+      f.dtpDueDate.Value = #3/20/2024#
+      f.OK_Button.PerformClick()
+      Assert.True(f.IsDisposed)
+      Assert.Equal("Rough numbers first|Urgent|1|2024-03-20", s.Scalar("SELECT TaskDesc || '|' || ImportanceID || '|' || HasBeenCompleted || '|' || substr(TaskDueDate, 1, 10) FROM tblTask"))
+      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblTaskTag"))
+      Assert.True(budget.Complete)
+      Assert.Equal(#3/20/2024#, budget.DueDate.Date)
+      Assert.Equal("Urgent", p.grdTask.GetRow(0).Cells("ImportanceID").Value)
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub Explore()
     Dim t As New DataTable
     t.Columns.Add("A", GetType(Integer))
