@@ -518,6 +518,116 @@ Public Class ProjectWindowTests
     End Using
   End Sub
 
+  ''' <summary>Clicks a button of an old-style ToolBar (raises its ButtonClick).</summary>
+  Private Shared Sub ClickToolBar(form As Control, index As Integer)
+    Dim bar = CType(form.Controls.Find("toolBar1", True).Single(), ToolBar)
+    GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(bar, {New ToolBarButtonClickEventArgs(bar.Buttons(index))})
+  End Sub
+
+  ''' <summary>Double-clicks the schedule where the appointment is drawn: tries the points of a
+  ''' grid over the painted schedule until its AppointmentDoubleClick opens something.</summary>
+  Private Shared Sub DoubleClickAppointment(sch As Janus.Windows.Schedule.Schedule, opened As Func(Of Boolean))
+    AddinSession.Pump()
+    sch.Refresh()
+    Dim onDoubleClick = GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+    For x = 0 To sch.Width Step 8
+      For y = 0 To sch.Height Step 4
+        onDoubleClick.Invoke(sch, {New MouseEventArgs(MouseButtons.Left, 2, x, y, 0)})
+        If opened() Then Return
+      Next
+    Next
+  End Sub
+
+  <Fact>
+  Public Sub D8_AppointmentsPanelShowsTheDaysMovesChangesTimesDeletesAndKeepsViewAndDay()
+    OutlookPCAddIn.My.Settings.AppointmentDate = "Mar 04, 2024"
+    OutlookPCAddIn.My.Settings.AppointmentView = 0
+    Try
+      Using s As New AddinSession()
+        Dim id = NewProject("Harbour")
+        Dim other = NewProject("Lighthouse")
+        Dim weekly = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 1), Outlook.AppointmentItem)
+        Dim review = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 2), Outlook.AppointmentItem)
+        FileItems(s, id, weekly, review)
+        Dim p = OpenProject(s, id)
+        p.TabControl1.SelectedIndex = 1
+        Dim sch = p.schAppointment
+        Assert.Equal(#3/4/2024#, sch.SelectedDays.Start)
+        Assert.Equal({"Harbour weekly meeting"}, sch.GetVisibleAppointments().Select(Function(a) a.Text))
+        ClickToolBar(p, 1)
+        Assert.Equal(#3/5/2024#, CDate(OutlookPCAddIn.My.Settings.AppointmentDate))
+        ClickToolBar(p, 0)
+        Assert.Equal(#3/4/2024#, CDate(OutlookPCAddIn.My.Settings.AppointmentDate))
+        p.MonthlyToolStripMenuItem.PerformClick()
+        Assert.Equal(3, OutlookPCAddIn.My.Settings.AppointmentView)
+        Assert.Equal(2, sch.GetVisibleAppointments().Count)
+        p.DailyToolStripMenuItem.PerformClick()
+        Assert.Equal(0, OutlookPCAddIn.My.Settings.AppointmentView)
+        ClickToolBar(p, 3)
+        Assert.Equal(Date.Today, CDate(OutlookPCAddIn.My.Settings.AppointmentDate))
+
+        Dim reviewAppt = sch.Appointments.First(Function(a) a.Text = "Harbour review")
+        reviewAppt.StartTime = #3/14/2024 3:00:00 PM#
+        reviewAppt.EndTime = #3/14/2024 4:30:00 PM#
+        Assert.Equal("2024-03-14 15:00:00|2024-03-14 16:30:00", s.Scalar("SELECT StartTime || '|' || EndTime FROM tblAppointment WHERE AppointmentSummary = 'Harbour review'"))
+        Assert.Equal(#3/14/2024 3:00:00 PM#, review.Start)
+        Assert.Equal(#3/14/2024 4:30:00 PM#, review.End)
+
+        sch.SelectedAppointments.Clear()
+        sch.SelectedAppointments.Add(sch.Appointments.First(Function(a) a.Text = "Harbour weekly meeting"))
+        AnswerMoveTo(s, other)
+        p.ToolStripMenuItem11.PerformClick()
+        Assert.Equal(CLng(other), s.Scalar("SELECT ProjectID FROM tblAppointment WHERE AppointmentSummary = 'Harbour weekly meeting'"))
+        Assert.Equal(1, sch.Appointments.Count)
+        sch.SelectedAppointments.Add(sch.Appointments(0))
+        s.AnswerMessage("delete this appointment", DialogResult.Yes)
+        p.ToolStripMenuItem10.PerformClick()
+        Assert.Equal(0, sch.Appointments.Count)
+        Assert.Equal(1L, s.Scalar("SELECT COUNT(*) FROM tblAppointment"))
+        Assert.Empty(s.Messages.Where(Function(m) m.Contains("error")))
+      End Using
+    Finally
+      OutlookPCAddIn.My.Settings.AppointmentDate = ""
+      OutlookPCAddIn.My.Settings.AppointmentView = 0
+    End Try
+  End Sub
+
+  <Fact>
+  Public Sub D8_AppointmentWindowShowsTheStoredAppointmentAndSavesNotesImportanceAndTags()
+    OutlookPCAddIn.My.Settings.AppointmentDate = "Mar 14, 2024"
+    Try
+      Using s As New AddinSession()
+        Dim id = NewProject("Harbour")
+        FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 2))
+        Dim p = OpenProject(s, id)
+        p.TabControl1.SelectedIndex = 1
+        p.uiPanelTop.SelectedPanel = p.uiPanelAppointments
+        p.schAppointment.FirstVisibleTime = New TimeSpan(13, 0, 0)
+        DoubleClickAppointment(p.schAppointment, Function() AddinSession.OpenForms(Of frmAppointment)().Count > 0)
+        Dim f = AddinSession.OpenForms(Of frmAppointment)().Single()
+        p.ToolStripMenuItem9.PerformClick()
+        Assert.Same(f, AddinSession.OpenForms(Of frmAppointment)().Single())
+        Assert.Equal("Harbour review", f.txtSubject.Text)
+        Assert.Equal("Harbour", f.txtProject.Text)
+        Assert.Equal(#3/14/2024 2:00:00 PM#, CDate(f.txtStartTime.Text))
+        f.cmdViewAppointment.PerformClick()
+        Assert.Equal("Harbour review", CType(s.Outlook.ActiveInspector().CurrentItem, Outlook.AppointmentItem).Subject)
+        f.txtLongFileDesc.Text = "Bring the quay drawings"
+        f.cmbImportance.SelectedValue = "High"
+        f.lstAvailableTags.SelectedItem = "DoNotDelete"
+        f.btnAddItem.PerformClick()
+        f.OK_Button.PerformClick()
+        Assert.True(f.IsDisposed)
+        Assert.Empty(s.Messages)
+        Assert.Equal("Bring the quay drawings|High", s.Scalar("SELECT AppointmentDesc || '|' || ImportanceID FROM tblAppointment"))
+        Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblAppointmentTag"))
+        Assert.Empty(s.Addin.AppointmentForms.Cast(Of Object)())
+      End Using
+    Finally
+      OutlookPCAddIn.My.Settings.AppointmentDate = ""
+    End Try
+  End Sub
+
   <Fact>
   Public Sub Explore()
     Dim t As New DataTable
