@@ -629,6 +629,35 @@ Public Class ProjectWindowTests
   End Sub
 
   <Fact>
+  Public Sub D9_TheProjectWindowOpensOnTheLastTabWithThePanelSizesFromTheSettings()
+    OutlookPCAddIn.My.Settings.TopPanelHeight = 0.5
+    OutlookPCAddIn.My.Settings.MiddlePanelheight = 0.2
+    Try
+      Using s As New AddinSession()
+        Dim id = NewProject("Harbour")
+        Dim p = OpenProject(s, id)
+        Dim main = p.uiPanelMain.Height
+        Assert.InRange(p.uiPanelTop.Height, main * 0.5 - 4, main * 0.5 + 4)
+        Assert.InRange(p.uiPanelMiddle.Height, main * 0.2 - 12, main * 0.2 + 4)
+        p.TabControl1.SelectedIndex = 2
+        Assert.Equal(2, OutlookPCAddIn.My.Settings.CurrentProjectTab)
+        Dim tree = Dashboard(p).tvwProject
+        tree.SelectedNode = tree.Nodes.Find("0", False)(0)
+        Assert.Equal(0, Dashboard(p).uiPanel2Container.Controls.Count)
+        tree.SelectedNode = tree.Nodes.Find(id.ToString, True)(0)
+        Dim reopened = CType(Dashboard(p).uiPanel2Container.Controls(0), frmProject)
+        Assert.NotSame(p, reopened)
+        Assert.Equal(2, reopened.TabControl1.SelectedIndex)
+        Assert.Empty(s.Messages)
+      End Using
+    Finally
+      OutlookPCAddIn.My.Settings.TopPanelHeight = 0.4
+      OutlookPCAddIn.My.Settings.MiddlePanelheight = 0.3
+      OutlookPCAddIn.My.Settings.CurrentProjectTab = 0
+    End Try
+  End Sub
+
+  <Fact>
   Public Sub Explore()
     Dim t As New DataTable
     t.Columns.Add("A", GetType(Integer))
