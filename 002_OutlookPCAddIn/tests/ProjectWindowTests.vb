@@ -658,32 +658,60 @@ Public Class ProjectWindowTests
   End Sub
 
   <Fact>
-  Public Sub Explore()
-    Dim t As New DataTable
-    t.Columns.Add("A", GetType(Integer))
-    t.Columns.Add("B", GetType(String))
-    Dim bs As New BindingSource
-    Dim f As New Form
-    Dim g As New Janus.Windows.GridEX.GridEX
-    f.Controls.Add(g)
-    f.Show()
-    bs.DataSource = t
-    If Environment.GetEnvironmentVariable("NOGRID") Is Nothing Then g.DataSource = bs
-    For i = 1 To 2
-      bs.AddNew()
-      Console.WriteLine("after addnew " & i & ": pos " & bs.Position & " count " & bs.Count & " state " & CType(bs.Current, DataRowView).Row.RowState.ToString)
-      bs.Current("A") = i
-      bs.Current("B") = "x" & i
-      bs.EndEdit()
-      Console.WriteLine("after endedit " & i & ": pos " & bs.Position & " count " & bs.Count & " rows " & t.Rows.Count)
-    Next
-    f.Dispose()
+  Public Sub H1_FindSearchesTheProjectsItemsByTextTagAndImportanceAndOpensThem()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1),
+                OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 2))
+      s.Scalar("INSERT INTO tblContactTag (ContactID, TagID) SELECT ContactID, 'DoNotDelete' FROM tblContact")
+      s.Click("Find in MissingLink")
+      s.Click("Find in MissingLink")
+      Dim f = AddinSession.OpenForms(Of frmFind)().Single()
+      Dim found = Function() String.Join("|", f.grdResults.GetRows().Select(Function(r) CStr(r.Cells("SearchType").Value)).OrderBy(Function(t) t))
+
+      f.btnFind.PerformClick()
+      Assert.Equal({"You must enter something to search for."}, s.Messages)
+      f.txtSearch.Text = "Harbour"
+      f.btnFind.PerformClick()
+      Assert.Equal("Appointment|Email|Files", found())
+      f.chkEmail.Checked = False
+      f.chkFiles.Checked = False
+      f.btnFind.PerformClick()
+      Assert.Equal("Appointment", found())
+      f.cmbImportance.SelectedValue = "Urgent"
+      f.btnFind.PerformClick()
+      Assert.Equal("", found())
+      f.cmbImportance.SelectedValue = "ALL"
+      f.txtSearch.Text = ""
+      f.lstAvailableTags.SelectedItem = "DoNotDelete"
+      f.btnFind.PerformClick()
+      Assert.Equal("Contact", found())
+      f.btnView.PerformClick()
+      Assert.Equal("Berg", AddinSession.OpenForms(Of frmContact)().Single().txtLastName.Text)
+      f.Button1.PerformClick()
+      f.chkEmail.Checked = True
+      f.chkFiles.Checked = True
+      f.txtSearch.Text = "budget"
+      f.btnFind.PerformClick()
+      Assert.Equal("Tasks", found())
+      f.btnView.PerformClick()
+      Assert.Equal("Send the budget draft", AddinSession.OpenForms(Of frmTask)().Single().txtTaskSubject.Text)
+
+      f.txtSearch.Text = "Harbour"
+      f.btnFind.PerformClick()
+      f.grdResults.MoveTo(f.grdResults.GetRows().First(Function(r) CStr(r.Cells("SearchType").Value) = "Appointment"))
+      f.btnView.PerformClick()
+      Assert.Equal("Harbour review", AddinSession.OpenForms(Of frmAppointment)().Single().txtSubject.Text)
+      f.grdResults.MoveTo(f.grdResults.GetRows().First(Function(r) CStr(r.Cells("SearchType").Value) = "Files"))
+      f.btnView.PerformClick()
+      Assert.Equal("agenda.txt", AddinSession.OpenForms(Of frmFile)().Single().txtFileName.Text)
+      f.grdResults.MoveTo(f.grdResults.GetRows().First(Function(r) CStr(r.Cells("SearchType").Value) = "Email"))
+      DoubleClick(f.grdResults)
+      Dim mail = AddinSession.OpenForms(Of frmEmail)().Single()
+      Assert.Equal("Kick-off for the Harbour project", mail.txtSubject.Text)
+      Assert.Equal("Harbour", mail.txtProject.Text)
+      Assert.Equal(1, s.Messages.Count)
+    End Using
   End Sub
 
-  Private Shared Sub Dump(c As Control, indent As String)
-    For Each x As Control In c.Controls
-      Console.WriteLine(indent & x.GetType().Name & " " & x.Name & " '" & x.Text & "'")
-      Dump(x, indent & "  ")
-    Next
-  End Sub
 End Class
