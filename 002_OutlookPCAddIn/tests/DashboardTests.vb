@@ -163,4 +163,164 @@ Public Class DashboardTests
       Console.WriteLine(String.Join("|", s.Messages)) : Assert.Empty(s.Messages)
     End Using
   End Sub
+
+  <Fact>
+  Public Sub C7_DeleteProjectRemovesItsRowsInOneTransaction()
+    Using s As New AddinSession()
+      Dim a = AddProject(s, "Alpha")
+      Dim keep = AddProject(s, "Keep")
+      s.Scalar("INSERT INTO tblTag (TagID, SystemID) VALUES ('Urgent', 'System')")
+      For Each p In {a, keep}
+        s.Scalar("INSERT INTO tblEmail (ProjectID, Subject) VALUES (" & p & ", 'mail'); INSERT INTO tblEmailTag VALUES (last_insert_rowid(), 'Urgent')")
+        s.Scalar("INSERT INTO tblFile (ProjectID, ShortDesc) VALUES (" & p & ", 'file'); INSERT INTO tblFileDetail (FileID) VALUES (last_insert_rowid())")
+        s.Scalar("INSERT INTO tblContact (ProjectID) VALUES (" & p & "); INSERT INTO tblTask (ProjectID) VALUES (" & p & "); INSERT INTO tblAppointment (ProjectID) VALUES (" & p & ")")
+        s.Scalar("INSERT INTO tblProjectTag VALUES (" & p & ", 'Urgent'); INSERT INTO tblProjectTime (ProjectID, CategoryID) VALUES (" & p & ", 'WORK')")
+      Next
+      Dim d = OpenBehindCheck(s)
+      SelectProject(d, a)
+      s.AnswerMessage("Are you sure you want to delete this project?", DialogResult.Yes)
+      d.DeleteStripMenuItem.PerformClick()
+      For Each table In {"tblEmail", "tblFile", "tblContact", "tblTask", "tblAppointment", "tblProjectTag", "tblProjectTime", "tblProject"}
+        Assert.Equal(1L, s.Scalar("SELECT COUNT(*) FROM " & table))
+      Next
+      Assert.Equal(1L, s.Scalar("SELECT COUNT(*) FROM tblEmailTag"))
+      Assert.Equal(1L, s.Scalar("SELECT COUNT(*) FROM tblFileDetail"))
+      Assert.Empty(d.tvwProject.Nodes.Find(CStr(a), True))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub C7_DeleteIsRefusedForSubProjectsAndDoNotDeleteTags()
+    Using s As New AddinSession()
+      Dim a = AddProject(s, "Alpha")
+      AddProject(s, "Child", a)
+      Dim b = AddProject(s, "Beta")
+      s.Scalar("INSERT INTO tblFile (ProjectID) VALUES (" & b & "); INSERT INTO tblFileTag VALUES (last_insert_rowid(), 'DoNotDelete')")
+      Dim d = OpenBehindCheck(s)
+      SelectProject(d, a)
+      d.DeleteStripMenuItem.PerformClick()
+      SelectProject(d, b)
+      d.DeleteStripMenuItem.PerformClick()
+      Assert.Equal({"You must delete the sub-projects for this project before you delete the project.",
+                    "This project cannot be deleted because  a file has been marked with a tag as 'DoNotDelete'."}, s.Messages)
+      Assert.Equal(3L, s.Scalar("SELECT COUNT(*) FROM tblProject"))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub C8_ArchiveAndUnarchiveAProject()
+    Using s As New AddinSession()
+      Dim a = AddProject(s, "Alpha")
+      Dim d = OpenBehindCheck(s)
+      SelectProject(d, a)
+      s.Answer(Of frmArchiveProject)(Sub(f)
+                                       f.tvwProject.SelectedNode = f.tvwProject.Nodes(0)
+                                       f.OK_Button.PerformClick()
+                                     End Sub)
+      d.mnuArchiveProjects.PerformClick()
+      Assert.Equal(-1, CInt(s.Scalar("SELECT ParentProjectID FROM tblProject WHERE ProjectID = " & a)))
+      Assert.False(CBool(s.Scalar("SELECT IsActive FROM tblProject WHERE ProjectID = " & a)))
+      Assert.Same(d.tvwProject.Nodes(1), Node(d, a).Parent)
+      Dim b = AddProject(s, "Beta")
+      d.RefreshProjectToolStripButton.PerformClick()
+      SelectProject(d, a)
+      Assert.Equal("&UnArchive Projects", d.mnuArchiveProjects.Text)
+      s.Answer(Of frmArchiveProject)(Sub(f)
+                                       f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(CStr(b), True)(0)
+                                       f.OK_Button.PerformClick()
+                                     End Sub)
+      d.mnuArchiveProjects.PerformClick()
+      Assert.Equal(b, CInt(s.Scalar("SELECT ParentProjectID FROM tblProject WHERE ProjectID = " & a)))
+      Assert.True(CBool(s.Scalar("SELECT IsActive FROM tblProject WHERE ProjectID = " & a)))
+      Assert.Same(Node(d, b), Node(d, a).Parent)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub C9_MoveProjectUnderAnother_NotUnderItsOwnSubProject()
+    Using s As New AddinSession()
+      Dim a = AddProject(s, "Alpha")
+      Dim child = AddProject(s, "Child", a)
+      Dim b = AddProject(s, "Beta")
+      Dim d = OpenBehindCheck(s)
+      SelectProject(d, b)
+      s.Answer(Of frmSelectProjectToMove)(Sub(f)
+                                            f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(CStr(child), True)(0)
+                                            f.OK_Button.PerformClick()
+                                          End Sub)
+      d.MoveStripMenuItem.PerformClick()
+      Assert.Equal(child, CInt(s.Scalar("SELECT ParentProjectID FROM tblProject WHERE ProjectID = " & b)))
+      Assert.Same(Node(d, child), Node(d, b).Parent)
+      SelectProject(d, a)
+      s.Answer(Of frmSelectProjectToMove)(Sub(f)
+                                            f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(CStr(child), True)(0)
+                                            f.OK_Button.PerformClick()
+                                          End Sub)
+      d.MoveStripMenuItem.PerformClick()
+      Assert.Equal("You cannot move the selected project to a sub project of itself.", s.Messages.Last())
+      Assert.Equal(0, CInt(s.Scalar("SELECT ParentProjectID FROM tblProject WHERE ProjectID = " & a)))
+    End Using
+  End Sub
+
+  ''' <summary>Raises a drag event of the tree as WinForms does, with the mouse over the given node.</summary>
+  Private Shared Sub RaiseDrag(tree As TreeView, handler As String, dragged As TreeNode, over As TreeNode)
+    Dim b = over.Bounds
+    Dim p = tree.PointToScreen(New Drawing.Point(b.Left + b.Width \ 2, b.Top + b.Height \ 2))
+    Dim e As New DragEventArgs(New DataObject(dragged), 1, p.X, p.Y, DragDropEffects.Copy Or DragDropEffects.Move, DragDropEffects.None)
+    GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tree, {e})
+  End Sub
+
+  <Fact>
+  Public Sub C10_DraggingAProjectOntoAnotherPutsItBeforeThatOne()
+    Using s As New AddinSession()
+      Dim a = AddProject(s, "Alpha", 0, 0)
+      Dim b = AddProject(s, "Beta", 0, 1)
+      Dim c = AddProject(s, "Child", b)
+      Dim d = OpenBehindCheck(s)
+      Node(d, b).Expand()
+      SelectProject(d, c)
+      RaiseDrag(d.tvwProject, "OnDragEnter", Node(d, c), Node(d, c))
+      RaiseDrag(d.tvwProject, "OnDragOver", Node(d, c), Node(d, a))
+      RaiseDrag(d.tvwProject, "OnDragDrop", Node(d, c), Node(d, a))
+      Assert.Equal(0, CInt(s.Scalar("SELECT ParentProjectID FROM tblProject WHERE ProjectID = " & c)))
+      Assert.Equal("Child,Alpha,Beta", s.Scalar("SELECT group_concat(ProjectShortName) FROM (SELECT ProjectShortName FROM tblProject WHERE ParentProjectID = 0 ORDER BY NodeIndex)"))
+      Assert.Equal(c, CType(d.uiPanel2Container.Controls(0), frmProject).iProjectID)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub C11_MoveUpMoveDownAndResortAlphabetically()
+    Using s As New AddinSession()
+      Dim z = AddProject(s, "Zulu", 0, 0)
+      Dim m = AddProject(s, "Mike", 0, 1)
+      AddProject(s, "Alpha", 0, 2)
+      Dim d = OpenBehindCheck(s)
+      Dim order = Function() String.Join(",", d.tvwProject.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)) & "|" &
+                    s.Scalar("SELECT group_concat(ProjectShortName) FROM (SELECT ProjectShortName FROM tblProject ORDER BY NodeIndex)")
+      SelectProject(d, z)
+      d.MoveProjectDownToolStripMenuItem.PerformClick()
+      Assert.Equal("Mike,Zulu,Alpha|Mike,Zulu,Alpha", order())
+      SelectProject(d, m)
+      d.MoveProjectDownToolStripMenuItem.PerformClick()
+      d.MoveProjectUpToolStripMenuItem.PerformClick()
+      d.MoveProjectUpToolStripMenuItem.PerformClick()
+      Assert.Equal("Mike,Zulu,Alpha|Mike,Zulu,Alpha", order())
+      s.AnswerMessage("resort", DialogResult.Yes)
+      d.ResortProjectAlphabeticallyToolStripMenuItem.PerformClick()
+      Assert.Equal("Alpha,Mike,Zulu|Alpha,Mike,Zulu", order())
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub C12_AddProjectToOutlookCategories()
+    Using s As New AddinSession()
+      Dim a = AddProject(s, "Alpha")
+      Dim d = OpenBehindCheck(s)
+      SelectProject(d, a)
+      s.Answer(Of frmOutlookCategories)(Sub(f) f.OK_Button.PerformClick())
+      d.AddToCategoriesToolStripItem.PerformClick()
+      Dim categories = s.Outlook.GetNamespace("MAPI").Categories
+      Assert.Contains("P: Alpha", Enumerable.Range(1, categories.Count).Select(Function(i) categories.Item(i).Name))
+    End Using
+  End Sub
 End Class
