@@ -323,4 +323,171 @@ Public Class DashboardTests
       Assert.Contains("P: Alpha", Enumerable.Range(1, categories.Count).Select(Function(i) categories.Item(i).Name))
     End Using
   End Sub
+
+  ''' <summary>Queues the answer for the next file or folder dialog: it picks the given path (a file
+  ''' dialog: typed into its file name box, then Open).</summary>
+  Private Shared Sub AnswerPath(s As AddinSession, path As String)
+    s.Answer(Of Form)(Sub(g)
+                        Dim dialog = g.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(g)
+                        If TypeOf dialog Is FolderBrowserDialog Then
+                          CType(dialog, FolderBrowserDialog).SelectedPath = path
+                          g.DialogResult = DialogResult.OK
+                        Else
+                          g.Controls.OfType(Of ComboBox)().Single(Function(c) c.Text = "").Text = path
+                          g.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Open").PerformClick()
+                        End If
+                      End Sub)
+  End Sub
+
+  <Fact>
+  Public Sub C13_DatabasePropertiesSetTheFileFolderAndTheOwner()
+    Using s As New AddinSession()
+      s.Scalar("INSERT INTO tblUsers (UserID, UserName, IsDBOwner) VALUES ('boss', 'The Boss', 1), ('ann', 'Ann', 0)")
+      Dim d = OpenBehindCheck(s)
+      Try
+        gbIsProfessionalVersion = True
+        gbIsDBOwner = True
+        OutlookPCAddIn.My.Settings.ProUserID = "boss"
+        Dim folder = Path.GetTempPath().TrimEnd("/"c)
+        Dim location As String = Nothing
+        s.Answer(Of frmDatabaseProperties)(Sub(f) f.BeginInvoke(New Action(Sub()
+                                                                            location = f.txtLocation.Text
+                                                                            AnswerPath(s, folder)
+                                                                            f.btnFileStorage.PerformClick()
+                                                                            Assert.True(f.cmbDBOwner.Enabled)
+                                                                            f.cmbDBOwner.SelectedValue = "ann"
+                                                                            f.Button1.PerformClick()
+                                                                          End Sub)))
+        d.PropertiesToolStripMenuItem1.PerformClick()
+        Assert.Equal(s.DatabaseFile, location)
+        Assert.Equal(folder & "\", OutlookPCAddIn.My.Settings.FileStorageFolder)
+        Assert.Equal("ann", s.Scalar("SELECT UserID FROM tblUsers WHERE IsDBOwner = 1"))
+        Assert.Equal("Connected as: The Boss", d.ToolStripStatusLabel1.Text)
+        Assert.False(d.UsersToolStripMenuItem.Enabled)
+      Finally
+        gbIsProfessionalVersion = False
+        gbIsDBOwner = False
+        gsUserName = ""
+        OutlookPCAddIn.My.Settings.ProUserID = ""
+        OutlookPCAddIn.My.Settings.FileStorageFolder = ""
+      End Try
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub C14_MoveTheDatabaseFile()
+    Using s As New AddinSession()
+      Dim d = OpenBehindCheck(s)
+      Dim name = Path.GetFileName(s.DatabaseFile)
+      ' The program's own connection string names the file with backslashes (CHelper.ConfirmUserDB).
+      OutlookPCAddIn.My.Settings.DefaultConnectionString = "Data Source=" & Path.GetDirectoryName(s.DatabaseFile) & "\" & name
+      Dim folder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+      Directory.CreateDirectory(folder)
+      AnswerPath(s, folder)
+      d.MoveDatabaseLocationToolStripMenuItem.PerformClick()
+      Try
+        Assert.Equal("The database has been successfully moved", s.Messages.Last())
+        Assert.True(File.Exists(Path.Combine(folder, name)))
+        Assert.False(File.Exists(s.DatabaseFile))
+        Assert.Equal("Data Source=" & folder & "\" & name, OutlookPCAddIn.My.Settings.DefaultConnectionString)
+      Finally
+        File.Move(Path.Combine(folder, name), s.DatabaseFile)
+        Directory.Delete(folder)
+      End Try
+    End Using
+  End Sub
+
+  ''' <summary>Begins behind the check in the Professional edition, logged in as the given user.</summary>
+  Private Shared Sub LogInProfessional(userID As String, owner As Boolean)
+    gbIsProfessionalVersion = True
+    gbIsDBOwner = owner
+    OutlookPCAddIn.My.Settings.ProUserID = userID
+  End Sub
+
+  Private Shared Sub LogOut()
+    gbIsProfessionalVersion = False
+    gbIsDBOwner = False
+    gsUserName = ""
+    OutlookPCAddIn.My.Settings.ProUserID = ""
+    OutlookPCAddIn.My.Settings.ProUserPwd = ""
+  End Sub
+
+  <Fact>
+  Public Sub C15_ConnectToAnotherDatabase()
+    Dim other = Path.Combine(Path.GetTempPath(), "opc-other-" & Guid.NewGuid().ToString("N") & ".vdb4")
+    File.Copy(Path.Combine(AddinSession.DataFolder, "Default.vdb4"), other)
+    Using s As New AddinSession()
+      Try
+        LogInProfessional("boss", True)
+        s.Scalar("INSERT INTO tblUsers (UserID, UserName, IsDBOwner) VALUES ('boss', 'The Boss', 1)")
+        Dim d = OpenBehindCheck(s)
+        Assert.True(d.ConnectToolStripMenuItem.Available)
+        Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & other)
+          conn.Open()
+          Using cmd As New Mono.Data.Sqlite.SqliteCommand("INSERT INTO tblUsers (UserID, UserName, UserPWD, IsDBOwner) VALUES ('bob', 'Bob', 'pw', 1); INSERT INTO tblProject (ProjectShortName, ParentProjectID) VALUES ('Other', 0)", conn)
+            cmd.ExecuteNonQuery()
+          End Using
+        End Using
+        AnswerPath(s, other)
+        s.Answer(Of frmLogin)(Sub(f)
+                                f.txtUserID.Text = "bob"
+                                f.txtPWD.Text = "pw"
+                                f.OK_Button.PerformClick()
+                              End Sub)
+        d.ConnectToolStripMenuItem.PerformClick()
+        Assert.Equal("Data Source=" & other, OutlookPCAddIn.My.Settings.DefaultConnectionString)
+        Assert.Equal("bob", OutlookPCAddIn.My.Settings.ProUserID)
+        Assert.Equal("Connected as: Bob (DB Owner)", d.ToolStripStatusLabel1.Text)
+        Assert.Equal({"Other"}, d.tvwProject.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+      Finally
+        LogOut()
+      End Try
+    End Using
+    File.Delete(other)
+  End Sub
+
+  <Fact>
+  Public Sub C16_UsersOpensTheUserMaintenanceForTheOwner()
+    Using s As New AddinSession()
+      Try
+        LogInProfessional("boss", True)
+        s.Scalar("INSERT INTO tblUsers (UserID, UserName, IsDBOwner) VALUES ('boss', 'The Boss', 1), ('ann', 'Ann', 0)")
+        Dim d = OpenBehindCheck(s)
+        Assert.True(d.UsersToolStripMenuItem.Available AndAlso d.UsersToolStripMenuItem.Enabled)
+        d.UsersToolStripMenuItem.PerformClick()
+        Dim users = AddinSession.OpenForms(Of frmUserMaintenance)().Single()
+        Assert.Same(users, s.Addin.UsersForm)
+        Assert.Equal(2, users.grdUsers.RowCount)
+        users.Close()
+        d.UsersToolStripMenuItem.PerformClick()
+        Assert.NotSame(users, AddinSession.OpenForms(Of frmUserMaintenance)().Single())
+      Finally
+        LogOut()
+      End Try
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub C17_HelpWithoutTheHelpFileSaysTheViewerCouldNotLoadIt()
+    Using s As New AddinSession()
+      Dim d = OpenBehindCheck(s)
+      d.HelpToolStripButton.PerformClick()
+      Assert.Contains(Path.Combine(AddinSession.DataFolder, "SyreZaProjectCenter.chm"), s.Messages.Last())
+      Assert.Contains("help viewer could not load", s.Messages.Last())
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub C18_TheDashboardReopensOnTheLastSelectedProject()
+    Using s As New AddinSession()
+      Dim a = AddProject(s, "Alpha")
+      Dim d = OpenBehindCheck(s)
+      SelectProject(d, a)
+      s.Click("Hide Dashboard")
+      s.Click("MissingLink Dashboard")
+      d = CType(s.Addin.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview)
+      Assert.Equal(CStr(a), d.tvwProject.SelectedNode.Name)
+      Assert.Equal(a, CType(d.uiPanel2Container.Controls(0), frmProject).iProjectID)
+    End Using
+  End Sub
 End Class
