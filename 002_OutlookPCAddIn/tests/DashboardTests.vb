@@ -85,6 +85,24 @@ Public Class DashboardTests
   End Sub
 
   <Fact>
+  Public Sub C1_ProfessionalNonOwnerSeesOnlyProjectsHeCreatedOrMayAccess()
+    Using s As New AddinSession()
+      Try
+        LogInProfessional("ann", False)
+        Dim own = AddProject(s, "Own")
+        Dim access = AddProject(s, "Shared")
+        Dim hidden = AddProject(s, "Hidden")
+        s.Scalar("UPDATE tblProject SET ProjectCreatorUserID = 'ann' WHERE ProjectID = " & own & "; UPDATE tblProject SET ProjectCreatorUserID = 'boss' WHERE ProjectID <> " & own)
+        s.Scalar("INSERT INTO tblProjectUsers VALUES (" & access & ", 'ann', 1), (" & hidden & ", 'ann', 0), (" & hidden & ", 'bob', 1)")
+        Dim d = OpenBehindCheck(s)
+        Assert.Equal({"Own", "Shared"}, d.tvwProject.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(t) t))
+      Finally
+        LogOut()
+      End Try
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub C2_ExpandingAndCollapsingANodeIsStored()
     Using s As New AddinSession()
       Dim a = AddProject(s, "Alpha")
@@ -488,6 +506,107 @@ Public Class DashboardTests
       d = CType(s.Addin.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview)
       Assert.Equal(CStr(a), d.tvwProject.SelectedNode.Name)
       Assert.Equal(a, CType(d.uiPanel2Container.Controls(0), frmProject).iProjectID)
+    End Using
+  End Sub
+  ''' <summary>Types a value into a grid cell as a user does (a drop-down: picks the item).</summary>
+  Private Shared Sub Type(grid As Janus.Windows.GridEX.GridEX, row As Integer, column As String, value As String)
+    Dim v = CType(grid.Controls(0), DataGridView)
+    v.CurrentCell = v.Rows(row).Cells(column)
+    v.BeginEdit(True)
+    If TypeOf v.EditingControl Is ComboBox Then CType(v.EditingControl, ComboBox).SelectedItem = value Else v.EditingControl.Text = value
+    v.EndEdit()
+  End Sub
+
+  ''' <summary>Clicks a button as the mouse does: the focus moves to it first.</summary>
+  Private Shared Sub Click(button As Button)
+    button.Select()
+    AddinSession.Pump()
+    button.PerformClick()
+  End Sub
+
+  <Fact>
+  Public Sub B10_TagsAreAddedAndDeletedInTheGrid()
+    Using s As New AddinSession()
+      s.Scalar("INSERT INTO tblTag (TagID, SystemID) VALUES ('Old', 'File')")
+      s.Click("Tags")
+      Dim f = AddinSession.OpenForms(Of frmTag)().Single()
+      Dim rows = f.grdDetails.RowCount
+      f.grdDetails.MoveTo(f.grdDetails.GetRows().First(Function(r) r.Cells("TagID").Value = "Old"))
+      f.grdDetails.GetRow().Delete()
+      Type(f.grdDetails, rows - 1, "TagID", "Client")
+      Type(f.grdDetails, rows - 1, "SystemID", "Email")
+      Click(f.OK_Button)
+      Assert.Equal("Email", s.Scalar("SELECT SystemID FROM tblTag WHERE TagID = 'Client'"))
+      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblTag WHERE TagID = 'Old'"))
+      Assert.True(f.IsDisposed)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub B11_PredefinedTaskTemplateIsSavedWithItsOrderAndParents()
+    Using s As New AddinSession()
+      s.Click("Predefined Tasks")
+      Dim list = AddinSession.OpenForms(Of frmPredefinedTasks)().Single()
+      For Each t In {"Plan", "Build", "Check"}
+        Dim subject = t
+        s.Answer(Of frmPredefinedTask)(Sub(f)
+                                          f.txtTaskSubject.Text = subject
+                                          f.txtTaskDetail.Text = subject & " it"
+                                          If subject = "Check" Then f.cmbTaskList.Text = "Build"
+                                          f.btnSave.PerformClick()
+                                        End Sub)
+      Next
+      s.Answer(Of frmPredefinedTasksDetail)(Sub(f) f.BeginInvoke(New Action(Sub()
+                                                                              f.txtDesc.Text = "Launch"
+                                                                              For i = 1 To 3 : f.btnAddNew.PerformClick() : Next
+                                                                              f.grdTasks.MoveTo(f.grdTasks.GetRows().First(Function(r) r.Cells("TaskSubject").Value = "Build"))
+                                                                              f.MoveUpToolStripMenuItem.PerformClick()
+                                                                              f.btnSave.PerformClick()
+                                                                            End Sub)))
+      list.btnAddNew.PerformClick()
+      Dim id = s.Scalar("SELECT PredefinedTaskID FROM tblPredefinedTasks WHERE PredefinedDescription = 'Launch'")
+      Assert.Equal("Build,Plan,Check", s.Scalar("SELECT group_concat(TaskSubject) FROM (SELECT TaskSubject FROM tblPredefinedTasksDetail WHERE PredefinedTaskID = " & id & " ORDER BY TaskOrder)"))
+      Assert.Equal(CInt(s.Scalar("SELECT DetailID FROM tblPredefinedTasksDetail WHERE TaskSubject = 'Build'")), CInt(s.Scalar("SELECT ParentTaskID FROM tblPredefinedTasksDetail WHERE TaskSubject = 'Check'")))
+      Assert.Equal(1, list.grdTasks.RowCount)
+      s.AnswerMessage("delete this predefined task", DialogResult.Yes)
+      list.btnDelete.PerformClick()
+      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblPredefinedTasks") + s.Scalar("SELECT COUNT(*) FROM tblPredefinedTasksDetail"))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub B12_TimeEntryCategoriesAreEditedInTheGrid()
+    Using s As New AddinSession()
+      s.Click("Time Entry Categories")
+      Dim f = AddinSession.OpenForms(Of frmTimeCategories)().Single()
+      Dim rows = f.grdDetails.RowCount
+      Type(f.grdDetails, 0, "Description", "Admin work")
+      Type(f.grdDetails, rows, "CategoryID", "SUPPORT")
+      Type(f.grdDetails, rows, "Description", "Support")
+      Click(f.OK_Button)
+      Assert.Equal("Admin work", s.Scalar("SELECT Description FROM tblCategory WHERE CategoryID = 'ADMIN'"))
+      Assert.Equal("Support", s.Scalar("SELECT Description FROM tblCategory WHERE CategoryID = 'SUPPORT'"))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub B13_ProjectStatusesAreAddedUpdatedAndDeleted()
+    Using s As New AddinSession()
+      s.Click("Project Status")
+      Dim f = AddinSession.OpenForms(Of frmProjectStatusMaintenance)().Single()
+      f.btnAdd.PerformClick()
+      f.txtStatusID.Text = "REVIEW"
+      f.txtDesc.Text = "In review"
+      f.btnSave.PerformClick()
+      f.grdStatus.MoveTo(f.grdStatus.GetRows().First(Function(r) r.Cells("ProjectStatusID").Value = "ON HOLD"))
+      f.txtDesc.Text = "Waiting"
+      f.btnSave.PerformClick()
+      f.grdStatus.MoveTo(f.grdStatus.GetRows().First(Function(r) r.Cells("ProjectStatusID").Value = "CLOSED"))
+      s.AnswerMessage("delete this status", DialogResult.Yes)
+      f.btnDelete.PerformClick()
+      f.btnOK.PerformClick()
+      Assert.Equal("IN PROGRESS,ON HOLD,OPEN,REVIEW|Waiting,In review", s.Scalar("SELECT group_concat(ProjectStatusID) FROM (SELECT * FROM tblProjectStatus ORDER BY ProjectStatusID)") & "|" &
+                   s.Scalar("SELECT group_concat(Description) FROM (SELECT * FROM tblProjectStatus WHERE ProjectStatusID IN ('REVIEW', 'ON HOLD') ORDER BY ProjectStatusID)"))
     End Using
   End Sub
 End Class
