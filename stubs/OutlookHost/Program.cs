@@ -6,6 +6,7 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Runtime.InteropServices;
+using System.Windows.Forms;
 using Microsoft.Office.Interop.Outlook;
 using ObroVik.MSO;
 
@@ -52,6 +53,8 @@ namespace OutlookHost
             OutlookStandIn.Run();
             module.Disconnect();
             OutlookStandIn.Quit();
+            // Forms left undisposed would be finalized at exit, which Mono's WinForms does not survive.
+            foreach (Form f in System.Windows.Forms.Application.OpenForms.Cast<Form>().ToList()) f.Dispose();
             return 0;
         }
 
