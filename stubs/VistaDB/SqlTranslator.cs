@@ -12,7 +12,8 @@ namespace VistaDB.Provider
     /// <summary>
     /// Translates the T-SQL forms the add-in uses: SELECT @@IDENTITY, SELECT [DISTINCT] TOP n (LIMIT n),
     /// ISNULL( (IFNULL), INSERT without INTO, and a value given for an identity column in an INSERT
-    /// (the engine assigns identities, so the column is left out). String literals are never touched.
+    /// (the engine assigns identities, so the column is left out), and a date column compared with a
+    /// parameter by a range operator (compared as datetime(column)). String literals are never touched.
     /// </summary>
     internal static class SqlTranslator
     {
@@ -39,6 +40,10 @@ namespace VistaDB.Provider
         private static readonly Regex ColumnThenParameter = new Regex(@"(?<![@\w])\[?([A-Za-z_]\w*)\]?\s*(?:=|<>|!=|<=|>=|<|>)\s*(@\w+)", Opt);
         private static readonly Regex ParameterThenColumn = new Regex(@"(@\w+)\s*(?:=|<>|!=|<=|>=|<|>)\s*(?:\w+\.)?\[?([A-Za-z_]\w*)", Opt);
         private static readonly Regex FirstWord = new Regex(@"^\s*(\w+)", Opt);
+        private static readonly Regex ColumnRangeParameter = new Regex(
+            @"(?<![@\w.\]])((?:\[[^\]]+\]|\w+)\.)?(\[[A-Za-z_]\w*\]|[A-Za-z_]\w*)(\s*(?:<=|>=|<|>)\s*)(@\w+)", Opt);
+        private static readonly Regex ParameterRangeColumn = new Regex(
+            @"(@\w+)(\s*(?:<=|>=|<|>)\s*)((?:\[[^\]]+\]|\w+)\.)?(\[[A-Za-z_]\w*\]|[A-Za-z_]\w*)(?![\w.(])", Opt);
 
         public static Result Translate(string sql, VistaDBConnection connection)
         {
@@ -80,10 +85,26 @@ namespace VistaDB.Provider
                         if (dateColumns.Contains(Bare(columns[i])) && values[i].StartsWith("@"))
                             result.DateParameters.Add(values[i]);
                 }
+                code = CompareAsDates(code, dateColumns);
             }
 
             result.Sql = Unmask(code, literals);
             return result;
+        }
+
+        /// <summary>
+        /// A date column in a range comparison with a parameter (ActionDate >= @FromDate) is compared as
+        /// datetime(column): the parameter is bound as 'yyyy-MM-dd HH:mm:ss', and a value stored as date text
+        /// alone ('2024-05-01') or in another ISO form then still compares as the date and time it means.
+        /// </summary>
+        private static string CompareAsDates(string code, HashSet<string> dateColumns)
+        {
+            code = ColumnRangeParameter.Replace(code, m => dateColumns.Contains(Bare(m.Groups[2].Value))
+                ? "datetime(" + m.Groups[1].Value + m.Groups[2].Value + ")" + m.Groups[3].Value + m.Groups[4].Value
+                : m.Value);
+            return ParameterRangeColumn.Replace(code, m => dateColumns.Contains(Bare(m.Groups[4].Value))
+                ? m.Groups[1].Value + m.Groups[2].Value + "datetime(" + m.Groups[3].Value + m.Groups[4].Value + ")"
+                : m.Value);
         }
 
         /// <summary>The table an INSERT statement writes to, or null.</summary>
