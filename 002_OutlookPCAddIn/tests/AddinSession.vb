@@ -146,4 +146,9 @@ Public NotInheritable Class AddinSession
       OutlookPCAddIn.My.Settings.DefaultConnectionString = ""
     End Try
   End Sub
+
+  ''' <summary>Like Answer, but runs the answer from the form's own message loop, so that it may open further dialogs and message boxes (answered in turn).</summary>
+  Public Sub AnswerLater(Of T As Form)(action As Action(Of T))
+    Answer(Of T)(Sub(f) f.BeginInvoke(action, f))
+  End Sub
 End Class
