@@ -62,6 +62,21 @@ Public Class DataTests
   End Sub
 
   <Fact>
+  Public Sub A3_AnOldUserDatabaseSettingIsMigratedToVdb4()
+    Using s As New AddinSession()
+      Dim old = Path.ChangeExtension(s.DatabaseFile, ".sdf")
+      File.Move(s.DatabaseFile, old)
+      FileScalar(old, "INSERT INTO tblProject (ProjectShortName) VALUES (@p0)", "Kept")
+      OutlookPCAddIn.My.Settings.DefaultConnectionString = "Data Source=" & old
+      Assert.Equal("Data Source=" & s.DatabaseFile, New CHelper().InitializeUserDB())
+      Assert.Equal("Data Source=" & s.DatabaseFile, OutlookPCAddIn.My.Settings.DefaultConnectionString)
+      Assert.Equal("Kept", s.Scalar("SELECT ProjectShortName FROM tblProject"))
+      Assert.Empty(s.Messages)
+      File.Delete(old)
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub A3a_TheOldLicenceStoreIsMigratedAndKeptAsOld()
     Dim sdf = Path.Combine(AddinSession.DataFolder, "LicenseInfo.sdf")
     Dim store = Path.Combine(AddinSession.DataFolder, "LicenseInfo.vdb4")
