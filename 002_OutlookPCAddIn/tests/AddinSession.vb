@@ -20,6 +20,8 @@ Public NotInheritable Class AddinSession
   Public ReadOnly Addin As OutlookPCAddIn.AddinModule
   Public ReadOnly DatabaseFile As String
   Public ReadOnly Messages As New List(Of String)
+  ''' <summary>The type names of the modal forms shown, in order.</summary>
+  Public ReadOnly Shown As New List(Of String)
   Private ReadOnly answers As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
   Private ReadOnly handled As New HashSet(Of Form)
   Private WithEvents dialogTimer As New Timer With {.Interval = 50}
@@ -76,6 +78,7 @@ Public NotInheritable Class AddinSession
     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
       If Not f.Modal OrElse handled.Contains(f) Then Continue For
       handled.Add(f)
+      Shown.Add(f.GetType().Name)
       Dim text = MessageText(f)
       If text IsNot Nothing Then Messages.Add(text)
       Dim i = answers.FindIndex(Function(a) a.Key(f))

@@ -7,6 +7,7 @@ Public Class StartupTests
       Assert.Equal("Data Source=" & s.DatabaseFile, OutlookPCAddIn.My.Settings.DefaultConnectionString)
       Assert.True(Directory.Exists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "SyreZaProjectCenter")))
       Assert.Empty(s.Messages)
+      Assert.Equal({"frmChooseLicense", "frmReleaseNotes"}, s.Shown.ToArray())
     End Using
   End Sub
 End Class
