@@ -259,6 +259,12 @@ namespace DataDynamics.ActiveReports
                         int x2 = (int)Math.Round(Math.Max(line.X1, line.X2) * Doc.Document.CharsPerInch);
                         Put(grid, top, Math.Max(0, x1), new string('-', Math.Max(1, x2 - x1)));
                     }
+                    // A rule drawn above text that rounds to the same line gets that line to itself.
+                    if (texts.Count > 0 && rowGroup.OfType<Line>().Any(l => Math.Min(l.Y1, l.Y2) < texts.Min(c => c.Top)))
+                    {
+                        top++;
+                        shift++;
+                    }
                     for (int n = 0; n < texts.Count; n++)
                     {
                         ARControl c = texts[n];
