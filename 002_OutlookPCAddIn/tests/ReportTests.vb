@@ -15,7 +15,6 @@ Public Class ReportTests
       Dim options = RunFromTree(Of frmProjectListingReport)(s, "node_ProjectSummary")
       options.Print_Button.PerformClick()
       Dim doc = ShownDocument()
-      Dump(doc)
       Assert.Equal({"Alpha", "Alpha child"}, Details(doc, "ProjectName"))
       Assert.Equal({"Current Projects", "Alpha"}, Details(doc, "ParentProjectName"))
     End Using
@@ -31,7 +30,6 @@ Public Class ReportTests
       Dim options = RunFromTree(Of frmRptProjectTaskListing)(s, "node_ProjectTaskList")
       options.Print_Button.PerformClick()
       Dim doc = ShownDocument()
-      Dump(doc)
       Assert.Equal({"Alpha"}, doc.RecordsOf("GroupHeader").Select(Function(r) r.Fields("ProjectDesc")))
       Assert.Equal({"Write plan"}, Details(doc, "TaskSummary"))
       Assert.Equal({"Plan details"}, Details(doc, "TaskDetails"))
@@ -55,7 +53,6 @@ Public Class ReportTests
       Dim options = RunFromTree(Of frmRptProjectApptListing)(s, "node_ApptListing")
       options.Print_Button.PerformClick()
       Dim doc = ShownDocument()
-      Dump(doc)
       Assert.Empty(s.Messages)
       Assert.Equal({"Kick-off", "Late call", "Old review"}, Details(doc, "AppointmentSummary"))
     End Using
@@ -65,15 +62,14 @@ Public Class ReportTests
   Public Sub I4_TimeSummaryTotalsTodaysEntriesByProjectAndCategory()
     Using s As New AddinSession()
       Dim alpha = AddProject("Alpha"), beta = AddProject("Beta")
-      AddTime(alpha, "WORK", 1.5, Now)
-      AddTime(alpha, "WORK", 2, Now)
-      AddTime(alpha, "MEETING", 0.5, Now)
-      AddTime(beta, "TRAVEL", 3, Now)
-      AddTime(beta, "TRAVEL", 8, Now.AddDays(-2))
+      AddTime(alpha, "WORK", 1.5, Today.AddHours(9))
+      AddTime(alpha, "WORK", 2, Today.AddHours(23.5))
+      AddTime(alpha, "MEETING", 0.5, Today)
+      AddTime(beta, "TRAVEL", 3, Today.AddHours(12))
+      AddTime(beta, "TRAVEL", 8, Today.AddHours(-1))
       Dim options = RunFromTree(Of frmRptTimeSummary)(s, "node_TimeSummary")
       options.Print_Button.PerformClick()
       Dim doc = ShownDocument()
-      Dump(doc)
       Assert.Empty(s.Messages)
       Assert.Equal({"0.50", "3.50", "3.00"}, Details(doc, "Hours"))
       Assert.Equal({"4.00", "3.00"}, doc.RecordsOf("GroupFooter").Select(Function(r) r.Fields("Hours")))
@@ -94,9 +90,9 @@ Public Class ReportTests
       options.dtpEndDate.Value = Today.AddDays(-1)
       options.Print_Button.PerformClick()
       Dim doc = ShownDocument()
-      Dump(doc)
       Assert.Empty(s.Messages)
       Assert.Equal({"1.00", "2.00"}, Details(doc, "Hours"))
+      Assert.Equal({Today.AddDays(-3).ToString("d"), Today.AddDays(-1).ToString("d")}, Details(doc, "ActionDate"))
       Assert.Equal("3.00", doc.RecordsOf("ReportFooter").Single().Fields("Hours"))
     End Using
   End Sub
@@ -105,7 +101,6 @@ Public Class ReportTests
   Public Sub I6_CategoryListingRunsStraightFromTheTreeOnADoubleClick()
     Using s As New AddinSession()
       Dim doc = RunFromTree(Of Document)(s, "node_CatListing", doubleClick:=True)
-      Dump(doc)
       Assert.Equal({"ADMIN", "MEETING", "TRAVEL", "WORK"}, Details(doc, "CategoryID").OrderBy(Function(c) c))
       Assert.Equal("Time Category Listing Report", AddinSession.OpenForms(Of frmReportViewer)().Single().Text)
     End Using
@@ -184,10 +179,6 @@ Public Class ReportTests
   Private Shared Function Details(doc As Document, field As String) As List(Of String)
     Return doc.RecordsOf("Detail").Select(Function(r) r.Fields(field)).ToList()
   End Function
-
-  Private Shared Sub Dump(doc As Document)
-    File.AppendAllText("/tmp/reports-scratch/dump.txt", doc.Text & vbLf & "==========" & vbLf)
-  End Sub
 
   Private Shared Function Connection() As VistaDB.Provider.VistaDBConnection
     Dim cn As New VistaDB.Provider.VistaDBConnection(OutlookPCAddIn.My.Settings.DefaultConnectionString)
