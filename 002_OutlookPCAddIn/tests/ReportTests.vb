@@ -138,11 +138,10 @@ Public Class ReportTests
       RunFromTree(Of frmReports)(s, "Node0")
       Assert.Equal({"Please select a report to run"}, s.Messages)
       RunFromTree(Of Document)(s, "node_CatListing")
-      ' Clicked after the answer returns, so the refusal's message box is answered in turn.
-      s.Answer(Of frmExportOptions)(Sub(f) f.BeginInvoke(New MethodInvoker(Sub()
-                                                                             f.OK_Button.PerformClick()
-                                                                             f.Cancel_Button.PerformClick()
-                                                                           End Sub)))
+      s.AnswerLater(Of frmExportOptions)(Sub(f)
+                                           f.OK_Button.PerformClick()
+                                           f.Cancel_Button.PerformClick()
+                                         End Sub)
       ClickTool(AddinSession.OpenForms(Of frmReportViewer)().Single(), "Export Report")
       Assert.Equal({"Please select a report to run", "You must enter a file location"}, s.Messages)
     End Using
