@@ -238,7 +238,8 @@ Public Class AddinModule
   ''' <summary>
   ''' Runs once Outlook has finished loading the add-in. Outlook 2000 reports a host version
   ''' starting with "9.", and there the user gets a warning first. After that the item-event sink is
-  ''' created and canConnect opens the gate for InspectorActivate.
+  ''' created and canConnect opens the gate for InspectorActivate, and the mail-folder pane gets the
+  ''' project of the folder Outlook starts in.
   ''' </summary>
   Private Sub AddinModule_AddinStartupComplete(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.AddinStartupComplete
     If HostVersion.IndexOf("9.") = 0 Then
@@ -246,6 +247,8 @@ Public Class AddinModule
     End If
     itemEvents = New OutlookItemEventsClass1(Me)
     canConnect = True
+    ' The explorer's first folder raises no FolderSwitch, so the mail-folder pane is pointed at it here.
+    If Not (OutlookApp.ActiveExplorer() Is Nothing) Then adxOutlookEvents_ExplorerFolderSwitch(Me, OutlookApp.ActiveExplorer())
   End Sub
 
   ''' <summary>
@@ -256,11 +259,21 @@ Public Class AddinModule
         itemEvents.Dispose()
   End Sub
 
+  ''' <summary>
+  ''' Points the mail-folder pane (the third forms item, frmEmailProjectView) at the folder now
+  ''' shown and loads the project linked to it, or the blank unlinked state when none is.
+  ''' </summary>
   Private Sub adxOutlookEvents_ExplorerFolderSwitch(ByVal sender As System.Object, ByVal explorer As Object) Handles adxOutlookEvents.ExplorerFolderSwitch
 
     Dim oMailForm As frmEmailProjectView = Nothing
 
     Try
+      If AdxOlFormsManager1.Items(2).FormInstanceCount > 0 Then
+        oMailForm = TryCast(AdxOlFormsManager1.Items(2).FormInstances(0), frmEmailProjectView)
+        oMailForm.sOutlookEmailFolderID = explorer.CurrentFolder.EntryID
+        oMailForm.iProjectID = New CProject().FindProjectByFolderID(oMailForm.sOutlookEmailFolderID)
+        oMailForm.LoadProjectData()
+      End If
     Catch ex As Exception
       Dim sTrace As String = ""
       Try

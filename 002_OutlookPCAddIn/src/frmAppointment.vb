@@ -347,6 +347,17 @@ Public Class frmAppointment
 
 #Region "View in Outlook"
     ''' <summary>
+    ''' Opens appointment iAppointmentID of the caller's table in Outlook without showing this form,
+    ''' as frmTask.OpenOutlookTask does for a task.
+    ''' </summary>
+    Public Sub OpenOutlookAppointment()
+        Dim oView As New DataView(my_Table)
+        oView.RowFilter = "AppointmentID = " & mi_AppointmentID.ToString
+        If oView.Count > 0 Then my_Row = oView(0).Row
+        cmdViewAppointment_Click(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
     ''' Opens the appointment in Outlook: the item itself when Outlook still has it, else a copy
     ''' rebuilt from the stored one (ActualAppointment) through the temporary file TmpFile.Out.
     ''' </summary>

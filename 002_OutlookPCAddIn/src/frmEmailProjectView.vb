@@ -111,10 +111,9 @@ Public Class frmEmailProjectView
     End Sub
 
     ''' <summary>
-    ''' Shows the project picker modally. On OK it switches the form to the chosen project ID and
-    ''' shows that project's tree path from BuildTreeNodeList. The other fields keep the values
-    ''' loaded for the previous project until LoadProjectData runs again, so SaveChanges would write
-    ''' them to the new ID's row.
+    ''' Shows the project picker modally. On OK it switches the form to the chosen project ID,
+    ''' loads that project's data (so SaveChanges writes its own values back, not the previous
+    ''' project's) and shows its tree path from BuildTreeNodeList.
     ''' </summary>
     Private Sub btnSelectProject_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectProject.Click
         Try
@@ -124,6 +123,7 @@ Public Class frmEmailProjectView
                 ' sProjectID is converted with CType. A non-numeric value throws here and goes to
                 ' the handler below, leaving mi_ProjectID unchanged.
                 mi_ProjectID = CType(frmSelectProject.sProjectID, Integer)
+                Call LoadProjectData()
                 txtProject.Text = BuildTreeNodeList(mi_ProjectID, My.Settings.DefaultConnectionString)
                 chkAdd.Checked = True
             End If
@@ -731,8 +731,15 @@ Public Class frmEmailProjectView
     End Function
 
 
+    ''' <summary>
+    ''' Saves the pane's project and its link to the folder; Save and Cancel are disabled again
+    ''' once the save succeeds.
+    ''' </summary>
     Private Sub btnSaveChanges_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveChanges.Click
-
+        If SaveChanges() Then
+            btnSaveChanges.Enabled = False
+            btnCancel.Enabled = False
+        End If
     End Sub
 
     ''' <summary>

@@ -141,6 +141,10 @@ Partial Public Class frmProject
         OpenFileInformation()
     End Sub
 
+    Private Sub OpenLatestFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenLatestFileToolStripMenuItem.Click
+        OpenFileData()
+    End Sub
+
     ''' <summary>
     ''' A double-click asks whether to open the stored file itself (OpenFileData) or its details
     ''' window (OpenFileInformation). It refuses when the file table is empty.

@@ -745,6 +745,24 @@ Partial Public Class frmProject
     Private Sub frmProject_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
     End Sub
 
+    ''' <summary>
+    ''' Keeps the panel sizes as the fractions frmProject_Load reads back: heights of the main panel,
+    ''' widths of the top and middle groups. The resizes raised while the form loads, when Load sets
+    ''' the panels one by one from those settings, are skipped so they cannot overwrite them.
+    ''' </summary>
+    Private Sub uiPanel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles uiPanelTop.Resize, uiPanelMiddle.Resize, uiPanelEmail.Resize, uiPanelTasks.Resize, uiPanelAppointments.Resize, uiPanelFiles.Resize, uiPanelContacts.Resize
+        If mb_FormLoading = False AndAlso uiPanelMain.Height > 0 AndAlso uiPanelTop.Width > 0 AndAlso uiPanelMiddle.Width > 0 Then
+            My.Settings.TopPanelHeight = uiPanelTop.Height / uiPanelMain.Height
+            My.Settings.MiddlePanelheight = uiPanelMiddle.Height / uiPanelMain.Height
+            My.Settings.EmailPanelHeight = uiPanelEmail.Height / uiPanelMain.Height
+            My.Settings.TaskPanelWidth = uiPanelTasks.Width / uiPanelTop.Width
+            My.Settings.ApptPanelWidth = uiPanelAppointments.Width / uiPanelTop.Width
+            My.Settings.FilePanelWidth = uiPanelFiles.Width / uiPanelMiddle.Width
+            My.Settings.ContactPanelWidth = uiPanelContacts.Width / uiPanelMiddle.Width
+            My.Settings.Save()
+        End If
+    End Sub
+
 
     Private Sub frmProject_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
 

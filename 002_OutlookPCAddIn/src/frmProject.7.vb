@@ -473,6 +473,30 @@ Partial Public Class frmProject
     End Sub
 
     ''' <summary>
+    ''' Shows the first selected appointment in Outlook through a frmAppointment, as
+    ''' OpenTaskToolStripMenuItem_Click does for a task through frmTask.OpenOutlookTask.
+    ''' </summary>
+    Private Sub OpenApptInOutlookItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OpenApptInOutlookItem.Click
+        Try
+            If schAppointment.SelectedAppointments.Count > 0 Then
+                Dim frmAppt As New frmAppointment(_tableAppointment, _adapterAppointment, bsAppointment)
+                frmAppt.iAppointmentID = schAppointment.SelectedAppointments(0).GetValue("AppointmentID")
+                frmAppt.OpenOutlookAppointment()
+            Else
+                MsgBox("You must add an Appointment before you select Open", MsgBoxStyle.Information, "SyreZa Project Center")
+            End If
+        Catch ex As Exception
+            Dim stacktrace As String = ""
+            Try
+                stacktrace = ex.StackTrace
+            Catch exS As Exception
+                stacktrace = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error occurred: " & ex.Message & " in OpenApptInOutlook" & vbNewLine & "Stack Trace:" & stacktrace, MsgBoxStyle.Information, "SyreZa Project Center")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Writes the new start and end times of the first selected appointment to tblAppointment. It
     ''' then finds the Outlook appointment by the OutlookAppointmentID stored in that row and saves
     ''' the same times there. The times are read from the selection, not from the event arguments.
@@ -618,20 +642,20 @@ Partial Public Class frmProject
     End Sub
 
     ''' <summary>
-    ''' Adding, deleting or editing a time row flags the form as changed; these handlers neither
-    ''' cancel the grid action nor check mb_FormLoading.
+    ''' Adding, deleting or editing a time or user row flags the form as changed; these handlers
+    ''' neither cancel the grid action nor check mb_FormLoading.
     ''' </summary>
-    Private Sub grdTime_AddingRecord(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles grdTime.AddingRecord
+    Private Sub grdTime_AddingRecord(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles grdTime.AddingRecord, grdUsers.AddingRecord
         SetParentMenu(True)
         mb_Datachanged = True
     End Sub
 
-    Private Sub grdTime_DeletingRecord(ByVal sender As System.Object, ByVal e As Janus.Windows.GridEX.RowActionCancelEventArgs) Handles grdTime.DeletingRecord
+    Private Sub grdTime_DeletingRecord(ByVal sender As System.Object, ByVal e As Janus.Windows.GridEX.RowActionCancelEventArgs) Handles grdTime.DeletingRecord, grdUsers.DeletingRecord
         SetParentMenu(True)
         mb_Datachanged = True
     End Sub
 
-    Private Sub grdTime_EditingCell(ByVal sender As System.Object, ByVal e As Janus.Windows.GridEX.EditingCellEventArgs) Handles grdTime.EditingCell
+    Private Sub grdTime_EditingCell(ByVal sender As System.Object, ByVal e As Janus.Windows.GridEX.EditingCellEventArgs) Handles grdTime.EditingCell, grdUsers.EditingCell
         SetParentMenu(True)
         mb_Datachanged = True
     End Sub

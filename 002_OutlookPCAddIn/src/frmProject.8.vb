@@ -322,4 +322,105 @@ Partial Public Class frmProject
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The e-mail and contact menus' Show Field Chooser: opens that grid's field chooser with every
+    ''' column offered, as ShowTaskFieldChooser does for the task grid.
+    ''' </summary>
+    Private Sub ShowFieldChooserToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowFieldChooserToolStripMenuItem.Click, ShowFieldChooserToolStripMenuItem1.Click
+        Dim lclgrid As Janus.Windows.GridEX.GridEX = IIf(sender Is ShowFieldChooserToolStripMenuItem, grdEmail, grdContacts)
+        For Each lclcol As Janus.Windows.GridEX.GridEXColumn In lclgrid.RootTable.Columns
+            lclcol.ShowInFieldChooser = True
+            lclcol.AllowRemove = Janus.Windows.GridEX.InheritableBoolean.True
+        Next
+        lclgrid.ShowFieldChooser(Me, IIf(lclgrid Is grdEmail, "Email Fields", "Contact Fields"))
+    End Sub
+
+    Private Sub MoveTaskUpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveTaskUpToolStripMenuItem.Click
+        MoveTask(-1)
+    End Sub
+
+    Private Sub MoveTaskDownToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveTaskDownToolStripMenuItem.Click
+        MoveTask(1)
+    End Sub
+
+    ''' <summary>
+    ''' Swaps the TaskOrder of the current task with that of the row piStep places away (-1 above,
+    ''' 1 below), as frmPredefinedTasksDetail does for template tasks, stores both in tblTask and
+    ''' reloads the grid in the new order with the moved task still current. The first task
+    ''' cannot move up nor the last one down.
+    ''' </summary>
+    Private Sub MoveTask(ByVal piStep As Integer)
+        Try
+            If grdTask.RowCount > 0 Then
+                Dim iRow As Integer = grdTask.GetRow.Position
+                If iRow + piStep >= 0 AndAlso iRow + piStep < grdTask.RowCount Then
+                    Dim thisRow As DataRowView = CType(grdTask.GetRow.DataRow, DataRowView)
+                    Dim otherRow As DataRowView = CType(grdTask.GetRow(iRow + piStep).DataRow, DataRowView)
+                    Using lclvistadbconnection As New VistaDBConnection(My.Settings.DefaultConnectionString)
+                        lclvistadbconnection.Open()
+                        Dim lclsSQL As String = "UPDATE tblTask SET TaskOrder = CASE TaskID WHEN @TaskID THEN @OtherOrder ELSE @TaskOrder END "
+                        lclsSQL &= " WHERE TaskID IN (@TaskID, @OtherID)"
+                        Using lclvdbcupdate As New VistaDBCommand(lclsSQL, lclvistadbconnection)
+                            lclvdbcupdate.Parameters.AddWithValue("@TaskID", thisRow("TaskID"))
+                            lclvdbcupdate.Parameters.AddWithValue("@TaskOrder", thisRow("TaskOrder"))
+                            lclvdbcupdate.Parameters.AddWithValue("@OtherID", otherRow("TaskID"))
+                            lclvdbcupdate.Parameters.AddWithValue("@OtherOrder", otherRow("TaskOrder"))
+                            lclvdbcupdate.ExecuteNonQuery()
+                        End Using
+                    End Using
+                    Call LoadTaskData()
+                    grdTask.MoveTo(grdTask.GetRow(iRow + piStep))
+                End If
+            End If
+        Catch ex As Exception
+            Dim verror As String = ""
+            Try
+                verror = ex.StackTrace
+            Catch ex1 As Exception
+                verror = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & vbCrLf & "Stack Trace:" & verror, MsgBoxStyle.Information, "SyreZa Project Center")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the Order column again (the field chooser may have removed it) and the tasks in
+    ''' their stored order.
+    ''' </summary>
+    Private Sub ShowTaskOrderToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowTaskOrderToolStripMenuItem.Click
+        grdTask.RootTable.Columns("TaskOrder").Visible = True
+        Call LoadTaskData()
+    End Sub
+
+    ''' <summary>
+    ''' Assigns the current task to the users chosen in frmAssign: its Outlook task, found by the
+    ''' stored OutlookTaskID, becomes a task request to their e-mail addresses and is sent.
+    ''' </summary>
+    Private Sub mnuAssignTasks_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAssignTasks.Click
+        Try
+            If grdTask.RowCount = 0 Then
+                MsgBox("You must add a Task before you select Assign Tasks", MsgBoxStyle.Information, "SyreZa Project Center")
+                Exit Sub
+            End If
+            Dim lclfrmAssign As New frmAssign
+            If lclfrmAssign.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Dim lclAddInModule As AddinModule = CType(AddinModule.CurrentInstance, AddinModule)
+                Dim lclTaskItem As Outlook.TaskItem = lclAddInModule.OutlookApp.GetNamespace("MAPI").GetItemFromID(CStr(DirectCast(grdTask.CurrentRow.DataRow, DataRowView)("OutlookTaskID")))
+                lclTaskItem.Assign()
+                For Each lclUser As myItem In lclfrmAssign.lstSelectedUsers.Items
+                    lclTaskItem.Recipients.Add(lclUser.sUserEmail)
+                Next
+                lclTaskItem.Send()
+            End If
+        Catch ex As Exception
+            Dim verror As String = ""
+            Try
+                verror = ex.StackTrace
+            Catch ex1 As Exception
+                verror = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & vbCrLf & "Stack Trace:" & verror, MsgBoxStyle.Information, "SyreZa Project Center")
+        End Try
+    End Sub
+
 End Class

@@ -226,6 +226,9 @@ namespace Microsoft.Office.Interop.Outlook
         bool Complete { get; set; }
         System.DateTime StartDate { get; set; }
         System.DateTime DueDate { get; set; }
+        Recipients Recipients { get; }
+        void Assign();
+        void Send();
         void Save();
         void SaveAs(string Path, OlSaveAsType Type = OlSaveAsType.olMSG);
         void Display();

@@ -189,6 +189,28 @@ namespace Microsoft.Office.Interop.Outlook
         public bool Complete { get => complete; set => Set(ref complete, value, "Complete"); }
         public DateTime StartDate { get => start; set => Set(ref start, value, "StartDate"); }
         public DateTime DueDate { get => due; set => Set(ref due, value, "DueDate"); }
+        public Recipients Recipients { get; } = new RecipientsClass();
+        bool assigned;
+
+        /// <summary>Makes the task a task request, to be sent to its Recipients.</summary>
+        public void Assign() { assigned = true; Dirty = true; }
+
+        /// <summary>Sends an assigned task: raises the item's Send event, then Application.ItemSend; unless one
+        /// cancels, the task is saved and the request (a mail "Task Request: subject" to the recipients, with the
+        /// task's body) is filed in Sent Items, and the task's inspector closes.</summary>
+        public void Send()
+        {
+            if (!assigned) throw new COMException("This task has not been assigned.");
+            var to = ((RecipientsClass)Recipients).List;
+            if (to.Count == 0) throw new COMException("Outlook does not recognize one or more names.");
+            if (!RaiseSend() || !OutlookStandIn.State.RaiseItemSend(this)) return;
+            Save();
+            var request = new MailItemClass { Subject = "Task Request: " + Subject, Body = Body, To = string.Join("; ", to.Select(r => r.Name)) };
+            request.SenderName = OutlookStandIn.State.Owner;
+            request.SentOn = DateTime.Now;
+            request.Store(OutlookStandIn.State.GetFolder(OlDefaultFolders.olFolderSentMail));
+            InspectorClass.CloseFor(this);
+        }
 
         internal override string[] ListColumns() => new[] { Subject, Complete ? "Completed" : "", FormatDate(DueDate, false) };
     }

@@ -126,7 +126,7 @@ namespace Microsoft.Office.Interop.Outlook
             else p.NoEndDate = true;
         }
 
-        static string Hash(string s)
+        internal static string Hash(string s)
         {
             using (var md5 = MD5.Create())
                 return string.Concat(md5.ComputeHash(Encoding.UTF8.GetBytes(s)).Select(b => b.ToString("X2")));

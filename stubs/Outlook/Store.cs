@@ -186,6 +186,7 @@ namespace Microsoft.Office.Interop.Outlook
             Name = name;
             DefaultItemType = type;
             ParentFolder = parent;
+            EntryID = Mailbox.Hash("folder|" + FullFolderPath);
         }
 
         internal MAPIFolderClass AddFolder(string name, OlItemType type)
@@ -200,7 +201,8 @@ namespace Microsoft.Office.Interop.Outlook
         public string Name { get; set; }
         /// <summary>"\\Mailbox\Inbox" style.</summary>
         public string FullFolderPath => ParentFolder == null ? "\\\\" + Name : ParentFolder.FullFolderPath + "\\" + Name;
-        public string EntryID { get; } = Guid.NewGuid().ToString("N").ToUpperInvariant();
+        /// <summary>Made from the folder's path, so the same mailbox gives the same ids at every start (as the items' do).</summary>
+        public string EntryID { get; }
         public OlItemType DefaultItemType { get; }
         public Items Items => new ItemsClass(this);
         public Folders Folders => Sub;
