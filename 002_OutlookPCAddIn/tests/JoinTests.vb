@@ -64,6 +64,19 @@ Public Class JoinTests
   End Sub
 
   <Fact>
+  Public Sub D7_D8_TheOnlyTaskStaysInPlaceAndNoAppointmentIsRefused()
+    Using s As New AddinSession()
+      Dim p = OpenProject(s, Sub() s.Scalar("INSERT INTO tblTask (ProjectID, TaskSummary, TaskOrder) VALUES (1, 'First', 5)"))
+      p.grdTask.MoveTo(p.grdTask.GetRow(0))
+      p.MoveTaskUpToolStripMenuItem.PerformClick()
+      p.MoveTaskDownToolStripMenuItem.PerformClick()
+      Assert.Equal(5L, s.Scalar("SELECT TaskOrder FROM tblTask"))
+      p.OpenApptInOutlookItem.PerformClick()
+      Assert.Equal({"You must add an Appointment before you select Open"}, s.Messages)
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub D7_AssignTasksSendsTheOutlookTaskToTheChosenUsers()
     Using s As New AddinSession()
       Dim task = Folder(s, Outlook.OlDefaultFolders.olFolderTasks).Items.Cast(Of Outlook.TaskItem)().First()
