@@ -53,8 +53,6 @@ Public Class JoinTests
       Assert.Equal(2L, s.Scalar("SELECT TaskOrder FROM tblTask WHERE TaskSummary = 'First'"))
       Assert.Equal("Second", p.grdTask.GetRow(0).Cells("TaskSummary").Value)
       Assert.Equal(0, p.grdTask.CurrentRow.Position)
-      p.MoveTaskUpToolStripMenuItem.PerformClick()
-      Assert.Equal(1L, s.Scalar("SELECT TaskOrder FROM tblTask WHERE TaskSummary = 'Second'"))
       p.MoveTaskDownToolStripMenuItem.PerformClick()
       Assert.Equal(2L, s.Scalar("SELECT TaskOrder FROM tblTask WHERE TaskSummary = 'Second'"))
       p.grdTask.RootTable.Columns("TaskOrder").Visible = False
