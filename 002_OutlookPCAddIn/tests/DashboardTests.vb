@@ -27,6 +27,7 @@ Public Class DashboardTests
     Return CInt(s.Scalar("INSERT INTO tblProject (ProjectShortName, ProjectLongName, ParentProjectID, NodeIndex, DateCreated) VALUES ('" & name & "', '', " & parent & ", " & index & ", datetime('now', 'localtime')); SELECT last_insert_rowid()"))
   End Function
 
+  ''' <summary>The tree node of a project.</summary>
   Private Shared Function Node(d As frmProjectOverview, id As Integer) As TreeNode
     Return d.tvwProject.Nodes.Find(CStr(id), True)(0)
   End Function
@@ -47,6 +48,61 @@ Public Class DashboardTests
     Next
     Return Nothing
   End Function
+
+  ''' <summary>Raises a drag event of the tree as WinForms does, with the mouse over the given node.</summary>
+  Private Shared Sub RaiseDrag(tree As TreeView, handler As String, dragged As TreeNode, over As TreeNode)
+    Dim b = over.Bounds
+    Dim p = tree.PointToScreen(New Drawing.Point(b.Left + b.Width \ 2, b.Top + b.Height \ 2))
+    Dim e As New DragEventArgs(New DataObject(dragged), 1, p.X, p.Y, DragDropEffects.Copy Or DragDropEffects.Move, DragDropEffects.None)
+    GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tree, {e})
+  End Sub
+
+  ''' <summary>Queues the answer for the next file or folder dialog: it picks the given path (a file
+  ''' dialog: typed into its file name box, then Open).</summary>
+  Private Shared Sub AnswerPath(s As AddinSession, path As String)
+    s.Answer(Of Form)(Sub(g)
+                        Dim dialog = g.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(g)
+                        If TypeOf dialog Is FolderBrowserDialog Then
+                          CType(dialog, FolderBrowserDialog).SelectedPath = path
+                          g.DialogResult = DialogResult.OK
+                        Else
+                          g.Controls.OfType(Of ComboBox)().Single(Function(c) c.Text = "").Text = path
+                          g.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Open").PerformClick()
+                        End If
+                      End Sub)
+  End Sub
+
+  ''' <summary>Begins behind the check in the Professional edition, logged in as the given user.</summary>
+  Private Shared Sub LogInProfessional(userID As String, owner As Boolean)
+    gbIsProfessionalVersion = True
+    gbIsDBOwner = owner
+    OutlookPCAddIn.My.Settings.ProUserID = userID
+  End Sub
+
+  ''' <summary>Resets the globals and settings the Professional login sets.</summary>
+  Private Shared Sub LogOut()
+    gbIsProfessionalVersion = False
+    gbIsDBOwner = False
+    gsUserName = ""
+    OutlookPCAddIn.My.Settings.ProUserID = ""
+    OutlookPCAddIn.My.Settings.ProUserPwd = ""
+  End Sub
+
+  ''' <summary>Clicks a button as the mouse does: the focus moves to it first.</summary>
+  Private Shared Sub Click(button As Button)
+    button.Select()
+    AddinSession.Pump()
+    button.PerformClick()
+  End Sub
+
+  ''' <summary>Types a value into a grid cell as a user does (a drop-down: picks the item).</summary>
+  Private Shared Sub Type(grid As Janus.Windows.GridEX.GridEX, row As Integer, column As String, value As String)
+    Dim v = CType(grid.Controls(0), DataGridView)
+    v.CurrentCell = v.Rows(row).Cells(column)
+    v.BeginEdit(True)
+    If TypeOf v.EditingControl Is ComboBox Then CType(v.EditingControl, ComboBox).SelectedItem = value Else v.EditingControl.Text = value
+    v.EndEdit()
+  End Sub
 
   <Fact>
   Public Sub C0_RefusedLicenceOpensTheDashboardWithTreeAndToolbarDisabled()
@@ -280,14 +336,6 @@ Public Class DashboardTests
     End Using
   End Sub
 
-  ''' <summary>Raises a drag event of the tree as WinForms does, with the mouse over the given node.</summary>
-  Private Shared Sub RaiseDrag(tree As TreeView, handler As String, dragged As TreeNode, over As TreeNode)
-    Dim b = over.Bounds
-    Dim p = tree.PointToScreen(New Drawing.Point(b.Left + b.Width \ 2, b.Top + b.Height \ 2))
-    Dim e As New DragEventArgs(New DataObject(dragged), 1, p.X, p.Y, DragDropEffects.Copy Or DragDropEffects.Move, DragDropEffects.None)
-    GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tree, {e})
-  End Sub
-
   <Fact>
   Public Sub C10_DraggingAProjectOntoAnotherPutsItBeforeThatOne()
     Using s As New AddinSession()
@@ -342,30 +390,13 @@ Public Class DashboardTests
     End Using
   End Sub
 
-  ''' <summary>Queues the answer for the next file or folder dialog: it picks the given path (a file
-  ''' dialog: typed into its file name box, then Open).</summary>
-  Private Shared Sub AnswerPath(s As AddinSession, path As String)
-    s.Answer(Of Form)(Sub(g)
-                        Dim dialog = g.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(g)
-                        If TypeOf dialog Is FolderBrowserDialog Then
-                          CType(dialog, FolderBrowserDialog).SelectedPath = path
-                          g.DialogResult = DialogResult.OK
-                        Else
-                          g.Controls.OfType(Of ComboBox)().Single(Function(c) c.Text = "").Text = path
-                          g.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Open").PerformClick()
-                        End If
-                      End Sub)
-  End Sub
-
   <Fact>
   Public Sub C13_DatabasePropertiesSetTheFileFolderAndTheOwner()
     Using s As New AddinSession()
       s.Scalar("INSERT INTO tblUsers (UserID, UserName, IsDBOwner) VALUES ('boss', 'The Boss', 1), ('ann', 'Ann', 0)")
       Dim d = OpenBehindCheck(s)
       Try
-        gbIsProfessionalVersion = True
-        gbIsDBOwner = True
-        OutlookPCAddIn.My.Settings.ProUserID = "boss"
+        LogInProfessional("boss", True)
         Dim folder = Path.GetTempPath().TrimEnd("/"c)
         Dim location As String = Nothing
         s.Answer(Of frmDatabaseProperties)(Sub(f) f.BeginInvoke(New Action(Sub()
@@ -383,10 +414,7 @@ Public Class DashboardTests
         Assert.Equal("Connected as: The Boss", d.ToolStripStatusLabel1.Text)
         Assert.False(d.UsersToolStripMenuItem.Enabled)
       Finally
-        gbIsProfessionalVersion = False
-        gbIsDBOwner = False
-        gsUserName = ""
-        OutlookPCAddIn.My.Settings.ProUserID = ""
+        LogOut()
         OutlookPCAddIn.My.Settings.FileStorageFolder = ""
       End Try
     End Using
@@ -413,21 +441,6 @@ Public Class DashboardTests
         Directory.Delete(folder)
       End Try
     End Using
-  End Sub
-
-  ''' <summary>Begins behind the check in the Professional edition, logged in as the given user.</summary>
-  Private Shared Sub LogInProfessional(userID As String, owner As Boolean)
-    gbIsProfessionalVersion = True
-    gbIsDBOwner = owner
-    OutlookPCAddIn.My.Settings.ProUserID = userID
-  End Sub
-
-  Private Shared Sub LogOut()
-    gbIsProfessionalVersion = False
-    gbIsDBOwner = False
-    gsUserName = ""
-    OutlookPCAddIn.My.Settings.ProUserID = ""
-    OutlookPCAddIn.My.Settings.ProUserPwd = ""
   End Sub
 
   <Fact>
@@ -507,21 +520,6 @@ Public Class DashboardTests
       Assert.Equal(CStr(a), d.tvwProject.SelectedNode.Name)
       Assert.Equal(a, CType(d.uiPanel2Container.Controls(0), frmProject).iProjectID)
     End Using
-  End Sub
-  ''' <summary>Types a value into a grid cell as a user does (a drop-down: picks the item).</summary>
-  Private Shared Sub Type(grid As Janus.Windows.GridEX.GridEX, row As Integer, column As String, value As String)
-    Dim v = CType(grid.Controls(0), DataGridView)
-    v.CurrentCell = v.Rows(row).Cells(column)
-    v.BeginEdit(True)
-    If TypeOf v.EditingControl Is ComboBox Then CType(v.EditingControl, ComboBox).SelectedItem = value Else v.EditingControl.Text = value
-    v.EndEdit()
-  End Sub
-
-  ''' <summary>Clicks a button as the mouse does: the focus moves to it first.</summary>
-  Private Shared Sub Click(button As Button)
-    button.Select()
-    AddinSession.Pump()
-    button.PerformClick()
   End Sub
 
   <Fact>
