@@ -148,7 +148,7 @@ Public Class ProjectWindowTests
   End Function
 
   <Fact>
-  Public Sub D3_ProjectUserAccessIsSavedWithTheProject()
+  Public Sub D3_ProjectUserAccessIsSavedAndTimeEntriesGetTheUser()
     Using s As New AddinSession()
       ModHelper.gbIsProfessionalVersion = True
       ModHelper.gbIsDBOwner = True
@@ -164,9 +164,10 @@ Public Class ProjectWindowTests
         Dim dgv = CType(p.grdUsers.Controls(0), DataGridView)
         dgv.CurrentCell = dgv.Rows(tom).Cells(1)
         dgv.CurrentCell.Value = True
-        p.txtLongDesc.Text = "Quay walls"
+        TypeCell(p.grdTime, 0, "CategoryID", "WORK")
         Dashboard(p).SaveToolStripButton.PerformClick()
         Assert.Empty(s.Messages)
+        Assert.Equal("sam", s.Scalar("SELECT UserID FROM tblProjectTime"))
         Assert.Equal("sam=0,tom=1", s.Scalar("SELECT group_concat(UserID || '=' || CanAccess) FROM (SELECT * FROM tblProjectUsers WHERE ProjectID = " & id & " ORDER BY UserID)"))
       Finally
         ModHelper.gbIsProfessionalVersion = False
@@ -711,6 +712,84 @@ Public Class ProjectWindowTests
       Assert.Equal("Kick-off for the Harbour project", mail.txtSubject.Text)
       Assert.Equal("Harbour", mail.txtProject.Text)
       Assert.Equal(1, s.Messages.Count)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub PanelsRefuseToDeleteDoNotDeleteItemsAndToMoveIntoTheRoot()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1),
+                OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 2))
+      For Each kind In {"Contact", "File", "Task", "Appointment"}
+        s.Scalar("INSERT INTO tbl" & kind & "Tag (" & kind & "ID, TagID) SELECT " & kind & "ID, 'DoNotDelete' FROM tbl" & kind)
+      Next
+      Dim p = OpenProject(s, id)
+      For Each item In {p.DeleteToolStripMenuItem3, p.DeleteToolStripMenuItem2, p.DeleteToolStripMenuItem1, p.ToolStripMenuItem10}
+        s.AnswerMessage("Are you sure", DialogResult.Yes)
+        If item Is p.ToolStripMenuItem10 Then p.schAppointment.SelectedAppointments.Add(p.schAppointment.Appointments(0))
+        item.PerformClick()
+      Next
+      AnswerMoveTo(s, 0)
+      p.MoveToProjectToolStripMenuItem.PerformClick()
+      Assert.Equal({"You cannot delete this Contact because it has a 'DoNotDelete' tag.",
+                    "You cannot delete this File because it has a 'DoNotDelete' tag.",
+                    "You cannot delete this Task because it has a 'DoNotDelete' tag.",
+                    "You cannot delete this Appointment because it has a 'DoNotDelete' tag.",
+                    "You cannot move this Email to the ""Current Projects"" project"}, s.Messages.Where(Function(m) Not m.StartsWith("Are you sure")))
+      Assert.Equal(5L, s.Scalar("SELECT (SELECT COUNT(*) FROM tblContact) + (SELECT COUNT(*) FROM tblFile) + (SELECT COUNT(*) FROM tblTask) + (SELECT COUNT(*) FROM tblAppointment) + (SELECT COUNT(*) FROM tblEmail WHERE ProjectID = " & id & ")"))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub SaveRollsBackTheWholeProjectWhenATimeEntryHasNoCategory()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      Dim p = OpenProject(s, id)
+      p.txtProjectName.Text = "Harbour 2"
+      p.lstAvailableTags.SelectedItem = "DoNotDelete"
+      p.btnAddItem.PerformClick()
+      TypeCell(p.grdTime, 0, "Description", "Site visit")
+      p.grdTime.UpdateData()
+      Dashboard(p).SaveToolStripButton.PerformClick()
+      Assert.Contains("You must select a valid Category!", s.Messages.Single())
+      Assert.True(Dashboard(p).SaveToolStripButton.Enabled)
+      Assert.Equal("Harbour", s.Scalar("SELECT ProjectShortName FROM tblProject"))
+      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblProjectTag"))
+      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblProjectTime"))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub DetailWindowsAskToSaveChangesWhenClosed()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderSentMail, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1),
+                OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1))
+      Dim p = OpenProject(s, id)
+      p.OpenToolStripMenuItem.PerformClick()
+      p.OpenToolStripMenuItem3.PerformClick()
+      p.OpenToolStripMenuItem1.PerformClick()
+      Dim mail = AddinSession.OpenForms(Of frmEmail)().Single()
+      Dim contact = AddinSession.OpenForms(Of frmContact)().Single()
+      Dim task = AddinSession.OpenForms(Of frmTask)().Single()
+      mail.txtLongFileDesc.Text = "Reply sent"
+      s.AnswerMessage("save your changes", DialogResult.Yes)
+      mail.Close()
+      contact.txtLongFileDesc.Text = "Kept open"
+      s.AnswerMessage("save your changes", DialogResult.Cancel)
+      contact.Close()
+      task.txtLongFileDesc.Text = "Not saved"
+      s.AnswerMessage("save your changes", DialogResult.No)
+      task.Close()
+      Assert.Equal(3, s.Messages.Count)
+      Assert.True(mail.IsDisposed)
+      Assert.Equal("Reply sent", s.Scalar("SELECT EmailDesc FROM tblEmail"))
+      Assert.False(contact.IsDisposed)
+      Assert.Equal(1, s.Addin.ContactForms.Count)
+      Assert.True(task.IsDisposed)
+      Assert.Equal(0, s.Addin.TaskForms.Count)
+      Assert.Equal("Send the budget draft", s.Scalar("SELECT TaskDesc FROM tblTask"))
     End Using
   End Sub
 
