@@ -32,6 +32,10 @@ Public Class ProjectWindowTests
     Return s.Outlook.GetNamespace("MAPI").GetDefaultFolder(kind)
   End Function
 
+  Private Shared Function OutlookItem(s As AddinSession, folderKind As Outlook.OlDefaultFolders, index As Integer) As Object
+    Return Folder(s, folderKind).Items.Item(index)
+  End Function
+
   ''' <summary>Opens the dashboard as the program does, begins behind the refused licence (tree and
   ''' toolbar enabled as a valid key leaves them) and selects the project; returns its window.</summary>
   Private Shared Function OpenProject(s As AddinSession, projectID As Integer) As frmProject
@@ -45,6 +49,10 @@ Public Class ProjectWindowTests
     d.tvwProject.SelectedNode = d.tvwProject.Nodes.Find(projectID.ToString, True)(0)
     AddinSession.Pump()
     Return CType(d.uiPanel2Container.Controls(0), frmProject)
+  End Function
+
+  Private Shared Function Dashboard(p As frmProject) As frmProjectOverview
+    Return p.MyParentForm
   End Function
 
   ''' <summary>Types a value into a cell of the grid as the user does (a drop-down: picks the item);
@@ -63,9 +71,61 @@ Public Class ProjectWindowTests
     AddinSession.Pump(1)
   End Sub
 
-  Private Shared Function Dashboard(p As frmProject) As frmProjectOverview
-    Return p.MyParentForm
+  ''' <summary>Double-clicks a control (raises its DoubleClick as the mouse would).</summary>
+  Private Shared Sub DoubleClick(c As Control)
+    GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    AddinSession.Pump(1)
+  End Sub
+
+  ''' <summary>Queues the choice of the target project in frmSelectProjectToMove.</summary>
+  Private Shared Sub AnswerMoveTo(s As AddinSession, projectID As Integer)
+    s.Answer(Of frmSelectProjectToMove)(Sub(f)
+                                          f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(projectID.ToString, True)(0)
+                                          f.OK_Button.PerformClick()
+                                        End Sub)
+  End Sub
+
+  ''' <summary>Queues the answer for the next file dialog (Mono's save/open dialog): types the path
+  ''' into its file-name box and presses its accept button.</summary>
+  Private Shared Sub AnswerFileDialog(s As AddinSession, path As String)
+    s.Answer(Of Form)(Sub(d)
+                        d.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                        d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                      End Sub)
+  End Sub
+
+  ''' <summary>A path as the Windows shell hands it over (backslashes; MONO_IOMAP maps them).</summary>
+  Private Shared Function WindowsPath(path As String) As String
+    Return path.Replace("/", "\")
   End Function
+
+  Private Shared Function RaiseDrop(target As Control, ParamArray files() As String) As DragEventArgs
+    Dim data As New DataObject(DataFormats.FileDrop, files)
+    Dim e As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy Or DragDropEffects.Link, DragDropEffects.None)
+    GetType(Control).GetMethod("OnDragEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
+    If e.Effect = DragDropEffects.Copy Then GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
+    Return e
+  End Function
+
+  ''' <summary>Clicks a button of an old-style ToolBar (raises its ButtonClick).</summary>
+  Private Shared Sub ClickToolBar(form As Control, index As Integer)
+    Dim bar = CType(form.Controls.Find("toolBar1", True).Single(), ToolBar)
+    GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(bar, {New ToolBarButtonClickEventArgs(bar.Buttons(index))})
+  End Sub
+
+  ''' <summary>Double-clicks the schedule where the appointment is drawn: tries the points of a
+  ''' grid over the painted schedule until its AppointmentDoubleClick opens something.</summary>
+  Private Shared Sub DoubleClickAppointment(sch As Janus.Windows.Schedule.Schedule, opened As Func(Of Boolean))
+    AddinSession.Pump()
+    sch.Refresh()
+    Dim onDoubleClick = GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+    For x = 0 To sch.Width Step 8
+      For y = 0 To sch.Height Step 4
+        onDoubleClick.Invoke(sch, {New MouseEventArgs(MouseButtons.Left, 2, x, y, 0)})
+        If opened() Then Return
+      Next
+    Next
+  End Sub
 
   <Fact>
   Public Sub D1_ProjectInformationIsSavedWithTheDashboardsSave()
@@ -89,7 +149,7 @@ Public Class ProjectWindowTests
       p.lstSelectedTags.SelectedItem = "DoNotDelete"
       p.btnRemoveitem.PerformClick()
       Assert.Equal({"Customer"}, p.lstSelectedTags.Items.Cast(Of String)())
-      p.picGreen.GetType().GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p.picGreen, {EventArgs.Empty})
+      DoubleClick(p.picGreen)
       Assert.True(p.picYellow.Visible)
       Dashboard(p).SaveToolStripButton.PerformClick()
       Assert.Empty(s.Messages)
@@ -113,6 +173,9 @@ Public Class ProjectWindowTests
       TypeCell(p.grdTime, 0, "Duration", "2.5")
       TypeCell(p.grdTime, 0, "ActionDate", "3/4/2024")
       p.grdTime.UpdateData()
+      p.grdTime.Col = 0
+      GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p.grdTime, {New KeyEventArgs(Keys.Enter)})
+      Assert.Equal(1, p.grdTime.Col)
       TypeCell(p.grdTime, 1, "Description", "Planning")
       TypeCell(p.grdTime, 1, "CategoryID", "WORK")
       p.grdTime.UpdateData()
@@ -128,24 +191,6 @@ Public Class ProjectWindowTests
       Assert.Equal("Site visit|3.0", s.Scalar("SELECT group_concat(Description || '|' || Duration) FROM tblProjectTime"))
     End Using
   End Sub
-
-  ''' <summary>Double-clicks a control (raises its DoubleClick as the mouse would).</summary>
-  Private Shared Sub DoubleClick(c As Control)
-    GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-    AddinSession.Pump(1)
-  End Sub
-
-  ''' <summary>Queues the choice of the target project in frmSelectProjectToMove.</summary>
-  Private Shared Sub AnswerMoveTo(s As AddinSession, projectID As Integer)
-    s.Answer(Of frmSelectProjectToMove)(Sub(f)
-                                          f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(projectID.ToString, True)(0)
-                                          f.OK_Button.PerformClick()
-                                        End Sub)
-  End Sub
-
-  Private Shared Function OutlookItem(s As AddinSession, folderKind As Outlook.OlDefaultFolders, index As Integer) As Object
-    Return Folder(s, folderKind).Items.Item(index)
-  End Function
 
   <Fact>
   Public Sub D3_ProjectUserAccessIsSavedAndTimeEntriesGetTheUser()
@@ -217,33 +262,6 @@ Public Class ProjectWindowTests
   End Sub
 
   <Fact>
-  Public Sub E1_EmailWindowShowsTheStoredEmailAndSavesNotesImportanceAndTags()
-    Using s As New AddinSession()
-      Dim id = NewProject("Harbour")
-      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1))
-      Dim p = OpenProject(s, id)
-      p.OpenToolStripMenuItem.PerformClick()
-      Dim f = AddinSession.OpenForms(Of frmEmail)().Single()
-      Assert.Equal("Anna Berg", f.txtFrom.Text)
-      Assert.Contains("tom@example.com", f.txtTo.Text)
-      Assert.Contains("the agenda is attached", f.rtbBody.Text)
-      Assert.Equal("Harbour", f.txtProject.Text)
-      f.txtLongFileDesc.Text = "Agenda for Monday"
-      f.cmbImportance.SelectedValue = "High"
-      f.lstAvailableTags.SelectedItem = "DoNotDelete"
-      f.btnAddItem.PerformClick()
-      f.cmdViewEmail.PerformClick()
-      Assert.Equal("Kick-off for the Harbour project", CType(s.Outlook.ActiveInspector().CurrentItem, Outlook.MailItem).Subject)
-      f.OK_Button.PerformClick()
-      Assert.Empty(s.Messages)
-      Assert.True(f.IsDisposed)
-      Assert.Equal("Agenda for Monday|High", s.Scalar("SELECT EmailDesc || '|' || ImportanceID FROM tblEmail"))
-      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblEmailTag"))
-      Assert.Equal("High", p.grdEmail.GetRow(0).Cells("ImportanceID").Value)
-    End Using
-  End Sub
-
-  <Fact>
   Public Sub D5_ContactsPanelOpensSendsEmailMovesAndDeletesContacts()
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
@@ -276,53 +294,6 @@ Public Class ProjectWindowTests
       Assert.Empty(s.Messages.Where(Function(m) m.Contains("error")))
     End Using
   End Sub
-
-  <Fact>
-  Public Sub E2_ContactWindowShowsTheStoredContactAndSavesNotesImportanceAndTags()
-    Using s As New AddinSession()
-      Dim id = NewProject("Harbour")
-      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1))
-      Dim p = OpenProject(s, id)
-      p.OpenToolStripMenuItem3.PerformClick()
-      Dim f = AddinSession.OpenForms(Of frmContact)().Single()
-      Assert.Equal("Anna", f.txtFirstName.Text)
-      Assert.Equal("Harbour", f.txtProject.Text)
-      f.txtLongFileDesc.Text = "Harbour Ltd project lead"
-      f.cmbImportance.SelectedValue = "Urgent"
-      f.lstAvailableTags.SelectedItem = "DoNotDelete"
-      DoubleClick(f.lstAvailableTags)
-      f.cmdViewContact.PerformClick()
-      Assert.Equal("Berg", CType(s.Outlook.ActiveInspector().CurrentItem, Outlook.ContactItem).LastName)
-      f.OK_Button.PerformClick()
-      Assert.Empty(s.Messages)
-      Assert.True(f.IsDisposed)
-      Assert.Equal("Harbour Ltd project lead|Urgent", s.Scalar("SELECT ContactDesc || '|' || ImportanceID FROM tblContact"))
-      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblContactTag"))
-      Assert.Equal("Urgent", p.grdContacts.GetRow(0).Cells("ImportanceID").Value)
-    End Using
-  End Sub
-
-  ''' <summary>Queues the answer for the next file dialog (Mono's save/open dialog): types the path
-  ''' into its file-name box and presses its accept button.</summary>
-  Private Shared Sub AnswerFileDialog(s As AddinSession, path As String)
-    s.Answer(Of Form)(Sub(d)
-                        d.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-                        d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
-                      End Sub)
-  End Sub
-
-  ''' <summary>A path as the Windows shell hands it over (backslashes; MONO_IOMAP maps them).</summary>
-  Private Shared Function WindowsPath(path As String) As String
-    Return path.Replace("/", "\")
-  End Function
-
-  Private Shared Function RaiseDrop(target As Control, ParamArray files() As String) As DragEventArgs
-    Dim data As New DataObject(DataFormats.FileDrop, files)
-    Dim e As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy Or DragDropEffects.Link, DragDropEffects.None)
-    GetType(Control).GetMethod("OnDragEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
-    If e.Effect = DragDropEffects.Copy Then GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
-    Return e
-  End Function
 
   <Fact>
   Public Sub D6_FilesPanelOpensNewDoubleClickMovesDeletesAndTakesDroppedFiles()
@@ -392,52 +363,6 @@ Public Class ProjectWindowTests
   End Sub
 
   <Fact>
-  Public Sub E3_FileWindowAddsGetsAndDeletesVersionsAndSaves()
-    Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "opc-file-" & Guid.NewGuid().ToString("N"))).FullName
-    Dim plan = Path.Combine(folder, "plan.txt")
-    File.WriteAllText(plan, "Quay wall plan")
-    Using s As New AddinSession()
-      Dim id = NewProject("Harbour")
-      Dim p = OpenProject(s, id)
-      p.NewStripMenuItem.PerformClick()
-      Dim f = AddinSession.OpenForms(Of frmFile)().Single()
-      s.Answer(Of frmSelectFileToAdd)(Sub(d)
-                                        d.txtFileName.Text = WindowsPath(plan)
-                                        d.txtShortFileDesc.Text = "First draft"
-                                        d.BeginInvoke(New Action(AddressOf d.OK_Button.PerformClick))
-                                      End Sub)
-      f.cmdAddFile.PerformClick()
-      Assert.Equal("plan.txt", f.txtFileName.Text)
-      s.Answer(Of frmSelectFileToAdd)(Sub(d)
-                                        d.txtFileName.Text = WindowsPath(plan)
-                                        d.radLinkFile.Checked = True
-                                        d.BeginInvoke(New Action(AddressOf d.OK_Button.PerformClick))
-                                      End Sub)
-      f.cmdAddFile.PerformClick()
-      Assert.Equal(2, f.grdDetails.RowCount)
-      f.grdDetails.MoveTo(f.grdDetails.GetRow(1))
-      s.AnswerMessage("delete this file", DialogResult.Yes)
-      f.cmdDelete.PerformClick()
-      Assert.Equal(1, f.grdDetails.RowCount)
-      f.grdDetails.MoveTo(f.grdDetails.GetRow(0))
-      AnswerFileDialog(s, Path.Combine(folder, "copy.txt"))
-      f.cmdGetFile.PerformClick()
-      Assert.Equal("Quay wall plan", File.ReadAllText(Path.Combine(folder, "copy.txt")))
-      f.txtLongFileDesc.Text = "Drawings for the quay"
-      f.cmbImportance.SelectedValue = "High"
-      f.lstAvailableTags.SelectedItem = "DoNotDelete"
-      f.btnAddItem.PerformClick()
-      f.OK_Button.PerformClick()
-      Assert.True(f.IsDisposed)
-      Assert.Equal({"The file has been successfully added", "The file has been successfully added", "Are you sure you want to delete this file?", "The file was written successfully!"}, s.Messages)
-      Assert.Equal("plan.txt|Drawings for the quay|High|" & id, s.Scalar("SELECT FileName || '|' || LongDesc || '|' || ImportanceID || '|' || ProjectID FROM tblFile"))
-      Assert.Equal("First draft|0", s.Scalar("SELECT group_concat(ShortDesc || '|' || FileStorageType) FROM tblFileDetail"))
-      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblFileTag"))
-      Assert.Equal(1, p.grdFiles.RowCount)
-    End Using
-  End Sub
-
-  <Fact>
   Public Sub D7_TasksPanelOpensLoadsPredefinedTasksEditsDoneMovesAndDeletes()
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
@@ -486,57 +411,6 @@ Public Class ProjectWindowTests
       Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblTask WHERE TaskSummary = 'Plan'"))
       Assert.Empty(s.Messages.Where(Function(m) m.Contains("error")))
     End Using
-  End Sub
-
-  <Fact>
-  Public Sub E4_TaskWindowRefusesDueBeforeStartAndSavesToTheDatabaseAndOutlook()
-    Using s As New AddinSession()
-      Dim id = NewProject("Harbour")
-      Dim budget = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), Outlook.TaskItem)
-      FileItems(s, id, budget)
-      Dim p = OpenProject(s, id)
-      p.OpenToolStripMenuItem1.PerformClick()
-      Dim f = AddinSession.OpenForms(Of frmTask)().Single()
-      Assert.Equal(#3/12/2024#, f.dtpDueDate.Value.Date)
-      f.txtLongFileDesc.Text = "Rough numbers first"
-      f.cmbImportance.SelectedValue = "Urgent"
-      f.chkCompleted.Checked = True
-      f.lstAvailableTags.SelectedItem = "DoNotDelete"
-      f.btnAddItem.PerformClick()
-      f.dtpDueDate.Value = #3/1/2024#
-      f.OK_Button.PerformClick()
-      Assert.Equal({"The Due Date cannot be before the Start Date!"}, s.Messages)
-      Assert.False(f.IsDisposed)
-      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblTaskTag"))
-      f.dtpDueDate.Value = #3/20/2024#
-      f.OK_Button.PerformClick()
-      Assert.True(f.IsDisposed)
-      Assert.Equal("Rough numbers first|Urgent|1|2024-03-20", s.Scalar("SELECT TaskDesc || '|' || ImportanceID || '|' || HasBeenCompleted || '|' || substr(TaskDueDate, 1, 10) FROM tblTask"))
-      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblTaskTag"))
-      Assert.True(budget.Complete)
-      Assert.Equal(#3/20/2024#, budget.DueDate.Date)
-      Assert.Equal("Urgent", p.grdTask.GetRow(0).Cells("ImportanceID").Value)
-    End Using
-  End Sub
-
-  ''' <summary>Clicks a button of an old-style ToolBar (raises its ButtonClick).</summary>
-  Private Shared Sub ClickToolBar(form As Control, index As Integer)
-    Dim bar = CType(form.Controls.Find("toolBar1", True).Single(), ToolBar)
-    GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(bar, {New ToolBarButtonClickEventArgs(bar.Buttons(index))})
-  End Sub
-
-  ''' <summary>Double-clicks the schedule where the appointment is drawn: tries the points of a
-  ''' grid over the painted schedule until its AppointmentDoubleClick opens something.</summary>
-  Private Shared Sub DoubleClickAppointment(sch As Janus.Windows.Schedule.Schedule, opened As Func(Of Boolean))
-    AddinSession.Pump()
-    sch.Refresh()
-    Dim onDoubleClick = GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-    For x = 0 To sch.Width Step 8
-      For y = 0 To sch.Height Step 4
-        onDoubleClick.Invoke(sch, {New MouseEventArgs(MouseButtons.Left, 2, x, y, 0)})
-        If opened() Then Return
-      Next
-    Next
   End Sub
 
   <Fact>
@@ -656,6 +530,135 @@ Public Class ProjectWindowTests
       OutlookPCAddIn.My.Settings.MiddlePanelheight = 0.3
       OutlookPCAddIn.My.Settings.CurrentProjectTab = 0
     End Try
+  End Sub
+
+  <Fact>
+  Public Sub E1_EmailWindowShowsTheStoredEmailAndSavesNotesImportanceAndTags()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1))
+      Dim p = OpenProject(s, id)
+      p.OpenToolStripMenuItem.PerformClick()
+      Dim f = AddinSession.OpenForms(Of frmEmail)().Single()
+      Assert.Equal("Anna Berg", f.txtFrom.Text)
+      Assert.Contains("tom@example.com", f.txtTo.Text)
+      Assert.Contains("the agenda is attached", f.rtbBody.Text)
+      Assert.Equal("Harbour", f.txtProject.Text)
+      f.txtLongFileDesc.Text = "Agenda for Monday"
+      f.cmbImportance.SelectedValue = "High"
+      f.lstAvailableTags.SelectedItem = "DoNotDelete"
+      f.btnAddItem.PerformClick()
+      f.cmdViewEmail.PerformClick()
+      Assert.Equal("Kick-off for the Harbour project", CType(s.Outlook.ActiveInspector().CurrentItem, Outlook.MailItem).Subject)
+      f.OK_Button.PerformClick()
+      Assert.Empty(s.Messages)
+      Assert.True(f.IsDisposed)
+      Assert.Equal("Agenda for Monday|High", s.Scalar("SELECT EmailDesc || '|' || ImportanceID FROM tblEmail"))
+      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblEmailTag"))
+      Assert.Equal("High", p.grdEmail.GetRow(0).Cells("ImportanceID").Value)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub E2_ContactWindowShowsTheStoredContactAndSavesNotesImportanceAndTags()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1))
+      Dim p = OpenProject(s, id)
+      p.OpenToolStripMenuItem3.PerformClick()
+      Dim f = AddinSession.OpenForms(Of frmContact)().Single()
+      Assert.Equal("Anna", f.txtFirstName.Text)
+      Assert.Equal("Harbour", f.txtProject.Text)
+      f.txtLongFileDesc.Text = "Harbour Ltd project lead"
+      f.cmbImportance.SelectedValue = "Urgent"
+      f.lstAvailableTags.SelectedItem = "DoNotDelete"
+      DoubleClick(f.lstAvailableTags)
+      f.cmdViewContact.PerformClick()
+      Assert.Equal("Berg", CType(s.Outlook.ActiveInspector().CurrentItem, Outlook.ContactItem).LastName)
+      f.OK_Button.PerformClick()
+      Assert.Empty(s.Messages)
+      Assert.True(f.IsDisposed)
+      Assert.Equal("Harbour Ltd project lead|Urgent", s.Scalar("SELECT ContactDesc || '|' || ImportanceID FROM tblContact"))
+      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblContactTag"))
+      Assert.Equal("Urgent", p.grdContacts.GetRow(0).Cells("ImportanceID").Value)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub E3_FileWindowAddsGetsAndDeletesVersionsAndSaves()
+    Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "opc-file-" & Guid.NewGuid().ToString("N"))).FullName
+    Dim plan = Path.Combine(folder, "plan.txt")
+    File.WriteAllText(plan, "Quay wall plan")
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      Dim p = OpenProject(s, id)
+      p.NewStripMenuItem.PerformClick()
+      Dim f = AddinSession.OpenForms(Of frmFile)().Single()
+      s.Answer(Of frmSelectFileToAdd)(Sub(d)
+                                        d.txtFileName.Text = WindowsPath(plan)
+                                        d.txtShortFileDesc.Text = "First draft"
+                                        d.BeginInvoke(New Action(AddressOf d.OK_Button.PerformClick))
+                                      End Sub)
+      f.cmdAddFile.PerformClick()
+      Assert.Equal("plan.txt", f.txtFileName.Text)
+      s.Answer(Of frmSelectFileToAdd)(Sub(d)
+                                        d.txtFileName.Text = WindowsPath(plan)
+                                        d.radLinkFile.Checked = True
+                                        d.BeginInvoke(New Action(AddressOf d.OK_Button.PerformClick))
+                                      End Sub)
+      f.cmdAddFile.PerformClick()
+      Assert.Equal(2, f.grdDetails.RowCount)
+      f.grdDetails.MoveTo(f.grdDetails.GetRow(1))
+      s.AnswerMessage("delete this file", DialogResult.Yes)
+      f.cmdDelete.PerformClick()
+      Assert.Equal(1, f.grdDetails.RowCount)
+      f.grdDetails.MoveTo(f.grdDetails.GetRow(0))
+      AnswerFileDialog(s, Path.Combine(folder, "copy.txt"))
+      f.cmdGetFile.PerformClick()
+      Assert.Equal("Quay wall plan", File.ReadAllText(Path.Combine(folder, "copy.txt")))
+      f.txtLongFileDesc.Text = "Drawings for the quay"
+      f.cmbImportance.SelectedValue = "High"
+      f.lstAvailableTags.SelectedItem = "DoNotDelete"
+      f.btnAddItem.PerformClick()
+      f.OK_Button.PerformClick()
+      Assert.True(f.IsDisposed)
+      Assert.Equal({"The file has been successfully added", "The file has been successfully added", "Are you sure you want to delete this file?", "The file was written successfully!"}, s.Messages)
+      Assert.Equal("plan.txt|Drawings for the quay|High|" & id, s.Scalar("SELECT FileName || '|' || LongDesc || '|' || ImportanceID || '|' || ProjectID FROM tblFile"))
+      Assert.Equal("First draft|0", s.Scalar("SELECT group_concat(ShortDesc || '|' || FileStorageType) FROM tblFileDetail"))
+      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblFileTag"))
+      Assert.Equal(1, p.grdFiles.RowCount)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub E4_TaskWindowRefusesDueBeforeStartAndSavesToTheDatabaseAndOutlook()
+    Using s As New AddinSession()
+      Dim id = NewProject("Harbour")
+      Dim budget = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), Outlook.TaskItem)
+      FileItems(s, id, budget)
+      Dim p = OpenProject(s, id)
+      p.OpenToolStripMenuItem1.PerformClick()
+      Dim f = AddinSession.OpenForms(Of frmTask)().Single()
+      Assert.Equal(#3/12/2024#, f.dtpDueDate.Value.Date)
+      f.txtLongFileDesc.Text = "Rough numbers first"
+      f.cmbImportance.SelectedValue = "Urgent"
+      f.chkCompleted.Checked = True
+      f.lstAvailableTags.SelectedItem = "DoNotDelete"
+      f.btnAddItem.PerformClick()
+      f.dtpDueDate.Value = #3/1/2024#
+      f.OK_Button.PerformClick()
+      Assert.Equal({"The Due Date cannot be before the Start Date!"}, s.Messages)
+      Assert.False(f.IsDisposed)
+      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblTaskTag"))
+      f.dtpDueDate.Value = #3/20/2024#
+      f.OK_Button.PerformClick()
+      Assert.True(f.IsDisposed)
+      Assert.Equal("Rough numbers first|Urgent|1|2024-03-20", s.Scalar("SELECT TaskDesc || '|' || ImportanceID || '|' || HasBeenCompleted || '|' || substr(TaskDueDate, 1, 10) FROM tblTask"))
+      Assert.Equal("DoNotDelete", s.Scalar("SELECT TagID FROM tblTaskTag"))
+      Assert.True(budget.Complete)
+      Assert.Equal(#3/20/2024#, budget.DueDate.Date)
+      Assert.Equal("Urgent", p.grdTask.GetRow(0).Cells("ImportanceID").Value)
+    End Using
   End Sub
 
   <Fact>
