@@ -999,7 +999,9 @@ Public Class AddinModule
         ' Clearing the panel and the tree empties the overview before it is disposed.
         TryCast(oAddinModule.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview).uiPanel2Container.Controls.Clear()
 
-        TryCast(oAddinModule.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview).tvwProject.Nodes.Clear()
+        ' Under Mono, Nodes.Clear raises AfterSelect for each node it moves the selection to (.NET raises
+        ' none), which showed the dashboard's "New Project" hint; disposing the tree empties it without that.
+        TryCast(oAddinModule.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview).tvwProject.Dispose()
         DirectCast(TryCast(oAddinModule.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview), ComponentModel.Component).Dispose()
 
 

@@ -101,10 +101,11 @@ namespace VistaDB.Provider
         /// <summary>The SQLite command for the translated text, with the parameters' values in SQLite's forms.</summary>
         private SqliteCommand Build(SqlTranslator.Result translated)
         {
-            var cmd = _connection.Inner.CreateCommand();
+            VistaDBConnection runner = _connection.Executor;
+            var cmd = runner.Inner.CreateCommand();
             cmd.CommandText = translated.Sql;
             cmd.CommandTimeout = CommandTimeout;
-            if (_connection.CurrentTransaction != null) cmd.Transaction = _connection.CurrentTransaction.Inner;
+            if (runner.CurrentTransaction != null) cmd.Transaction = runner.CurrentTransaction.Inner;
             HashSet<string> dateParameters = translated.DateParameters;
             foreach (VistaDBParameter p in _parameters)
             {

@@ -5,6 +5,7 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
 using System.IO;
+using System.Threading;
 using Mono.Data.Sqlite;
 using VistaDB.Diagnostic;
 
@@ -45,7 +46,48 @@ namespace VistaDB.Provider
         public VistaDBTransaction.TransactionMode TransactionMode =>
             CurrentTransaction != null ? VistaDBTransaction.TransactionMode.On : VistaDBTransaction.TransactionMode.Off;
 
-        internal VistaDBTransaction CurrentTransaction { get; set; }
+        internal VistaDBTransaction CurrentTransaction
+        {
+            get => _transaction;
+            set
+            {
+                lock (InTransaction)
+                {
+                    InTransaction.Remove(this);
+                    if (value != null) InTransaction.Add(this);
+                }
+                _transaction = value;
+                _transactionThread = Thread.CurrentThread.ManagedThreadId;
+            }
+        }
+
+        private VistaDBTransaction _transaction;
+        private int _transactionThread;
+
+        /// <summary>Connections (any file) with a transaction in progress.</summary>
+        private static readonly List<VistaDBConnection> InTransaction = new List<VistaDBConnection>();
+
+        /// <summary>
+        /// The connection whose SQLite handle runs this connection's commands: itself, unless it has no
+        /// transaction while another connection to the same file has one begun on this thread. VistaDB lets a
+        /// second connection write beside an open transaction (CFile.AddNew's detail adapter does, inside
+        /// AddMailItems' transaction); SQLite locks the whole file for the writer, so such a command runs in
+        /// the open transaction instead of waiting for it.
+        /// </summary>
+        internal VistaDBConnection Executor
+        {
+            get
+            {
+                if (_transaction != null) return this;
+                int thread = Thread.CurrentThread.ManagedThreadId;
+                lock (InTransaction)
+                    foreach (VistaDBConnection c in InTransaction)
+                        if (c != this && c._transactionThread == thread && c.State == ConnectionState.Open &&
+                            string.Equals(Path.GetFullPath(c.DataSource), Path.GetFullPath(DataSource), StringComparison.Ordinal))
+                            return c;
+                return this;
+            }
+        }
 
         internal SqliteConnection Inner =>
             _inner ?? throw new InvalidOperationException("The connection is not open.");
