@@ -6,6 +6,29 @@
 Public Class StartTests
 
   <Fact>
+  Public Sub A4_TheItemSinkMadeAtStartupWatchesItemWindows_ShutdownDisposesIt()
+    Using s As New AddinSession()
+      Dim projectId = NewProject(s, "Harbour")
+      HandOver(s, projectId, "Harbour")
+      Dim task = CType(s.Outlook.CreateItem(Outlook.OlItemType.olTaskItem), Outlook.TaskItem)
+      task.Display()
+      task.Subject = "Book the room"
+      SaveInInspector(s)
+      Assert.Equal(projectId, s.Scalar("SELECT ProjectID FROM tblTask WHERE TaskSummary = 'Book the room'"))
+
+      ' Selected in the explorer, the sink follows the selection; at shutdown it is disposed, so a
+      ' later save reaches neither the add-in nor the database.
+      s.Outlook.ActiveInspector().Window.Close()
+      s.Explorer.SelectItems(task)
+      s.Addin.Disconnect()
+      task.Subject = "Book the big room"
+      task.Save()
+      Assert.Equal("Book the room", s.Scalar("SELECT TaskSummary FROM tblTask"))
+      Assert.Empty(s.Messages)
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub B1_DashboardTakesThePlaceOfTheFolderViewAndSwitchesTheButtons()
     Using s As New AddinSession()
       ShowExplorer(s)
@@ -79,6 +102,115 @@ Public Class StartTests
       Assert.Equal(1L, s.Scalar("SELECT COUNT(*) FROM tblEmail"))
       OutlookPCAddIn.My.Settings.SelectProjectDeleteItem = False
     End Using
+  End Sub
+
+  <Fact>
+  Public Sub F1_ItemWindowsShowTheProjectPanelWithTheProjectHandedOver()
+    Using s As New AddinSession()
+      Dim projectId = NewProject(s, "Harbour")
+      For Each kind In {Outlook.OlItemType.olMailItem, Outlook.OlItemType.olContactItem, Outlook.OlItemType.olTaskItem, Outlook.OlItemType.olAppointmentItem}
+        HandOver(s, projectId, "Harbour")
+        s.Outlook.CreateItem(kind).Display()
+        Dim panel = ProjectPanel(s)
+        Assert.Equal(projectId, panel.iProjectID)
+        Assert.Equal("Harbour", panel.txtProject.Text)
+        Assert.True(panel.chkAdd.Checked)
+        Assert.False(panel.btnSelectProject.Visible)
+        Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblCode WHERE CodeID = 'Project'"))
+        s.Outlook.ActiveInspector().Window.Close()
+      Next
+
+      ' Without a hand-over the user picks the project in the panel.
+      CType(FirstItem(s, Outlook.OlDefaultFolders.olFolderContacts), Outlook.ContactItem).Display()
+      Dim contactPanel = ProjectPanel(s)
+      Assert.Equal(0, contactPanel.iProjectID)
+      Assert.False(contactPanel.chkAdd.Checked)
+      s.Answer(Of OutlookPCAddIn.frmSelectProjectToMove)(Sub(f) ChooseProject(f.tvwProject, projectId, f.OK_Button))
+      contactPanel.btnSelectProject.PerformClick()
+      AddinSession.Pump()
+      Assert.Equal(projectId, contactPanel.iProjectID)
+      Assert.Equal("Harbour", contactPanel.txtProject.Text)
+      Assert.True(contactPanel.chkAdd.Checked)
+      Assert.Empty(s.Messages)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub F2_SavingAnItemFilesItIntoThePanelsProject_SavingFromTheExplorerRefreshesIt()
+    Using s As New AddinSession()
+      Dim projectId = NewProject(s, "Harbour")
+      Dim items As New List(Of Object)
+      For Each kind In {Outlook.OlItemType.olMailItem, Outlook.OlItemType.olContactItem, Outlook.OlItemType.olTaskItem, Outlook.OlItemType.olAppointmentItem}
+        HandOver(s, projectId, "Harbour")
+        Dim item = s.Outlook.CreateItem(kind)
+        item.Display()
+        If kind = Outlook.OlItemType.olContactItem Then item.FirstName = "Ben" Else item.Subject = "Harbour " & kind.ToString()
+        ProjectPanel(s).txtLongFileDesc.Text = "noted"
+        SaveInInspector(s)
+        s.Outlook.ActiveInspector().Window.Close()
+        items.Add(item)
+      Next
+      Assert.Equal(projectId, s.Scalar("SELECT ProjectID FROM tblEmail WHERE Subject = 'Harbour olMailItem' AND EmailDesc = 'noted' AND OutlookEmailID = '" & items(0).EntryID & "'"))
+      Assert.Equal(projectId, s.Scalar("SELECT ProjectID FROM tblContact WHERE FirstName = 'Ben' AND ContactDesc = 'noted'"))
+      Assert.Equal(projectId, s.Scalar("SELECT ProjectID FROM tblTask WHERE TaskSummary = 'Harbour olTaskItem' AND TaskOrder = 1"))
+      Assert.Equal(projectId, s.Scalar("SELECT ProjectID FROM tblAppointment WHERE AppointmentSummary = 'Harbour olAppointmentItem'"))
+
+      ' Opened again, the item's window shows the project it is filed in.
+      items(2).Display()
+      Assert.Equal("Harbour", ProjectPanel(s).txtProject.Text)
+      Assert.Equal("noted", ProjectPanel(s).txtLongFileDesc.Text)
+      s.Outlook.ActiveInspector().Window.Close()
+
+      ' Saved from the explorer (no item window open): the stored row is refreshed.
+      s.Explorer.SelectItems(items(1))
+      items(1).CompanyName = "Harbour Ltd"
+      items(1).Save()
+      Assert.Equal("Harbour Ltd", s.Scalar("SELECT Company FROM tblContact WHERE FirstName = 'Ben'"))
+      Assert.Empty(s.Messages)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub F3_SendingAMailMarkedForFilingWithoutAProjectAsks_NoKeepsItUnsent()
+    Using s As New AddinSession()
+      Dim mail = CType(s.Outlook.CreateItem(Outlook.OlItemType.olMailItem), Outlook.MailItem)
+      mail.Display()
+      mail.To = "anna@example.com"
+      mail.Subject = "Dates"
+      ProjectPanel(s).chkAdd.Checked = True
+      s.AnswerMessage("you have not selected a project", DialogResult.No)
+      ClickInspector(s, "Send")
+      Assert.False(mail.Sent)
+      Assert.NotNull(s.Outlook.ActiveInspector())
+
+      s.AnswerMessage("you have not selected a project", DialogResult.Yes)
+      ClickInspector(s, "Send")
+      Assert.True(mail.Sent)
+      Assert.Contains(CObj(mail), s.Outlook.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail).Items.Cast(Of Object)())
+      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblEmail"))
+    End Using
+  End Sub
+
+  ''' <summary>Writes the tblCode hand-over rows Project/ID and Project/Description as the project
+  ''' window does before it opens a new Outlook item.</summary>
+  Private Shared Sub HandOver(s As AddinSession, projectId As Integer, description As String)
+    s.Scalar("INSERT INTO tblCode (CodeID, SystemID, strValue) VALUES ('Project', 'ID', '" & projectId & "'), ('Project', 'Description', '" & description & "')")
+  End Sub
+
+  ''' <summary>The project panel (frmProjectDetail) in the active item window.</summary>
+  Private Shared Function ProjectPanel(s As AddinSession) As OutlookPCAddIn.frmProjectDetail
+    AddinSession.Pump()
+    Return CType(CType(s.Outlook.ActiveInspector(), Outlook.Inspector).RegionPanel.Controls(0), OutlookPCAddIn.frmProjectDetail)
+  End Function
+
+  ''' <summary>Clicks a button (Save, Send, Delete) of the active item window.</summary>
+  Private Shared Sub ClickInspector(s As AddinSession, caption As String)
+    Dim window = CType(s.Outlook.ActiveInspector(), Outlook.Inspector).Window
+    ClickIn(window.Controls.OfType(Of ToolStrip)().First(), caption)
+  End Sub
+
+  Private Shared Sub SaveInInspector(s As AddinSession)
+    ClickInspector(s, "Save")
   End Sub
 
   ''' <summary>Shows the explorer window (the dashboard loads only in a shown window); the daily
