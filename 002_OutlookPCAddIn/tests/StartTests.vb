@@ -105,6 +105,53 @@ Public Class StartTests
   End Sub
 
   <Fact>
+  Public Sub B4_B5_B10_B11_B12_B13_B15_ToolbarMenuAndRibbonOpenTheirWindowOnce()
+    Using s As New AddinSession()
+      For Each c In {("Find in MissingLink", GetType(OutlookPCAddIn.frmFind)), ("MissingLink Reports", GetType(OutlookPCAddIn.frmReports)),
+                     ("Tags", GetType(OutlookPCAddIn.frmTag)), ("Predefined Tasks", GetType(OutlookPCAddIn.frmPredefinedTasks)),
+                     ("Time Entry Categories", GetType(OutlookPCAddIn.frmTimeCategories)),
+                     ("Project Status", GetType(OutlookPCAddIn.frmProjectStatusMaintenance)),
+                     ("Database Users", GetType(OutlookPCAddIn.frmUserMaintenance))}
+        s.Click(c.Item1)
+        ClickIn(s.Explorer.RibbonStrip, c.Item1)
+        Assert.Equal(1, Application.OpenForms.Cast(Of Form)().Count(Function(f) f.GetType() Is c.Item2 AndAlso f.Visible))
+      Next
+      Assert.Empty(s.Messages)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub B8_B9_B16_B17_MenuAndRibbonOpenTheirDialog()
+    Using s As New AddinSession()
+      For Each strip In {CType(s.Explorer.MainMenuStrip, ToolStrip), s.Explorer.RibbonStrip}
+        Assert.True(OpensDialog(Of OutlookPCAddIn.frmConfigureUpdates)(s, strip, "Configure Updates"))
+        Assert.True(OpensDialog(Of OutlookPCAddIn.frmLicenseInformation)(s, strip, "Registration Dialog"))
+        Assert.True(OpensDialog(Of OutlookPCAddIn.frmReleaseNotes)(s, strip, "Release Notes"))
+        Assert.True(OpensDialog(Of OutlookPCAddIn.frmAbout)(s, strip, "About"))
+      Next
+      Assert.Empty(s.Messages)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub B6_B14_HelpAsksForTheHelpFile_PackDatabaseAsksFirst()
+    Using s As New AddinSession()
+      s.Click("Help for MissingLink")
+      ClickIn(s.Explorer.MainMenuStrip, "Help")
+      ClickIn(s.Explorer.RibbonStrip, "MissingLink Help")
+      ' Mono has no .chm viewer: its Help.ShowHelp says so in a message box naming the file.
+      Assert.Equal(3, s.Messages.Where(Function(m) m.Contains("MissingLinkProjectCenter.chm")).Count())
+
+      s.Messages.Clear()
+      s.AnswerMessage("Are you sure you want to pack the database?", DialogResult.No)
+      s.Click("Pack Database")
+      s.AnswerMessage("Are you sure you want to pack the database?", DialogResult.Yes)
+      ClickIn(s.Explorer.RibbonStrip, "Pack Database")
+      Assert.Equal({"Are you sure you want to pack the database?", "Are you sure you want to pack the database?", "The database has been packed"}, s.Messages)
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub F1_ItemWindowsShowTheProjectPanelWithTheProjectHandedOver()
     Using s As New AddinSession()
       Dim projectId = NewProject(s, "Harbour")
@@ -212,6 +259,17 @@ Public Class StartTests
   Private Shared Sub SaveInInspector(s As AddinSession)
     ClickInspector(s, "Save")
   End Sub
+
+  ''' <summary>Clicks the item and tells whether a dialog of type T opened (it is closed again).</summary>
+  Private Shared Function OpensDialog(Of T As Form)(s As AddinSession, strip As ToolStrip, caption As String) As Boolean
+    Dim opened = False
+    s.Answer(Of T)(Sub(f)
+                     opened = True
+                     f.Close()
+                   End Sub)
+    ClickIn(strip, caption)
+    Return opened
+  End Function
 
   ''' <summary>Shows the explorer window (the dashboard loads only in a shown window); the daily
   ''' update check is skipped.</summary>
