@@ -238,6 +238,62 @@ Public Class StartTests
     End Using
   End Sub
 
+  <Fact>
+  Public Sub C3_C12_NewProjectFromTheAddDialogMakesTheTemplatesOutlookTasksAndCategory()
+    Using s As New AddinSession()
+      Dim template = CInt(s.Scalar("INSERT INTO tblPredefinedTasks (PredefinedDescription) VALUES ('Kick-off'); SELECT last_insert_rowid()"))
+      Dim first = CInt(s.Scalar("INSERT INTO tblPredefinedTasksDetail (PredefinedTaskID, TaskSubject, TaskDetails, TaskOrder) VALUES (" & template & ", 'Agenda', 'Draft it', 0); SELECT last_insert_rowid()"))
+      s.Scalar("INSERT INTO tblPredefinedTasksDetail (PredefinedTaskID, TaskSubject, TaskDetails, TaskOrder, ParentTaskID) VALUES (" & template & ", 'Invite', 'Send it', 1, " & first & ")")
+      s.Explorer.SelectItems(FirstItem(s, Outlook.OlDefaultFolders.olFolderInbox))
+      s.AnswerLater(Of OutlookPCAddIn.frmSelectProject)(Sub(f)
+                                                          f.btnAddNew.PerformClick()
+                                                          f.Cancel_Button.PerformClick()
+                                                        End Sub)
+      s.Answer(Of OutlookPCAddIn.frmNewProject)(Sub(f)
+                                                  f.txtProjectName.Text = "Harbour"
+                                                  f.chkAddtoCategory.Checked = True
+                                                  f.txtCategoryName.Text = "P: Harbour"
+                                                  f.cmbPredefinedTasks.SelectedValue = template
+                                                  f.tvwProject.SelectedNode = f.tvwProject.Nodes(0)
+                                                  f.OK_Button.PerformClick()
+                                                End Sub)
+      s.Click("Add to MissingLink")
+
+      Dim projectId = CInt(s.Scalar("SELECT ProjectID FROM tblProject WHERE ProjectShortName = 'Harbour'"))
+      Dim tasks = s.Outlook.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderTasks).Items.Cast(Of Outlook.TaskItem)().ToList()
+      Dim agenda = tasks.Single(Function(t) t.Subject = "Agenda")
+      Dim invite = tasks.Single(Function(t) t.Subject = "Invite")
+      Assert.Equal("Send it", invite.Body)
+      Dim agendaId = CLng(s.Scalar("SELECT TaskID FROM tblTask WHERE ProjectID = " & projectId & " AND OutlookTaskID = '" & agenda.EntryID & "'"))
+      Assert.Equal(agendaId, CLng(s.Scalar("SELECT ParentTaskID FROM tblTask WHERE OutlookTaskID = '" & invite.EntryID & "'")))
+      Assert.Contains("P: Harbour", s.Outlook.Session.Categories.Cast(Of Outlook.Category)().Select(Function(c) c.Name))
+      Assert.Empty(s.Messages)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub D4_D5_D7_D8_NewItemsFromTheProjectsPanelsAreFiledIntoItWhenSaved()
+    Using s As New AddinSession()
+      Dim projectId = NewProject(s, "Harbour")
+      Dim p = OpenProject(s, projectId)
+      For Each menuItem In {p.NewEmailToolStripMenuItem, p.NewContactMenuItem, p.NewToolStripTaskMenu, p.ToolStripMenuItem8}
+        menuItem.PerformClick()
+        Assert.Equal(projectId, ProjectPanel(s).iProjectID)
+        Dim item = s.Outlook.ActiveInspector().CurrentItem
+        If TypeOf item Is Outlook.ContactItem Then item.FirstName = "Ben" Else item.Subject = "Harbour " & menuItem.Name
+        SaveInInspector(s)
+        s.Outlook.ActiveInspector().Window.Close()
+      Next
+      Assert.Equal(1, p.grdEmail.RowCount)
+      Assert.Equal(1, p.grdContacts.RowCount)
+      Assert.Equal(1, p.grdTask.RowCount)
+      Assert.Equal(1, p.schAppointment.Appointments.Count)
+      Assert.Equal(4L, s.Scalar(String.Join(" + ", {"tblEmail", "tblContact", "tblTask", "tblAppointment"}.Select(
+        Function(t) "(SELECT COUNT(*) FROM " & t & " WHERE ProjectID = " & projectId & ")")).Insert(0, "SELECT ")))
+      Assert.Empty(s.Messages)
+    End Using
+  End Sub
+
   ''' <summary>Writes the tblCode hand-over rows Project/ID and Project/Description as the project
   ''' window does before it opens a new Outlook item.</summary>
   Private Shared Sub HandOver(s As AddinSession, projectId As Integer, description As String)
@@ -279,6 +335,20 @@ Public Class StartTests
     s.Explorer.Window.Show()
     AddinSession.Pump()
   End Sub
+
+  ''' <summary>Opens the dashboard, begins behind the refused licence (tree and toolbar enabled) and
+  ''' selects the project; returns its project window.</summary>
+  Private Shared Function OpenProject(s As AddinSession, projectId As Integer) As OutlookPCAddIn.frmProject
+    ShowExplorer(s)
+    s.Click("MissingLink Dashboard")
+    Dim d = CType(s.Explorer.ViewPanel.Controls(0), OutlookPCAddIn.frmProjectOverview)
+    d.tvwProject.Enabled = True
+    d.ToolStrip1.Enabled = True
+    d.tvwProject.SelectedNode = d.tvwProject.Nodes.Find(CStr(projectId), True)(0)
+    AddinSession.Pump()
+    s.Messages.Clear()
+    Return CType(d.uiPanel2Container.Controls(0), OutlookPCAddIn.frmProject)
+  End Function
 
   ''' <summary>The item with this caption in a strip or one of its drop-downs.</summary>
   Private Shared Function Shown(strip As ToolStrip, caption As String) As ToolStripItem
