@@ -294,6 +294,71 @@ Public Class StartTests
     End Using
   End Sub
 
+  <Fact>
+  Public Sub D7_OpenTaskInOutlookShowsTheStoredTask_AMissingOneIsRebuiltAndFiledBackOnSave()
+    Using s As New AddinSession()
+      Dim projectId = NewProject(s, "Harbour")
+      Dim task = CType(FirstItem(s, Outlook.OlDefaultFolders.olFolderTasks), Outlook.TaskItem)
+      FileItems(s, projectId, task)
+      Dim taskId = CLng(s.Scalar("SELECT TaskID FROM tblTask"))
+      Dim p = OpenProject(s, projectId)
+      p.grdTask.MoveTo(p.grdTask.GetRow(0))
+      p.OpenTaskToolStripMenuItem.PerformClick()
+      Assert.Same(task, s.Outlook.ActiveInspector().CurrentItem)
+      s.Outlook.ActiveInspector().Window.Close()
+
+      ' Deleted for good in Outlook: rebuilt from the stored copy; saved, it maps to the stored task.
+      task.Delete()
+      task.Delete()
+      OutlookPCAddIn.ModHelper.gbIsProfessionalVersion = True
+      Try
+        s.AnswerMessage("does not exist on this machine, do you want to create it?", DialogResult.Yes)
+        p.OpenTaskToolStripMenuItem.PerformClick()
+        Dim rebuilt = CType(s.Outlook.ActiveInspector().CurrentItem, Outlook.TaskItem)
+        Assert.Equal("Send the budget draft", rebuilt.Subject)
+        Assert.Equal("Harbour", ProjectPanel(s).txtProject.Text)
+        SaveInInspector(s)
+        Assert.Equal(taskId, CLng(s.Scalar("SELECT TaskID FROM tblTaskProfessional WHERE OutlookTaskID = '" & rebuilt.EntryID & "'")))
+        Assert.Equal(1L, s.Scalar("SELECT COUNT(*) FROM tblTask"))
+        Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblCode WHERE CodeID = 'Task'"))
+      Finally
+        OutlookPCAddIn.ModHelper.gbIsProfessionalVersion = False
+      End Try
+      Assert.Equal(1, s.Messages.Count)
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub D8_MovingAnAppointmentInTheScheduleMovesTheOutlookAppointment()
+    Using s As New AddinSession()
+      Dim projectId = NewProject(s, "Harbour")
+      Dim appt = CType(s.Outlook.CreateItem(Outlook.OlItemType.olAppointmentItem), Outlook.AppointmentItem)
+      appt.Subject = "Site visit"
+      appt.Start = Today.AddHours(9)
+      appt.End = Today.AddHours(10)
+      appt.Save()
+      FileItems(s, projectId, appt)
+      Dim p = OpenProject(s, projectId)
+      Dim shown = p.schAppointment.Appointments(0)
+      p.schAppointment.SelectedAppointments.Add(shown)
+      shown.StartTime = Today.AddHours(14)
+      shown.EndTime = Today.AddHours(15)
+      AddinSession.Pump()
+      Assert.Equal(Today.AddHours(14), appt.Start)
+      Assert.Equal(Today.AddHours(15), appt.End)
+      Assert.Equal(Today.AddHours(14), s.Scalar("SELECT StartTime FROM tblAppointment"))
+      Assert.Empty(s.Messages)
+    End Using
+  End Sub
+
+  ''' <summary>Files the items into the project through "Add to MissingLink", as B3 does.</summary>
+  Private Shared Sub FileItems(s As AddinSession, projectId As Integer, ParamArray items() As Object)
+    s.Explorer.SelectItems(items)
+    s.Answer(Of OutlookPCAddIn.frmSelectProject)(Sub(f) ChooseProject(f.tvwProject, projectId, f.OK_Button))
+    s.Click("Add to MissingLink")
+    s.Messages.Clear()
+  End Sub
+
   ''' <summary>Writes the tblCode hand-over rows Project/ID and Project/Description as the project
   ''' window does before it opens a new Outlook item.</summary>
   Private Shared Sub HandOver(s As AddinSession, projectId As Integer, description As String)
