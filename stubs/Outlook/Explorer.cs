@@ -160,7 +160,7 @@ namespace Microsoft.Office.Interop.Outlook
             contextMenu = new ContextMenuStrip();
             list.ContextMenuStrip = contextMenu;
             view.Controls.Add(list);
-            ribbon = new ToolStrip { Dock = DockStyle.Top, GripStyle = ToolStripGripStyle.Hidden, Visible = false };
+            ribbon = new ToolStrip { Dock = DockStyle.Top, GripStyle = ToolStripGripStyle.Hidden, Visible = false, LayoutStyle = ToolStripLayoutStyle.Flow };
             commandBar = new ToolStrip { Dock = DockStyle.Top, Visible = false };
             foreach (var strip in new[] { ribbon, commandBar })
             {
