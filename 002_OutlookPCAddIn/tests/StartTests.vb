@@ -105,6 +105,25 @@ Public Class StartTests
   End Sub
 
   <Fact>
+  Public Sub B3_NothingSelectedOrCancelledStoresNothing_NotesAreNotFiled()
+    Using s As New AddinSession()
+      Dim projectId = NewProject(s, "Harbour")
+      s.Click("Add to MissingLink")
+      Assert.Equal({"You must select an item to add."}, s.Messages)
+
+      s.Explorer.SelectItems(FirstItem(s, Outlook.OlDefaultFolders.olFolderNotes), FirstItem(s, Outlook.OlDefaultFolders.olFolderTasks))
+      s.Answer(Of OutlookPCAddIn.frmSelectProject)(Sub(f) f.Cancel_Button.PerformClick())
+      ClickIn(s.Explorer.RibbonStrip, "Add to MissingLink")
+      Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblTask"))
+
+      s.Answer(Of OutlookPCAddIn.frmSelectProject)(Sub(f) ChooseProject(f.tvwProject, projectId, f.OK_Button))
+      ClickIn(s.Explorer.RibbonStrip, "Add to MissingLink")
+      Assert.Equal("You have successfully added 1 items.", s.Messages.Last())
+      Assert.Equal(1L, s.Scalar("SELECT COUNT(*) FROM tblTask"))
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub B4_B5_B10_B11_B12_B13_B15_ToolbarMenuAndRibbonOpenTheirWindowOnce()
     Using s As New AddinSession()
       For Each c In {("Find in MissingLink", GetType(OutlookPCAddIn.frmFind)), ("MissingLink Reports", GetType(OutlookPCAddIn.frmReports)),
@@ -218,7 +237,7 @@ Public Class StartTests
   End Sub
 
   <Fact>
-  Public Sub F3_SendingAMailMarkedForFilingWithoutAProjectAsks_NoKeepsItUnsent()
+  Public Sub F3_SendingAMailMarkedForFilingWithoutAProjectAsks_NoKeepsItUnsent_WithAProjectItGoes()
     Using s As New AddinSession()
       Dim mail = CType(s.Outlook.CreateItem(Outlook.OlItemType.olMailItem), Outlook.MailItem)
       mail.Display()
@@ -234,6 +253,17 @@ Public Class StartTests
       ClickInspector(s, "Send")
       Assert.True(mail.Sent)
       Assert.Contains(CObj(mail), s.Outlook.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail).Items.Cast(Of Object)())
+
+      ' With a project chosen it is sent without a question.
+      HandOver(s, NewProject(s, "Harbour"), "Harbour")
+      Dim second = CType(s.Outlook.CreateItem(Outlook.OlItemType.olMailItem), Outlook.MailItem)
+      second.Display()
+      second.To = "anna@example.com"
+      second.Subject = "Minutes"
+      ClickInspector(s, "Send")
+      Assert.True(second.Sent)
+      Assert.Equal("Minutes ", second.Subject)
+      Assert.Equal(2, s.Messages.Count)
       Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblEmail"))
     End Using
   End Sub
