@@ -101,7 +101,7 @@ namespace VistaDB.Provider
         /// <summary>The SQLite command for the translated text, with the parameters' values in SQLite's forms.</summary>
         private SqliteCommand Build(SqlTranslator.Result translated)
         {
-            VistaDBConnection runner = _connection.Executor;
+            VistaDBConnection runner = _connection.Runner;
             var cmd = runner.Inner.CreateCommand();
             cmd.CommandText = translated.Sql;
             cmd.CommandTimeout = CommandTimeout;

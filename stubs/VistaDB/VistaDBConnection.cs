@@ -5,7 +5,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
 using System.IO;
-using System.Threading;
 using Mono.Data.Sqlite;
 using VistaDB.Diagnostic;
 
@@ -46,48 +45,18 @@ namespace VistaDB.Provider
         public VistaDBTransaction.TransactionMode TransactionMode =>
             CurrentTransaction != null ? VistaDBTransaction.TransactionMode.On : VistaDBTransaction.TransactionMode.Off;
 
-        internal VistaDBTransaction CurrentTransaction
-        {
-            get => _transaction;
-            set
-            {
-                lock (InTransaction)
-                {
-                    InTransaction.Remove(this);
-                    if (value != null) InTransaction.Add(this);
-                }
-                _transaction = value;
-                _transactionThread = Thread.CurrentThread.ManagedThreadId;
-            }
-        }
-
-        private VistaDBTransaction _transaction;
-        private int _transactionThread;
-
-        /// <summary>Connections (any file) with a transaction in progress.</summary>
-        private static readonly List<VistaDBConnection> InTransaction = new List<VistaDBConnection>();
+        internal VistaDBTransaction CurrentTransaction { get; set; }
 
         /// <summary>
-        /// The connection whose SQLite handle runs this connection's commands: itself, unless it has no
-        /// transaction while another connection to the same file has one begun on this thread. VistaDB lets a
-        /// second connection write beside an open transaction (CFile.AddNew's detail adapter does, inside
-        /// AddMailItems' transaction); SQLite locks the whole file for the writer, so such a command runs in
-        /// the open transaction instead of waiting for it.
+        /// The open connection of each file (full path) whose transaction is in progress. VistaDB let the other
+        /// connections of the process read and write while it ran, where SQLite would lock them out; their
+        /// commands run on that connection instead, so they take part in its transaction.
         /// </summary>
-        internal VistaDBConnection Executor
-        {
-            get
-            {
-                if (_transaction != null) return this;
-                int thread = Thread.CurrentThread.ManagedThreadId;
-                lock (InTransaction)
-                    foreach (VistaDBConnection c in InTransaction)
-                        if (c != this && c._transactionThread == thread && c.State == ConnectionState.Open &&
-                            string.Equals(Path.GetFullPath(c.DataSource), Path.GetFullPath(DataSource), StringComparison.Ordinal))
-                            return c;
-                return this;
-            }
-        }
+        private static readonly Dictionary<string, VistaDBConnection> openTransactions = new Dictionary<string, VistaDBConnection>();
+
+        /// <summary>The connection this one's commands run on: itself, or the one with a transaction open on its file.</summary>
+        internal VistaDBConnection Runner =>
+            CurrentTransaction == null && openTransactions.TryGetValue(Path.GetFullPath(DataSource), out var owner) && owner != this ? owner : this;
 
         internal SqliteConnection Inner =>
             _inner ?? throw new InvalidOperationException("The connection is not open.");
@@ -141,7 +110,16 @@ namespace VistaDB.Provider
         {
             if (CurrentTransaction != null) throw new InvalidOperationException("A transaction is already active on this connection.");
             CurrentTransaction = new VistaDBTransaction(this, Inner.BeginTransaction());
+            string key = Path.GetFullPath(DataSource);
+            if (!openTransactions.ContainsKey(key)) openTransactions[key] = this;
             return CurrentTransaction;
+        }
+
+        internal void TransactionEnded()
+        {
+            CurrentTransaction = null;
+            string key = Path.GetFullPath(DataSource);
+            if (openTransactions.TryGetValue(key, out var owner) && owner == this) openTransactions.Remove(key);
         }
 
         public new VistaDBTransaction BeginTransaction(IsolationLevel isolationLevel) => BeginTransaction();
@@ -295,7 +273,7 @@ namespace VistaDB.Provider
 
         private void Finish()
         {
-            if (_connection != null && _connection.CurrentTransaction == this) _connection.CurrentTransaction = null;
+            if (_connection != null && _connection.CurrentTransaction == this) _connection.TransactionEnded();
             _connection = null;
         }
 
