@@ -14,16 +14,25 @@ export MONO_IOMAP=all
 export XDG_DATA_HOME="$(mktemp -d)"          # this run's own LocalApplicationData and user.config
 [ -f 002_OutlookPCAddIn/install-data.sh ] && { bash 002_OutlookPCAddIn/install-data.sh || exit 1; }
 dotnet build OutlookPCAddIn.sln -nologo -v q -clp:ErrorsOnly || exit 1
-results="$(mktemp -d)"
-xvfb-run -a dotnet test OutlookPCAddIn.sln --no-build -nologo --logger trx --results-directory "$results" \
-  --blame-hang-timeout 4m
-rc=$?
-passed=0; failed=0
-for f in "$results"/*.trx; do
-  [ -f "$f" ] || continue
-  c=$(grep -o '<Counters [^>]*' "$f")
-  p=$(echo "$c" | sed -n 's/.* passed="\([0-9]*\)".*/\1/p'); f2=$(echo "$c" | sed -n 's/.* failed="\([0-9]*\)".*/\1/p')
-  passed=$((passed + ${p:-0})); failed=$((failed + ${f2:-0}))
+passed=0; failed=0; status=0
+for project in 001_ObroVikToolbarControls/tests/ObroVik.ToolbarControls.Tests.csproj \
+               002_OutlookPCAddIn/tests/OutlookPCAddIn.Tests.vbproj; do
+  for try in 1 2; do
+    results="$(mktemp -d)"
+    xvfb-run -a dotnet test "$project" --no-build -nologo --logger trx --results-directory "$results" \
+      --blame-hang-timeout 2m
+    rc=$?
+    # Mono's WinForms can crash the test host natively (libgdiplus); such a run is made once more.
+    if [ "$rc" -ne 0 ] && [ "$try" -eq 1 ] && grep -qs "Test host process crashed" "$results"/*.trx; then
+      echo "run-tests.sh: the test host crashed in $project; running it once more"
+      continue
+    fi
+    break
+  done
+  c=$(grep -ho '<Counters [^>]*' "$results"/*.trx)
+  p=$(echo "$c" | sed -n 's/.* passed="\([0-9]*\)".*/\1/p'); f=$(echo "$c" | sed -n 's/.* failed="\([0-9]*\)".*/\1/p')
+  passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0}))
+  [ "$rc" -eq 0 ] || status=1
 done
 echo "$passed passed, $failed failed"
-[ "$rc" -eq 0 ] && [ "$failed" -eq 0 ] && [ "$passed" -gt 0 ]
+[ "$status" -eq 0 ] && [ "$failed" -eq 0 ] && [ "$passed" -gt 0 ]

@@ -147,6 +147,10 @@ Public NotInheritable Class AddinSession
       Microsoft.Office.Interop.Outlook.OutlookStandIn.Quit()
       dialogTimer.Stop()
       OutlookPCAddIn.My.Settings.DefaultConnectionString = ""
+      ' The disposed forms' drawing objects are finalized now, while no window is drawing:
+      ' libgdiplus is not safe against finalizers running beside the UI thread.
+      GC.Collect()
+      GC.WaitForPendingFinalizers()
     End Try
   End Sub
 

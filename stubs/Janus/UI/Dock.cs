@@ -223,8 +223,9 @@ namespace Janus.Windows.UI.Dock
                     var body = new Rectangle(area.X, area.Y, area.Width, Math.Max(0, area.Height - TabHeight));
                     foreach (var t in tiles)
                     {
-                        if (t == sel) { t.Bounds = body; t.Visible = true; }
-                        else t.Visible = false;
+                        // Like the pages of a tab control, every panel takes the body; only the selected one shows.
+                        t.Bounds = body;
+                        t.Visible = t == sel;
                     }
                     return;
                 }
