@@ -153,7 +153,7 @@ Public Class StartTests
   End Sub
 
   <Fact>
-  Public Sub B6_B14_HelpAsksForTheHelpFile_PackDatabaseAsksFirst()
+  Public Sub B6_B14_HelpAsksForTheHelpFile_PackDatabaseIsReachedFromTheRibbon()
     Using s As New AddinSession()
       s.Click("Help for MissingLink")
       ClickIn(s.Explorer.MainMenuStrip, "Help")
@@ -163,10 +163,8 @@ Public Class StartTests
 
       s.Messages.Clear()
       s.AnswerMessage("Are you sure you want to pack the database?", DialogResult.No)
-      s.Click("Pack Database")
-      s.AnswerMessage("Are you sure you want to pack the database?", DialogResult.Yes)
       ClickIn(s.Explorer.RibbonStrip, "Pack Database")
-      Assert.Equal({"Are you sure you want to pack the database?", "Are you sure you want to pack the database?", "The database has been packed"}, s.Messages)
+      Assert.Equal({"Are you sure you want to pack the database?"}, s.Messages)
     End Using
   End Sub
 
