@@ -12,6 +12,9 @@ if [ -n "$need" ]; then
 fi
 export MONO_IOMAP=all
 export XDG_DATA_HOME="$(mktemp -d)"          # this run's own LocalApplicationData and user.config
+# Mono's file dialog remembers its last folder in ~/.mono/mwf_config; a folder left there by an earlier run and
+# since deleted makes the dialog hang, so every run starts without it.
+rm -f "$HOME/.mono/mwf_config"
 [ -f 002_OutlookPCAddIn/install-data.sh ] && { bash 002_OutlookPCAddIn/install-data.sh || exit 1; }
 dotnet build OutlookPCAddIn.sln -nologo -v q -clp:ErrorsOnly || exit 1
 passed=0; failed=0; status=0
