@@ -132,6 +132,32 @@ Public Class CUser
     End Function
 
     ''' <summary>
+    ''' Inserts a new tblUsers row from the fields. A UserID that is already stored is refused by
+    ''' the database (error 309); that exception reaches the caller as it is.
+    ''' </summary>
+    Public Sub AddNew()
+        Dim sSQL As String
+
+        Using cn As New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
+            cn.Open()
+
+            sSQL = "INSERT INTO tblUsers (UserID, UserName, UserPWD, UserEmail, ChangePWDNextLogin, IsActive, IsDBOwner) "
+            sSQL &= " VALUES (@UserID, @UserName, @UserPWD, @UserEmail, @ChangePWDNextLogin, @IsActive, @IsDBOwner)"
+
+            Using cm As New VistaDB.Provider.VistaDBCommand(sSQL, cn)
+                cm.Parameters.AddWithValue("@UserID", ms_UserID)
+                cm.Parameters.AddWithValue("@UserName", ms_UserName)
+                cm.Parameters.AddWithValue("@UserPWD", ms_UserPWD)
+                cm.Parameters.AddWithValue("@UserEmail", ms_UserEmail)
+                cm.Parameters.AddWithValue("@ChangePWDNextLogin", mb_ChangedPWDNextLogin)
+                cm.Parameters.AddWithValue("@IsActive", mb_IsActive)
+                cm.Parameters.AddWithValue("@IsDBOwner", mb_IsDBOwner)
+                cm.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Writes every non-key field to the row whose UserID equals sUserID, so fields not touched
     ''' since Find go back unchanged. If no row has that ID, zero rows are affected and no error is
     ''' raised, because this method never inserts a user.

@@ -28,15 +28,6 @@ Namespace Sample
         End Property
 
         ''' <summary>
-        ''' Outlook's major version (12 for "12.0.0.0"), read by InitOutlookVersion; 0 before that.
-        ''' </summary>
-        Public Shared ReadOnly Property OutlookVersion() As Integer
-            Get
-                Return mi_OutlookVersion
-            End Get
-        End Property
-
-        ''' <summary>
         ''' Reads the major version from Outlook's version text, e.g. 12 from "12.0.0.0". The forms
         ''' manager's OnInitialize calls it once at start-up.
         ''' </summary>

@@ -1,5 +1,3 @@
-Imports VistaDB.Provider
-
 ''' <summary>
 ''' Shown by CHelper.MakeSureSingleLicenseExists when the database has no user yet. OK writes the
 ''' entered user into tblUsers as the active database owner and returns DialogResult.OK; the
@@ -56,8 +54,6 @@ Public Class frmCreateUser
     ''' Returns True only when the row was written; every refusal is explained to the user.
     ''' </summary>
     Private Function CreateUser() As Boolean
-        Dim sSQL As String
-
         If Trim(txtUserID.Text) = "" Then
             MsgBox("You must enter a User ID.", MsgBoxStyle.Information, "MissingLink Project Center")
             txtUserID.Focus()
@@ -70,26 +66,15 @@ Public Class frmCreateUser
         End If
 
         Try
-            Using oConnection As New VistaDBConnection(My.Settings.DefaultConnectionString)
-                oConnection.Open()
-
-                sSQL = "INSERT INTO tblUsers (UserID, UserName, UserPWD, UserEmail, ChangePWDNextLogin, IsActive, IsDBOwner) "
-                sSQL &= " VALUES (@UserID, @UserName, @UserPWD, @UserEmail, @ChangePWDNextLogin, @IsActive, @IsDBOwner)"
-
-                Using oCommand As New VistaDBCommand(sSQL, oConnection)
-                    oCommand.Parameters.AddWithValue("@UserID", Trim(txtUserID.Text))
-                    oCommand.Parameters.AddWithValue("@UserName", Trim(txtUserName.Text))
-                    oCommand.Parameters.AddWithValue("@UserPWD", txtPWD.Text)
-                    oCommand.Parameters.AddWithValue("@UserEmail", Trim(txtUserEmail.Text))
-                    oCommand.Parameters.AddWithValue("@ChangePWDNextLogin", False)
-                    ' The first user of a database owns it.
-                    oCommand.Parameters.AddWithValue("@IsActive", True)
-                    oCommand.Parameters.AddWithValue("@IsDBOwner", True)
-                    oCommand.ExecuteNonQuery()
-                End Using
-
-                oConnection.Close()
-            End Using
+            Dim oUser As New CUser
+            oUser.sUserID = Trim(txtUserID.Text)
+            oUser.sUserName = Trim(txtUserName.Text)
+            oUser.sUserPWD = txtPWD.Text
+            oUser.sUserEmail = Trim(txtUserEmail.Text)
+            ' The first user of a database owns it.
+            oUser.bIsActive = True
+            oUser.bIsDBOwner = True
+            oUser.AddNew()
             Return True
         Catch ex As Exception
             Dim sTrace As String = ""

@@ -286,28 +286,15 @@ Public Class frmUserMaintenance
     ''' False, after telling the user, when the User ID is taken (error 309).
     ''' </summary>
     Private Function AddUser(ByVal psUserID As String) As Boolean
-        Dim sSQL As String
-
         Try
-            Using oConnection As New VistaDBConnection(My.Settings.DefaultConnectionString)
-                oConnection.Open()
-
-                sSQL = "INSERT INTO tblUsers (UserID, UserName, UserPWD, UserEmail, ChangePWDNextLogin, IsActive, IsDBOwner) "
-                sSQL &= " VALUES (@UserID, @UserName, @UserPWD, @UserEmail, @ChangePWDNextLogin, @IsActive, @IsDBOwner)"
-
-                Using oCommand As New VistaDBCommand(sSQL, oConnection)
-                    oCommand.Parameters.AddWithValue("@UserID", psUserID)
-                    oCommand.Parameters.AddWithValue("@UserName", Trim(txtUserName.Text))
-                    oCommand.Parameters.AddWithValue("@UserPWD", txtPWD.Text)
-                    oCommand.Parameters.AddWithValue("@UserEmail", Trim(txtUserEmail.Text))
-                    oCommand.Parameters.AddWithValue("@ChangePWDNextLogin", chkChangePWDNextLogin.Checked)
-                    oCommand.Parameters.AddWithValue("@IsActive", chkIsActive.Checked)
-                    oCommand.Parameters.AddWithValue("@IsDBOwner", False)
-                    oCommand.ExecuteNonQuery()
-                End Using
-
-                oConnection.Close()
-            End Using
+            Dim oUser As New CUser
+            oUser.sUserID = psUserID
+            oUser.sUserName = Trim(txtUserName.Text)
+            oUser.sUserPWD = txtPWD.Text
+            oUser.sUserEmail = Trim(txtUserEmail.Text)
+            oUser.bChangePWDNextLogin = chkChangePWDNextLogin.Checked
+            oUser.bIsActive = chkIsActive.Checked
+            oUser.AddNew()
             Return True
         Catch ex As Exception
             If InStr(ex.Message, "Error 309") > 0 Then
