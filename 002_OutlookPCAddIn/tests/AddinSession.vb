@@ -158,4 +158,55 @@ Public NotInheritable Class AddinSession
   Public Sub AnswerLater(Of T As Form)(action As Action(Of T))
     Answer(Of T)(Sub(f) f.BeginInvoke(action, f))
   End Sub
+
+  ''' <summary>Opens the dashboard as the program does (explorer window shown, "MissingLink
+  ''' Dashboard" clicked; the daily update check and the last selection skipped) and returns the
+  ''' forms manager's instance.</summary>
+  Public Function OpenDashboard() As OutlookPCAddIn.frmProjectOverview
+    OutlookPCAddIn.My.Settings.CheckForUpdatesDate = Format(Now, "MM/dd/yyyy")
+    OutlookPCAddIn.My.Settings.SelectedProjectID = ""
+    Explorer.Window.Show()
+    Pump()
+    Click("MissingLink Dashboard")
+    Return CType(Addin.AdxOlFormsManager1.Items(0).FormInstances(0), OutlookPCAddIn.frmProjectOverview)
+  End Function
+
+  ''' <summary>Opens the dashboard and begins behind the refused licence: enables the tree and the
+  ''' toolbar as a valid key would.</summary>
+  Public Function OpenDashboardBehindCheck() As OutlookPCAddIn.frmProjectOverview
+    Dim d = OpenDashboard()
+    d.tvwProject.Enabled = True
+    d.ToolStrip1.Enabled = True
+    Return d
+  End Function
+
+  ''' <summary>Selects a project's node as a click does and returns the project window it opens.</summary>
+  Public Shared Function SelectProject(d As OutlookPCAddIn.frmProjectOverview, projectId As Integer) As OutlookPCAddIn.frmProject
+    d.tvwProject.SelectedNode = d.tvwProject.Nodes.Find(CStr(projectId), True)(0)
+    Pump()
+    Return CType(d.uiPanel2Container.Controls(0), OutlookPCAddIn.frmProject)
+  End Function
+
+  ''' <summary>Opens the dashboard behind the check and the project's window.</summary>
+  Public Function OpenProject(projectId As Integer) As OutlookPCAddIn.frmProject
+    Return SelectProject(OpenDashboardBehindCheck(), projectId)
+  End Function
+
+  ''' <summary>Files Outlook items into the project as the user does: select them in the explorer,
+  ''' "Add to MissingLink", pick the project in frmSelectProject.</summary>
+  Public Sub FileItems(projectId As Integer, ParamArray items() As Object)
+    Explorer.SelectItems(items)
+    Answer(Of OutlookPCAddIn.frmSelectProject)(Sub(f)
+                                                 f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(CStr(projectId), True)(0)
+                                                 f.OK_Button.PerformClick()
+                                               End Sub)
+    Click("Add to MissingLink")
+    Assert.Equal("You have successfully added " & items.Length & " items.", Messages.Last())
+    Messages.Clear()
+  End Sub
+
+  ''' <summary>A default folder of the running Outlook.</summary>
+  Public Function Folder(kind As Outlook.OlDefaultFolders) As Outlook.MAPIFolder
+    Return Outlook.GetNamespace("MAPI").GetDefaultFolder(kind)
+  End Function
 End Class

@@ -3,25 +3,6 @@ Imports OutlookPCAddIn
 ''' <summary>C: the dashboard (frmProjectOverview) and B10-B13: the list-maintenance forms.</summary>
 Public Class DashboardTests
 
-  ''' <summary>Opens the dashboard as the program does and returns the forms manager's instance.</summary>
-  Private Shared Function OpenDashboard(s As AddinSession) As frmProjectOverview
-    OutlookPCAddIn.My.Settings.CheckForUpdatesDate = Format(Now, "MM/dd/yyyy")
-    OutlookPCAddIn.My.Settings.SelectedProjectID = ""
-    s.Explorer.Window.Show()
-    AddinSession.Pump()
-    s.Click("MissingLink Dashboard")
-    Return CType(s.Addin.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview)
-  End Function
-
-  ''' <summary>Opens the dashboard and begins behind the licence check: enables the tree and the
-  ''' toolbar as a valid key would.</summary>
-  Private Shared Function OpenBehindCheck(s As AddinSession) As frmProjectOverview
-    Dim d = OpenDashboard(s)
-    d.tvwProject.Enabled = True
-    d.ToolStrip1.Enabled = True
-    Return d
-  End Function
-
   ''' <summary>Stores a project row and returns its id.</summary>
   Private Shared Function AddProject(s As AddinSession, name As String, Optional parent As Integer = 0, Optional index As Integer = 0) As Integer
     Return CInt(s.Scalar("INSERT INTO tblProject (ProjectShortName, ProjectLongName, ParentProjectID, NodeIndex, DateCreated) VALUES ('" & name & "', '', " & parent & ", " & index & ", datetime('now', 'localtime')); SELECT last_insert_rowid()"))
@@ -30,13 +11,6 @@ Public Class DashboardTests
   ''' <summary>The tree node of a project.</summary>
   Private Shared Function Node(d As frmProjectOverview, id As Integer) As TreeNode
     Return d.tvwProject.Nodes.Find(CStr(id), True)(0)
-  End Function
-
-  ''' <summary>Selects a project node as a click does and returns the embedded project window.</summary>
-  Private Shared Function SelectProject(d As frmProjectOverview, id As Integer) As frmProject
-    d.tvwProject.SelectedNode = Node(d, id)
-    AddinSession.Pump()
-    Return CType(d.uiPanel2Container.Controls(0), frmProject)
   End Function
 
   ''' <summary>The first control of type T inside a window.</summary>
@@ -112,7 +86,7 @@ Public Class DashboardTests
                                 licence = f.lblLicense.Text
                                 f.Close()
                               End Sub)
-      Dim d = OpenDashboard(s)
+      Dim d = s.OpenDashboard()
       Assert.Contains("expired", licence)
       Assert.False(d.tvwProject.Enabled)
       Assert.False(d.ToolStrip1.Enabled)
@@ -125,14 +99,14 @@ Public Class DashboardTests
     Using s As New AddinSession()
       Dim a = AddProject(s, "Alpha")
       Dim b = AddProject(s, "Beta", a)
-      Dim d = OpenBehindCheck(s)
+      Dim d = s.OpenDashboardBehindCheck()
       Assert.Equal("Beta", Node(d, b).Text)
       Assert.Same(Node(d, a), Node(d, b).Parent)
-      Dim p = SelectProject(d, b)
+      Dim p = AddinSession.SelectProject(d, b)
       Assert.Equal(b, p.iProjectID)
       Assert.Equal("Beta", p.txtProjectName.Text)
       Assert.True(d.EmailToolStripButton.Enabled)
-      p = SelectProject(d, a)
+      p = AddinSession.SelectProject(d, a)
       Assert.Equal("Alpha", p.txtProjectName.Text)
       d.tvwProject.SelectedNode = d.tvwProject.Nodes(1)
       Assert.Equal(0, d.uiPanel2Container.Controls.Count)
@@ -150,7 +124,7 @@ Public Class DashboardTests
         Dim hidden = AddProject(s, "Hidden")
         s.Scalar("UPDATE tblProject SET ProjectCreatorUserID = 'ann' WHERE ProjectID = " & own & "; UPDATE tblProject SET ProjectCreatorUserID = 'boss' WHERE ProjectID <> " & own)
         s.Scalar("INSERT INTO tblProjectUsers VALUES (" & access & ", 'ann', 1), (" & hidden & ", 'ann', 0), (" & hidden & ", 'bob', 1)")
-        Dim d = OpenBehindCheck(s)
+        Dim d = s.OpenDashboardBehindCheck()
         Assert.Equal({"Own", "Shared"}, d.tvwProject.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(t) t))
       Finally
         LogOut()
@@ -163,7 +137,7 @@ Public Class DashboardTests
     Using s As New AddinSession()
       Dim a = AddProject(s, "Alpha")
       AddProject(s, "Beta", a)
-      Dim d = OpenBehindCheck(s)
+      Dim d = s.OpenDashboardBehindCheck()
       Node(d, a).Expand()
       Assert.True(CBool(s.Scalar("SELECT IsNodeExpanded FROM tblProject WHERE ProjectID = " & a)))
       Node(d, a).Collapse()
@@ -175,8 +149,8 @@ Public Class DashboardTests
   Public Sub C3_NewProjectIsStoredUnderTheSelectedProject()
     Using s As New AddinSession()
       Dim a = AddProject(s, "Alpha")
-      Dim d = OpenBehindCheck(s)
-      SelectProject(d, a)
+      Dim d = s.OpenDashboardBehindCheck()
+      AddinSession.SelectProject(d, a)
       s.Answer(Of frmNewProject)(Sub(f)
                                    f.txtProjectName.Text = "Gamma"
                                    f.txtLongDesc.Text = "the third"
@@ -192,7 +166,7 @@ Public Class DashboardTests
   <Fact>
   Public Sub C4_RefreshRebuildsTheTreeFromTheDatabase()
     Using s As New AddinSession()
-      Dim d = OpenBehindCheck(s)
+      Dim d = s.OpenDashboardBehindCheck()
       Dim a = AddProject(s, "Alpha", -1)
       d.RefreshProjectToolStripButton.PerformClick()
       Assert.Same(d.tvwProject.Nodes(1), Node(d, a).Parent)
@@ -203,8 +177,8 @@ Public Class DashboardTests
   Public Sub C5_SaveAndDiscardTheProjectEdits()
     Using s As New AddinSession()
       Dim a = AddProject(s, "Alpha")
-      Dim d = OpenBehindCheck(s)
-      Dim p = SelectProject(d, a)
+      Dim d = s.OpenDashboardBehindCheck()
+      Dim p = AddinSession.SelectProject(d, a)
       Assert.False(d.SaveToolStripButton.Enabled)
       p.txtProjectName.Text = "Alpha 2"
       Assert.True(d.SaveToolStripButton.Enabled)
@@ -223,8 +197,8 @@ Public Class DashboardTests
   Public Sub C6_NewItemButtonsOpenNewItemsForTheShownProject()
     Using s As New AddinSession()
       Dim a = AddProject(s, "Alpha")
-      Dim d = OpenBehindCheck(s)
-      SelectProject(d, a)
+      Dim d = s.OpenDashboardBehindCheck()
+      AddinSession.SelectProject(d, a)
       For Each button In {d.EmailToolStripButton, d.ContactToolStripButton, d.TaskToolStripButton, d.AppointmentToolStrip}
         button.PerformClick()
         AddinSession.Pump()
@@ -250,8 +224,8 @@ Public Class DashboardTests
         s.Scalar("INSERT INTO tblContact (ProjectID) VALUES (" & p & "); INSERT INTO tblTask (ProjectID) VALUES (" & p & "); INSERT INTO tblAppointment (ProjectID) VALUES (" & p & ")")
         s.Scalar("INSERT INTO tblProjectTag VALUES (" & p & ", 'Urgent'); INSERT INTO tblProjectTime (ProjectID, CategoryID) VALUES (" & p & ", 'WORK')")
       Next
-      Dim d = OpenBehindCheck(s)
-      SelectProject(d, a)
+      Dim d = s.OpenDashboardBehindCheck()
+      AddinSession.SelectProject(d, a)
       s.AnswerMessage("Are you sure you want to delete this project?", DialogResult.Yes)
       d.DeleteStripMenuItem.PerformClick()
       For Each table In {"tblEmail", "tblFile", "tblContact", "tblTask", "tblAppointment", "tblProjectTag", "tblProjectTime", "tblProject"}
@@ -270,10 +244,10 @@ Public Class DashboardTests
       AddProject(s, "Child", a)
       Dim b = AddProject(s, "Beta")
       s.Scalar("INSERT INTO tblFile (ProjectID) VALUES (" & b & "); INSERT INTO tblFileTag VALUES (last_insert_rowid(), 'DoNotDelete')")
-      Dim d = OpenBehindCheck(s)
-      SelectProject(d, a)
+      Dim d = s.OpenDashboardBehindCheck()
+      AddinSession.SelectProject(d, a)
       d.DeleteStripMenuItem.PerformClick()
-      SelectProject(d, b)
+      AddinSession.SelectProject(d, b)
       d.DeleteStripMenuItem.PerformClick()
       Assert.Equal({"You must delete the sub-projects for this project before you delete the project.",
                     "This project cannot be deleted because  a file has been marked with a tag as 'DoNotDelete'."}, s.Messages)
@@ -285,8 +259,8 @@ Public Class DashboardTests
   Public Sub C8_ArchiveAndUnarchiveAProject()
     Using s As New AddinSession()
       Dim a = AddProject(s, "Alpha")
-      Dim d = OpenBehindCheck(s)
-      SelectProject(d, a)
+      Dim d = s.OpenDashboardBehindCheck()
+      AddinSession.SelectProject(d, a)
       s.Answer(Of frmArchiveProject)(Sub(f)
                                        f.tvwProject.SelectedNode = f.tvwProject.Nodes(0)
                                        f.OK_Button.PerformClick()
@@ -297,7 +271,7 @@ Public Class DashboardTests
       Assert.Same(d.tvwProject.Nodes(1), Node(d, a).Parent)
       Dim b = AddProject(s, "Beta")
       d.RefreshProjectToolStripButton.PerformClick()
-      SelectProject(d, a)
+      AddinSession.SelectProject(d, a)
       Assert.Equal("&UnArchive Projects", d.mnuArchiveProjects.Text)
       s.Answer(Of frmArchiveProject)(Sub(f)
                                        f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(CStr(b), True)(0)
@@ -316,8 +290,8 @@ Public Class DashboardTests
       Dim a = AddProject(s, "Alpha")
       Dim child = AddProject(s, "Child", a)
       Dim b = AddProject(s, "Beta")
-      Dim d = OpenBehindCheck(s)
-      SelectProject(d, b)
+      Dim d = s.OpenDashboardBehindCheck()
+      AddinSession.SelectProject(d, b)
       s.Answer(Of frmSelectProjectToMove)(Sub(f)
                                             f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(CStr(child), True)(0)
                                             f.OK_Button.PerformClick()
@@ -325,7 +299,7 @@ Public Class DashboardTests
       d.MoveStripMenuItem.PerformClick()
       Assert.Equal(child, CInt(s.Scalar("SELECT ParentProjectID FROM tblProject WHERE ProjectID = " & b)))
       Assert.Same(Node(d, child), Node(d, b).Parent)
-      SelectProject(d, a)
+      AddinSession.SelectProject(d, a)
       s.Answer(Of frmSelectProjectToMove)(Sub(f)
                                             f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(CStr(child), True)(0)
                                             f.OK_Button.PerformClick()
@@ -342,9 +316,9 @@ Public Class DashboardTests
       Dim a = AddProject(s, "Alpha", 0, 0)
       Dim b = AddProject(s, "Beta", 0, 1)
       Dim c = AddProject(s, "Child", b)
-      Dim d = OpenBehindCheck(s)
+      Dim d = s.OpenDashboardBehindCheck()
       Node(d, b).Expand()
-      SelectProject(d, c)
+      AddinSession.SelectProject(d, c)
       RaiseDrag(d.tvwProject, "OnDragEnter", Node(d, c), Node(d, c))
       RaiseDrag(d.tvwProject, "OnDragOver", Node(d, c), Node(d, a))
       RaiseDrag(d.tvwProject, "OnDragDrop", Node(d, c), Node(d, a))
@@ -360,13 +334,13 @@ Public Class DashboardTests
       Dim z = AddProject(s, "Zulu", 0, 0)
       Dim m = AddProject(s, "Mike", 0, 1)
       AddProject(s, "Alpha", 0, 2)
-      Dim d = OpenBehindCheck(s)
+      Dim d = s.OpenDashboardBehindCheck()
       Dim order = Function() String.Join(",", d.tvwProject.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text)) & "|" &
                     s.Scalar("SELECT group_concat(ProjectShortName) FROM (SELECT ProjectShortName FROM tblProject ORDER BY NodeIndex)")
-      SelectProject(d, z)
+      AddinSession.SelectProject(d, z)
       d.MoveProjectDownToolStripMenuItem.PerformClick()
       Assert.Equal("Mike,Zulu,Alpha|Mike,Zulu,Alpha", order())
-      SelectProject(d, m)
+      AddinSession.SelectProject(d, m)
       d.MoveProjectDownToolStripMenuItem.PerformClick()
       d.MoveProjectUpToolStripMenuItem.PerformClick()
       d.MoveProjectUpToolStripMenuItem.PerformClick()
@@ -381,8 +355,8 @@ Public Class DashboardTests
   Public Sub C12_AddProjectToOutlookCategories()
     Using s As New AddinSession()
       Dim a = AddProject(s, "Alpha")
-      Dim d = OpenBehindCheck(s)
-      SelectProject(d, a)
+      Dim d = s.OpenDashboardBehindCheck()
+      AddinSession.SelectProject(d, a)
       s.Answer(Of frmOutlookCategories)(Sub(f) f.OK_Button.PerformClick())
       d.AddToCategoriesToolStripItem.PerformClick()
       Dim categories = s.Outlook.GetNamespace("MAPI").Categories
@@ -394,7 +368,7 @@ Public Class DashboardTests
   Public Sub C13_DatabasePropertiesSetTheFileFolderAndTheOwner()
     Using s As New AddinSession()
       s.Scalar("INSERT INTO tblUsers (UserID, UserName, IsDBOwner) VALUES ('boss', 'The Boss', 1), ('ann', 'Ann', 0)")
-      Dim d = OpenBehindCheck(s)
+      Dim d = s.OpenDashboardBehindCheck()
       Try
         LogInProfessional("boss", True)
         Dim folder = Path.GetTempPath().TrimEnd("/"c)
@@ -423,7 +397,7 @@ Public Class DashboardTests
   <Fact>
   Public Sub C14_MoveTheDatabaseFile()
     Using s As New AddinSession()
-      Dim d = OpenBehindCheck(s)
+      Dim d = s.OpenDashboardBehindCheck()
       Dim name = Path.GetFileName(s.DatabaseFile)
       ' The program's own connection string names the file with backslashes (CHelper.ConfirmUserDB).
       OutlookPCAddIn.My.Settings.DefaultConnectionString = "Data Source=" & Path.GetDirectoryName(s.DatabaseFile) & "\" & name
@@ -451,7 +425,7 @@ Public Class DashboardTests
       Try
         LogInProfessional("boss", True)
         s.Scalar("INSERT INTO tblUsers (UserID, UserName, IsDBOwner) VALUES ('boss', 'The Boss', 1)")
-        Dim d = OpenBehindCheck(s)
+        Dim d = s.OpenDashboardBehindCheck()
         Assert.True(d.ConnectToolStripMenuItem.Available)
         Using conn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & other)
           conn.Open()
@@ -483,7 +457,7 @@ Public Class DashboardTests
       Try
         LogInProfessional("boss", True)
         s.Scalar("INSERT INTO tblUsers (UserID, UserName, IsDBOwner) VALUES ('boss', 'The Boss', 1), ('ann', 'Ann', 0)")
-        Dim d = OpenBehindCheck(s)
+        Dim d = s.OpenDashboardBehindCheck()
         Assert.True(d.UsersToolStripMenuItem.Available AndAlso d.UsersToolStripMenuItem.Enabled)
         d.UsersToolStripMenuItem.PerformClick()
         Dim users = AddinSession.OpenForms(Of frmUserMaintenance)().Single()
@@ -501,7 +475,7 @@ Public Class DashboardTests
   <Fact>
   Public Sub C17_HelpWithoutTheHelpFileSaysTheViewerCouldNotLoadIt()
     Using s As New AddinSession()
-      Dim d = OpenBehindCheck(s)
+      Dim d = s.OpenDashboardBehindCheck()
       d.HelpToolStripButton.PerformClick()
       Assert.Contains(Path.Combine(AddinSession.DataFolder, "SyreZaProjectCenter.chm"), s.Messages.Last())
       Assert.Contains("help viewer could not load", s.Messages.Last())
@@ -512,8 +486,8 @@ Public Class DashboardTests
   Public Sub C18_TheDashboardReopensOnTheLastSelectedProject()
     Using s As New AddinSession()
       Dim a = AddProject(s, "Alpha")
-      Dim d = OpenBehindCheck(s)
-      SelectProject(d, a)
+      Dim d = s.OpenDashboardBehindCheck()
+      AddinSession.SelectProject(d, a)
       s.Click("Hide Dashboard")
       s.Click("MissingLink Dashboard")
       d = CType(s.Addin.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview)

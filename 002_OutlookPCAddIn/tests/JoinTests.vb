@@ -77,7 +77,7 @@ Public Class JoinTests
   <Fact>
   Public Sub D7_AssignTasksSendsTheOutlookTaskToTheChosenUsers()
     Using s As New AddinSession()
-      Dim task = Folder(s, Outlook.OlDefaultFolders.olFolderTasks).Items.Cast(Of Outlook.TaskItem)().First()
+      Dim task = s.Folder(Outlook.OlDefaultFolders.olFolderTasks).Items.Cast(Of Outlook.TaskItem)().First()
       Dim p = OpenProject(s, Sub()
                                s.Scalar("INSERT INTO tblUsers (UserID, UserName, UserEmail) VALUES ('tom', 'Tom', 'tom@example.com')")
                                s.Scalar("INSERT INTO tblTask (ProjectID, TaskSummary, OutlookTaskID) VALUES (1, 'Budget', '" & task.EntryID & "')")
@@ -88,7 +88,7 @@ Public Class JoinTests
                                f.OK_Button.PerformClick()
                              End Sub)
       p.mnuAssignTasks.PerformClick()
-      Dim request = Folder(s, Outlook.OlDefaultFolders.olFolderSentMail).Items.Cast(Of Outlook.MailItem)().Single(Function(m) m.Subject = "Task Request: " & task.Subject)
+      Dim request = s.Folder(Outlook.OlDefaultFolders.olFolderSentMail).Items.Cast(Of Outlook.MailItem)().Single(Function(m) m.Subject = "Task Request: " & task.Subject)
       Assert.Equal("tom@example.com", request.To)
     End Using
   End Sub
@@ -96,7 +96,7 @@ Public Class JoinTests
   <Fact>
   Public Sub D8_OpenApptInOutlookShowsTheOutlookAppointment()
     Using s As New AddinSession()
-      Dim appt = Folder(s, Outlook.OlDefaultFolders.olFolderCalendar).Items.Cast(Of Outlook.AppointmentItem)().First()
+      Dim appt = s.Folder(Outlook.OlDefaultFolders.olFolderCalendar).Items.Cast(Of Outlook.AppointmentItem)().First()
       Dim p = OpenProject(s, Sub() s.Scalar("INSERT INTO tblAppointment (ProjectID, AppointmentSummary, StartTime, EndTime, OutlookAppointmentID) VALUES (1, 'Meeting', '" &
                                             Format(appt.Start, "yyyy-MM-dd HH:mm:ss") & "', '" & Format(appt.End, "yyyy-MM-dd HH:mm:ss") & "', '" & appt.EntryID & "')"))
       p.schAppointment.SelectedAppointments.Add(p.schAppointment.Appointments(0))
@@ -164,10 +164,10 @@ Public Class JoinTests
                                           End Sub)
       pane.btnSelectProject.PerformClick()
       pane.btnSaveChanges.PerformClick()
-      Dim inbox = Folder(s, Outlook.OlDefaultFolders.olFolderInbox)
+      Dim inbox = s.Folder(Outlook.OlDefaultFolders.olFolderInbox)
       Assert.Equal(inbox.EntryID, s.Scalar("SELECT OutlookEmailFolderID FROM tblProject WHERE ProjectID = 1"))
       Assert.Equal("Notes", s.Scalar("SELECT ProjectLongName FROM tblProject WHERE ProjectID = 1"))
-      s.Explorer.CurrentFolder = Folder(s, Outlook.OlDefaultFolders.olFolderSentMail)
+      s.Explorer.CurrentFolder = s.Folder(Outlook.OlDefaultFolders.olFolderSentMail)
       AddinSession.Pump()
       Assert.Equal("", pane.txtProjectName.Text)
       s.Explorer.CurrentFolder = inbox
@@ -177,29 +177,18 @@ Public Class JoinTests
     End Using
   End Sub
 
-  Private Shared Function Folder(s As AddinSession, kind As Outlook.OlDefaultFolders) As Outlook.MAPIFolder
-    Return s.Outlook.GetNamespace("MAPI").GetDefaultFolder(kind)
-  End Function
-
   ''' <summary>Stores project 1 (and what setup adds), opens the dashboard as the explorer shows it
   ''' (the refused licence's tree and toolbar enabled as a valid key would) and selects the project,
   ''' in the Professional edition when pro; returns the project window.</summary>
   Private Shared Function OpenProject(s As AddinSession, Optional setup As Action = Nothing, Optional pro As Boolean = False) As frmProject
     s.Scalar("INSERT INTO tblProject (ProjectShortName, ProjectLongName, IsActive, ParentProjectID, DateCreated) VALUES ('Alpha', '', 1, 0, '2024-01-01')")
     If setup IsNot Nothing Then setup()
-    OutlookPCAddIn.My.Settings.CheckForUpdatesDate = Format(Now, "MM/dd/yyyy")
-    s.Explorer.Window.Show()
-    s.Click("MissingLink Dashboard")
-    Dim overview = CType(s.Addin.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview)
-    overview.tvwProject.Enabled = True
-    overview.ToolStrip1.Enabled = True
+    Dim overview = s.OpenDashboardBehindCheck()
     ModHelper.gbIsProfessionalVersion = pro
     Try
-      overview.tvwProject.SelectedNode = overview.tvwProject.Nodes.Find("1", True)(0)
-      AddinSession.Pump()
+      Return AddinSession.SelectProject(overview, 1)
     Finally
       ModHelper.gbIsProfessionalVersion = False
     End Try
-    Return CType(overview.uiPanel2Container.Controls(0), frmProject)
   End Function
 End Class

@@ -15,40 +15,8 @@ Public Class ProjectWindowTests
     End Using
   End Function
 
-  ''' <summary>Files the given Outlook items into the project as the user does: select them in the
-  ''' explorer, "Add to MissingLink", pick the project in frmSelectProject.</summary>
-  Private Shared Sub FileItems(s As AddinSession, projectID As Integer, ParamArray items() As Object)
-    s.Explorer.SelectItems(items)
-    s.Answer(Of frmSelectProject)(Sub(f)
-                                    f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(projectID.ToString, True)(0)
-                                    f.OK_Button.PerformClick()
-                                  End Sub)
-    s.Click("Add to MissingLink")
-    Assert.Equal("You have successfully added " & items.Length & " items.", s.Messages.Last())
-    s.Messages.Clear()
-  End Sub
-
-  Private Shared Function Folder(s As AddinSession, kind As Outlook.OlDefaultFolders) As Outlook.MAPIFolder
-    Return s.Outlook.GetNamespace("MAPI").GetDefaultFolder(kind)
-  End Function
-
   Private Shared Function OutlookItem(s As AddinSession, folderKind As Outlook.OlDefaultFolders, index As Integer) As Object
-    Return Folder(s, folderKind).Items.Item(index)
-  End Function
-
-  ''' <summary>Opens the dashboard as the program does, begins behind the refused licence (tree and
-  ''' toolbar enabled as a valid key leaves them) and selects the project; returns its window.</summary>
-  Private Shared Function OpenProject(s As AddinSession, projectID As Integer) As frmProject
-    OutlookPCAddIn.My.Settings.CheckForUpdatesDate = Format(Now, "MM/dd/yyyy")
-    s.Explorer.Window.Show()
-    AddinSession.Pump()
-    s.Click("MissingLink Dashboard")
-    Dim d = CType(s.Addin.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview)
-    d.tvwProject.Enabled = True
-    d.ToolStrip1.Enabled = True
-    d.tvwProject.SelectedNode = d.tvwProject.Nodes.Find(projectID.ToString, True)(0)
-    AddinSession.Pump()
-    Return CType(d.uiPanel2Container.Controls(0), frmProject)
+    Return s.Folder(folderKind).Items.Item(index)
   End Function
 
   Private Shared Function Dashboard(p As frmProject) As frmProjectOverview
@@ -132,7 +100,7 @@ Public Class ProjectWindowTests
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
       s.Scalar("INSERT INTO tblTag (TagID, SystemID, CanDelete) VALUES ('Customer', 'EMAIL', 1)")
-      Dim p = OpenProject(s, id)
+      Dim p = s.OpenProject(id)
       Assert.Equal("Harbour", p.txtProjectName.Text)
       Assert.False(Dashboard(p).SaveToolStripButton.Enabled)
       p.txtProjectName.Text = "Harbour 2"
@@ -164,7 +132,7 @@ Public Class ProjectWindowTests
   Public Sub D2_TimeEntriesAreAddedEditedAndDeletedInTheGridAndSavedWithTheProject()
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
-      Dim p = OpenProject(s, id)
+      Dim p = s.OpenProject(id)
       p.TabControl1.SelectedIndex = 2
       Dim cats = p.grdTime.RootTable.Columns("CategoryID").ValueList
       Assert.Equal(4, cats.Count)
@@ -201,7 +169,7 @@ Public Class ProjectWindowTests
       Try
         s.Scalar("INSERT INTO tblUsers (UserID, UserName, IsDBOwner) VALUES ('sam', 'Sam Carter', 1), ('tom', 'Tom Hill', 0)")
         Dim id = NewProject("Harbour")
-        Dim p = OpenProject(s, id)
+        Dim p = s.OpenProject(id)
         Assert.Equal(4, p.TabControl1.TabPages.Count)
         p.TabControl1.SelectedIndex = 3
         Assert.Equal(2, p.grdUsers.RowCount)
@@ -227,8 +195,8 @@ Public Class ProjectWindowTests
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
       Dim other = NewProject("Lighthouse")
-      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderSentMail, 1))
-      Dim p = OpenProject(s, id)
+      s.FileItems(id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderSentMail, 1))
+      Dim p = s.OpenProject(id)
       Assert.Equal(2, p.grdEmail.RowCount)
       Dim kickOff = Enumerable.Range(0, 2).First(Function(i) CStr(p.grdEmail.GetRow(i).Cells("Subject").Value).StartsWith("Kick-off"))
       p.grdEmail.MoveTo(p.grdEmail.GetRow(kickOff))
@@ -266,8 +234,8 @@ Public Class ProjectWindowTests
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
       Dim other = NewProject("Lighthouse")
-      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1))
-      Dim p = OpenProject(s, id)
+      s.FileItems(id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1))
+      Dim p = s.OpenProject(id)
       Assert.Equal(1, p.grdContacts.RowCount)
       p.grdContacts.MoveTo(p.grdContacts.GetRow(0))
       p.OpenToolStripMenuItem3.PerformClick()
@@ -305,8 +273,8 @@ Public Class ProjectWindowTests
       Try
         Dim id = NewProject("Harbour")
         Dim other = NewProject("Lighthouse")
-        FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1))
-        Dim p = OpenProject(s, id)
+        s.FileItems(id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1))
+        Dim p = s.OpenProject(id)
         Assert.Equal(1, p.grdFiles.RowCount)
 
         p.NewStripMenuItem.PerformClick()
@@ -370,8 +338,8 @@ Public Class ProjectWindowTests
       s.Scalar("INSERT INTO tblPredefinedTasks (PredefinedDescription) VALUES ('Kick-off')")
       s.Scalar("INSERT INTO tblPredefinedTasksDetail (PredefinedTaskID, TaskSubject, TaskDetails, TaskOrder, ParentTaskID) VALUES (1, 'Plan', 'Plan it', 0, NULL), (1, 'Book room', 'Room 2', 1, 1)")
       Dim budget = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), Outlook.TaskItem)
-      FileItems(s, id, budget)
-      Dim p = OpenProject(s, id)
+      s.FileItems(id, budget)
+      Dim p = s.OpenProject(id)
       p.grdTask.MoveTo(p.grdTask.GetRow(0))
       p.OpenToolStripMenuItem1.PerformClick()
       DoubleClick(p.grdTask)
@@ -382,7 +350,7 @@ Public Class ProjectWindowTests
       Assert.Equal(3, p.grdTask.RowCount)
       Assert.Equal("Plan|Book room|Send the budget draft", String.Join("|", p.grdTask.GetRows().Select(Function(r) CStr(r.Cells("TaskSummary").Value))))
       Assert.Equal(CLng(s.Scalar("SELECT TaskID FROM tblTask WHERE TaskSummary = 'Plan'")), CLng(s.Scalar("SELECT ParentTaskID FROM tblTask WHERE TaskSummary = 'Book room'")))
-      Assert.Equal(3, Folder(s, Outlook.OlDefaultFolders.olFolderTasks).Items.Count)
+      Assert.Equal(3, s.Folder(Outlook.OlDefaultFolders.olFolderTasks).Items.Count)
 
       p.ShowTaskFieldChooser.PerformClick()
       Assert.True(p.grdTask.RootTable.Columns.Contains("DueDate"))
@@ -423,8 +391,8 @@ Public Class ProjectWindowTests
         Dim other = NewProject("Lighthouse")
         Dim weekly = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 1), Outlook.AppointmentItem)
         Dim review = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 2), Outlook.AppointmentItem)
-        FileItems(s, id, weekly, review)
-        Dim p = OpenProject(s, id)
+        s.FileItems(id, weekly, review)
+        Dim p = s.OpenProject(id)
         p.TabControl1.SelectedIndex = 1
         Dim sch = p.schAppointment
         Assert.Equal(#3/4/2024#, sch.SelectedDays.Start)
@@ -473,8 +441,8 @@ Public Class ProjectWindowTests
     Try
       Using s As New AddinSession()
         Dim id = NewProject("Harbour")
-        FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 2))
-        Dim p = OpenProject(s, id)
+        s.FileItems(id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 2))
+        Dim p = s.OpenProject(id)
         p.TabControl1.SelectedIndex = 1
         p.uiPanelTop.SelectedPanel = p.uiPanelAppointments
         p.schAppointment.FirstVisibleTime = New TimeSpan(13, 0, 0)
@@ -510,7 +478,7 @@ Public Class ProjectWindowTests
     Try
       Using s As New AddinSession()
         Dim id = NewProject("Harbour")
-        Dim p = OpenProject(s, id)
+        Dim p = s.OpenProject(id)
         Dim main = p.uiPanelMain.Height
         Assert.InRange(p.uiPanelTop.Height, main * 0.5 - 4, main * 0.5 + 4)
         Assert.InRange(p.uiPanelMiddle.Height, main * 0.2 - 12, main * 0.2 + 4)
@@ -536,8 +504,8 @@ Public Class ProjectWindowTests
   Public Sub E1_EmailWindowShowsTheStoredEmailAndSavesNotesImportanceAndTags()
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
-      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1))
-      Dim p = OpenProject(s, id)
+      s.FileItems(id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1))
+      Dim p = s.OpenProject(id)
       p.OpenToolStripMenuItem.PerformClick()
       Dim f = AddinSession.OpenForms(Of frmEmail)().Single()
       Assert.Equal("Anna Berg", f.txtFrom.Text)
@@ -563,8 +531,8 @@ Public Class ProjectWindowTests
   Public Sub E2_ContactWindowShowsTheStoredContactAndSavesNotesImportanceAndTags()
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
-      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1))
-      Dim p = OpenProject(s, id)
+      s.FileItems(id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1))
+      Dim p = s.OpenProject(id)
       p.OpenToolStripMenuItem3.PerformClick()
       Dim f = AddinSession.OpenForms(Of frmContact)().Single()
       Assert.Equal("Anna", f.txtFirstName.Text)
@@ -591,7 +559,7 @@ Public Class ProjectWindowTests
     File.WriteAllText(plan, "Quay wall plan")
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
-      Dim p = OpenProject(s, id)
+      Dim p = s.OpenProject(id)
       p.NewStripMenuItem.PerformClick()
       Dim f = AddinSession.OpenForms(Of frmFile)().Single()
       s.Answer(Of frmSelectFileToAdd)(Sub(d)
@@ -635,8 +603,8 @@ Public Class ProjectWindowTests
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
       Dim budget = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), Outlook.TaskItem)
-      FileItems(s, id, budget)
-      Dim p = OpenProject(s, id)
+      s.FileItems(id, budget)
+      Dim p = s.OpenProject(id)
       p.OpenToolStripMenuItem1.PerformClick()
       Dim f = AddinSession.OpenForms(Of frmTask)().Single()
       Assert.Equal(#3/12/2024#, f.dtpDueDate.Value.Date)
@@ -665,7 +633,7 @@ Public Class ProjectWindowTests
   Public Sub H1_FindSearchesTheProjectsItemsByTextTagAndImportanceAndOpensThem()
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
-      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1),
+      s.FileItems(id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1),
                 OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 2))
       s.Scalar("INSERT INTO tblContactTag (ContactID, TagID) SELECT ContactID, 'DoNotDelete' FROM tblContact")
       s.Click("Find in MissingLink")
@@ -722,12 +690,12 @@ Public Class ProjectWindowTests
   Public Sub PanelsRefuseToDeleteDoNotDeleteItemsAndToMoveIntoTheRoot()
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
-      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1),
+      s.FileItems(id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderInbox, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1),
                 OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderCalendar, 2))
       For Each kind In {"Contact", "File", "Task", "Appointment"}
         s.Scalar("INSERT INTO tbl" & kind & "Tag (" & kind & "ID, TagID) SELECT " & kind & "ID, 'DoNotDelete' FROM tbl" & kind)
       Next
-      Dim p = OpenProject(s, id)
+      Dim p = s.OpenProject(id)
       For Each item In {p.DeleteToolStripMenuItem3, p.DeleteToolStripMenuItem2, p.DeleteToolStripMenuItem1, p.ToolStripMenuItem10}
         s.AnswerMessage("Are you sure", DialogResult.Yes)
         If item Is p.ToolStripMenuItem10 Then p.schAppointment.SelectedAppointments.Add(p.schAppointment.Appointments(0))
@@ -748,7 +716,7 @@ Public Class ProjectWindowTests
   Public Sub SaveRollsBackTheWholeProjectWhenATimeEntryHasNoCategory()
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
-      Dim p = OpenProject(s, id)
+      Dim p = s.OpenProject(id)
       p.txtProjectName.Text = "Harbour 2"
       p.lstAvailableTags.SelectedItem = "DoNotDelete"
       p.btnAddItem.PerformClick()
@@ -767,9 +735,9 @@ Public Class ProjectWindowTests
   Public Sub DetailWindowsAskToSaveChangesWhenClosed()
     Using s As New AddinSession()
       Dim id = NewProject("Harbour")
-      FileItems(s, id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderSentMail, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1),
+      s.FileItems(id, OutlookItem(s, Outlook.OlDefaultFolders.olFolderSentMail, 1), OutlookItem(s, Outlook.OlDefaultFolders.olFolderContacts, 1),
                 OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1))
-      Dim p = OpenProject(s, id)
+      Dim p = s.OpenProject(id)
       p.OpenToolStripMenuItem.PerformClick()
       p.OpenToolStripMenuItem3.PerformClick()
       p.OpenToolStripMenuItem1.PerformClick()

@@ -303,7 +303,8 @@ Public Class StartTests
   Public Sub D4_D5_D7_D8_NewItemsFromTheProjectsPanelsAreFiledIntoItWhenSaved()
     Using s As New AddinSession()
       Dim projectId = NewProject(s, "Harbour")
-      Dim p = OpenProject(s, projectId)
+      Dim p = s.OpenProject(projectId)
+      s.Messages.Clear()
       For Each menuItem In {p.NewEmailToolStripMenuItem, p.NewContactMenuItem, p.NewToolStripTaskMenu, p.ToolStripMenuItem8}
         menuItem.PerformClick()
         Assert.Equal(projectId, ProjectPanel(s).iProjectID)
@@ -327,9 +328,10 @@ Public Class StartTests
     Using s As New AddinSession()
       Dim projectId = NewProject(s, "Harbour")
       Dim task = CType(FirstItem(s, Outlook.OlDefaultFolders.olFolderTasks), Outlook.TaskItem)
-      FileItems(s, projectId, task)
+      s.FileItems(projectId, task)
       Dim taskId = CLng(s.Scalar("SELECT TaskID FROM tblTask"))
-      Dim p = OpenProject(s, projectId)
+      Dim p = s.OpenProject(projectId)
+      s.Messages.Clear()
       p.grdTask.MoveTo(p.grdTask.GetRow(0))
       p.OpenTaskToolStripMenuItem.PerformClick()
       Assert.Same(task, s.Outlook.ActiveInspector().CurrentItem)
@@ -365,8 +367,9 @@ Public Class StartTests
       appt.Start = Today.AddHours(9)
       appt.End = Today.AddHours(10)
       appt.Save()
-      FileItems(s, projectId, appt)
-      Dim p = OpenProject(s, projectId)
+      s.FileItems(projectId, appt)
+      Dim p = s.OpenProject(projectId)
+      s.Messages.Clear()
       Dim shown = p.schAppointment.Appointments(0)
       p.schAppointment.SelectedAppointments.Add(shown)
       shown.StartTime = Today.AddHours(14)
@@ -377,14 +380,6 @@ Public Class StartTests
       Assert.Equal(Today.AddHours(14), s.Scalar("SELECT StartTime FROM tblAppointment"))
       Assert.Empty(s.Messages)
     End Using
-  End Sub
-
-  ''' <summary>Files the items into the project through "Add to MissingLink", as B3 does.</summary>
-  Private Shared Sub FileItems(s As AddinSession, projectId As Integer, ParamArray items() As Object)
-    s.Explorer.SelectItems(items)
-    s.Answer(Of OutlookPCAddIn.frmSelectProject)(Sub(f) ChooseProject(f.tvwProject, projectId, f.OK_Button))
-    s.Click("Add to MissingLink")
-    s.Messages.Clear()
   End Sub
 
   ''' <summary>Writes the tblCode hand-over rows Project/ID and Project/Description as the project
@@ -428,20 +423,6 @@ Public Class StartTests
     s.Explorer.Window.Show()
     AddinSession.Pump()
   End Sub
-
-  ''' <summary>Opens the dashboard, begins behind the refused licence (tree and toolbar enabled) and
-  ''' selects the project; returns its project window.</summary>
-  Private Shared Function OpenProject(s As AddinSession, projectId As Integer) As OutlookPCAddIn.frmProject
-    ShowExplorer(s)
-    s.Click("MissingLink Dashboard")
-    Dim d = CType(s.Explorer.ViewPanel.Controls(0), OutlookPCAddIn.frmProjectOverview)
-    d.tvwProject.Enabled = True
-    d.ToolStrip1.Enabled = True
-    d.tvwProject.SelectedNode = d.tvwProject.Nodes.Find(CStr(projectId), True)(0)
-    AddinSession.Pump()
-    s.Messages.Clear()
-    Return CType(d.uiPanel2Container.Controls(0), OutlookPCAddIn.frmProject)
-  End Function
 
   ''' <summary>The item with this caption in a strip or one of its drop-downs.</summary>
   Private Shared Function Shown(strip As ToolStrip, caption As String) As ToolStripItem
