@@ -110,7 +110,8 @@ Public NotInheritable Class AddinSession
     Pump()
   End Sub
 
-  Private Shared Iterator Function Items(list As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
+  ''' <summary>The items of a strip and of all its drop-downs.</summary>
+  Public Shared Iterator Function Items(list As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
     For Each i As ToolStripItem In list
       Yield i
       If TypeOf i Is ToolStripDropDownItem Then

@@ -426,7 +426,7 @@ Public Class StartTests
 
   ''' <summary>The item with this caption in a strip or one of its drop-downs.</summary>
   Private Shared Function Shown(strip As ToolStrip, caption As String) As ToolStripItem
-    Return Flatten(strip.Items).First(Function(i) i.Text.Replace("&", "") = caption)
+    Return AddinSession.Items(strip.Items).First(Function(i) i.Text.Replace("&", "") = caption)
   End Function
 
   ''' <summary>A top-level project, stored as the dashboard's New Project does; returns its ID.</summary>
@@ -452,15 +452,4 @@ Public Class StartTests
     Shown(strip, caption).PerformClick()
     AddinSession.Pump()
   End Sub
-
-  Private Shared Iterator Function Flatten(items As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
-    For Each i As ToolStripItem In items
-      Yield i
-      If TypeOf i Is ToolStripDropDownItem Then
-        For Each c In Flatten(CType(i, ToolStripDropDownItem).DropDownItems)
-          Yield c
-        Next
-      End If
-    Next
-  End Function
 End Class
