@@ -459,6 +459,10 @@ Public Class OutlookItemEventsClass1
                 trn.Commit()
                 cn.Close()
                 lblnInTransaction = False
+            Else
+                trn.Rollback()
+                cn.Close()
+                lblnInTransaction = False
             End If
 
 
@@ -829,6 +833,10 @@ Public Class OutlookItemEventsClass1
                 trn.Commit()
                 cn.Close()
                 lblnInTransaction = False
+            Else
+                trn.Rollback()
+                cn.Close()
+                lblnInTransaction = False
             End If
         Catch ex As System.Exception
             If lblnInTransaction Then
@@ -1079,6 +1087,10 @@ Public Class OutlookItemEventsClass1
                     tblAdapter.Update(ldtData)
                 End If
                 trn.Commit()
+                cn.Close()
+                lblnInTransaction = False
+            Else
+                trn.Rollback()
                 cn.Close()
                 lblnInTransaction = False
             End If

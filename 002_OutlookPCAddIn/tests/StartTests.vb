@@ -235,6 +235,22 @@ Public Class StartTests
   End Sub
 
   <Fact>
+  Public Sub F2_SavingAnUnfiledItemFromTheExplorerLeavesTheDatabaseFreeForTheDashboardsSave()
+    Using s As New AddinSession()
+      Dim projectId = NewProject(s, "Harbour")
+      Dim p = s.OpenProject(projectId)
+      Dim contact = FirstItem(s, Outlook.OlDefaultFolders.olFolderContacts)
+      s.Explorer.SelectItems(contact)
+      contact.CompanyName = "Harbour Ltd"
+      contact.Save()
+      p.txtProjectName.Text = "Harbour 2"
+      p.MyParentForm.SaveToolStripButton.PerformClick()
+      Assert.Empty(s.Messages)
+      Assert.Equal("Harbour 2", s.Scalar("SELECT ProjectShortName FROM tblProject WHERE ProjectID = " & projectId))
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub F3_SendingAMailMarkedForFilingWithoutAProjectAsks_NoKeepsItUnsent_WithAProjectItGoes()
     Using s As New AddinSession()
       Dim mail = CType(s.Outlook.CreateItem(Outlook.OlItemType.olMailItem), Outlook.MailItem)
