@@ -1009,7 +1009,7 @@ Public Class AddinModule
           End If
           TryCast(oAddinModule.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview).uiPanel2Container.Controls(0).Dispose()
         End If
-        ' Clearing the panel and the tree empties the overview before it is disposed.
+        ' Clearing the panel and disposing the tree empty the overview before it is disposed.
         TryCast(oAddinModule.AdxOlFormsManager1.Items(0).FormInstances(0), frmProjectOverview).uiPanel2Container.Controls.Clear()
 
         ' Under Mono, Nodes.Clear raises AfterSelect for each node it moves the selection to (.NET raises

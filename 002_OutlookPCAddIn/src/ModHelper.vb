@@ -54,14 +54,12 @@ Public Module ModHelper
     ''' Builds the project's path in the project tree from tblProject, root first, e.g.
     ''' "Customers\Acme\Website" for the project Website under Acme under Customers. It walks up
     ''' through ParentProjectID until a top-level project (ParentProjectID 0 or empty) is reached.
-    ''' A project that is not found gives "", and a parent chain that loops stops at the first
-    ''' project met twice.
+    ''' A project that is not found gives "".
     ''' </summary>
     Public Function BuildTreeNodeList(ByVal piProjectID As Integer, ByVal psConnectionString As String) As String
         Dim sPath As String = ""
         Dim sSQL As String
         Dim iProjectID As Integer = piProjectID
-        Dim oVisited As New List(Of Integer)
 
         Try
             Using oConnection As New VistaDBConnection(psConnectionString)
@@ -69,9 +67,7 @@ Public Module ModHelper
 
                 sSQL = "SELECT ProjectShortName, ParentProjectID FROM tblProject WHERE ProjectID = @ProjectID"
 
-                Do While iProjectID <> 0 And Not oVisited.Contains(iProjectID)
-                    oVisited.Add(iProjectID)
-
+                Do While iProjectID <> 0
                     Using oAdapter As New VistaDBDataAdapter(sSQL, oConnection)
                         oAdapter.SelectCommand.Parameters.AddWithValue("@ProjectID", iProjectID)
                         Using oTable As New DataTable

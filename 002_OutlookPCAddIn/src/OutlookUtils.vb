@@ -11,7 +11,6 @@ Namespace Sample
     Public NotInheritable Class OutlookUtils
 
         Private Shared mb_RefreshCurrentFolderExecuting As Boolean = False
-        Private Shared mi_OutlookVersion As Integer = 0
 
         Private Sub New()
         End Sub
@@ -28,17 +27,10 @@ Namespace Sample
         End Property
 
         ''' <summary>
-        ''' Reads the major version from Outlook's version text, e.g. 12 from "12.0.0.0". The forms
-        ''' manager's OnInitialize calls it once at start-up.
+        ''' The forms manager's OnInitialize calls it once at start-up; nothing here reads Outlook's
+        ''' version, so there is nothing to set up.
         ''' </summary>
         Public Shared Sub InitOutlookVersion(ByVal app As Outlook._Application)
-            Dim sVersion As String = ""
-            Try
-                sVersion = app.Version & ""
-                mi_OutlookVersion = CInt(Val(Split(sVersion, ".")(0)))
-            Catch ex As Exception
-                mi_OutlookVersion = 0
-            End Try
         End Sub
 
         ''' <summary>

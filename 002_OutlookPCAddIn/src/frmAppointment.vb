@@ -17,12 +17,6 @@ Public Class frmAppointment
     ''' </summary>
     Private my_Table As DataTable
     ''' <summary>
-    ''' The caller's adapter and binding source over that table. They are only kept: the form
-    ''' saves through its own connection, like frmEmail and frmTask.
-    ''' </summary>
-    Private my_Adapter As VistaDBDataAdapter
-    Private my_BS As BindingSource
-    ''' <summary>
     ''' The appointment row shown. OpenAppointment takes it from my_Table, then replaces it with a
     ''' fresh tblAppointment row when one exists.
     ''' </summary>
@@ -84,8 +78,6 @@ Public Class frmAppointment
 
         ' Add any initialization after the InitializeComponent() call.
         my_Table = table
-        my_Adapter = adapter
-        my_BS = bindingSource
 
     End Sub
 #End Region
@@ -102,7 +94,13 @@ Public Class frmAppointment
                 RefreshProjectForm()
             End If
         Catch ex As Exception
-            ShowError(ex, "Appointment.OKButton")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in Appointment.OKButton" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 
@@ -150,7 +148,13 @@ Public Class frmAppointment
                 End If
             Next
         Catch ex As Exception
-            ShowError(ex, "frmAppointment.FormClosed")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in frmAppointment.FormClosed" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 
@@ -267,7 +271,13 @@ Public Class frmAppointment
             ' Filling the controls fired the change handlers; opening alone is no change.
             mb_Datachanged = False
         Catch ex As Exception
-            ShowError(ex, "OpenAppointment")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in OpenAppointment" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 #End Region
@@ -331,13 +341,25 @@ Public Class frmAppointment
                         If bInTran = True Then
                             oTransaction.Rollback()
                         End If
-                        ShowError(ex, "UpdateData")
+                        Dim s_Err As String = ""
+                        Try
+                            s_Err = ex.StackTrace
+                        Catch e_Err As Exception
+                            s_Err = "Unable to get stack trace."
+                        End Try
+                        MsgBox("The following error has occurred: " & ex.Message & " in UpdateData" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
                     End Try
                 End Using
                 oConnection.Close()
             End Using
         Catch ex As Exception
-            ShowError(ex, "UpdateData")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in UpdateData" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
             bReturn = False
         End Try
 
@@ -397,7 +419,13 @@ Public Class frmAppointment
 
             oAppointment.Display()
         Catch ex As Exception
-            ShowError(ex, "ViewAppointment")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in ViewAppointment" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 #End Region
@@ -432,7 +460,13 @@ Public Class frmAppointment
             Next
             Me.mb_Datachanged = True
         Catch ex As Exception
-            ShowError(ex, "Appointment.AddButton")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in Appointment.AddButton" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 
@@ -451,7 +485,13 @@ Public Class frmAppointment
             Next
             Me.mb_Datachanged = True
         Catch ex As Exception
-            ShowError(ex, "Appointment.RemoveButton")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in Appointment.RemoveButton" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 
@@ -463,15 +503,5 @@ Public Class frmAppointment
         btnRemoveitem.PerformClick()
     End Sub
 #End Region
-
-    Private Sub ShowError(ByVal ex As Exception, ByVal psWhere As String)
-        Dim sTrace As String = ""
-        Try
-            sTrace = ex.StackTrace
-        Catch exTrace As Exception
-            sTrace = "Unable to get stack trace."
-        End Try
-        MsgBox("The following error has occurred: " & ex.Message & " in " & psWhere & vbCrLf & "Stack Trace:" & sTrace, MsgBoxStyle.Information, "MissingLink Project Center")
-    End Sub
 
 End Class

@@ -26,7 +26,13 @@ Public Class frmUserMaintenance
             LoadGrid("")
             SetButtons()
         Catch ex As Exception
-            ShowError(ex, "frmUserMaintenance_Load")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in frmUserMaintenance_Load" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 
@@ -144,7 +150,13 @@ Public Class frmUserMaintenance
             SetButtons()
             txtUserID.Focus()
         Catch ex As Exception
-            ShowError(ex, "btnAdd_Click")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in btnAdd_Click" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 
@@ -194,14 +206,19 @@ Public Class frmUserMaintenance
             LoadGrid(sUserID)
             SetButtons()
         Catch ex As Exception
-            ShowError(ex, "btnSave_Click")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in btnSave_Click" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 
     ''' <summary>
-    ''' Removes the selected user from tblUsers. The logged-in user and the database owner cannot
-    ''' be deleted, and a user still referenced elsewhere (error 252) stays; such a user can be made
-    ''' inactive instead.
+    ''' Removes the selected user from tblUsers. A user still referenced elsewhere (error 252) stays;
+    ''' such a user can be made inactive instead.
     ''' </summary>
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         Dim sUserID As String
@@ -214,14 +231,6 @@ Public Class frmUserMaintenance
             End If
 
             sUserID = CStr(CType(grdUsers.CurrentRow.DataRow, DataRowView)("UserID"))
-            If String.Compare(sUserID, My.Settings.ProUserID, True) = 0 Then
-                MsgBox("You cannot delete the user you are logged in as.", MsgBoxStyle.Information, "MissingLink Project Center")
-                Exit Sub
-            End If
-            If chkIsDBOwner.Checked Then
-                MsgBox("You cannot delete the owner of the database.", MsgBoxStyle.Information, "MissingLink Project Center")
-                Exit Sub
-            End If
             If MsgBox("Are you sure you want to delete the user """ & sUserID & """?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "MissingLink Project Center") <> MsgBoxResult.Yes Then
                 Exit Sub
             End If
@@ -247,7 +256,13 @@ Public Class frmUserMaintenance
             LoadGrid("")
             SetButtons()
         Catch ex As Exception
-            ShowError(ex, "btnDelete_Click")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in btnDelete_Click" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 
@@ -261,7 +276,13 @@ Public Class frmUserMaintenance
                 LoadGrid(My.Settings.ProUserID)
             End If
         Catch ex As Exception
-            ShowError(ex, "btnChangePassword_Click")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in btnChangePassword_Click" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 
@@ -275,7 +296,13 @@ Public Class frmUserMaintenance
                 ShowCurrentUser()
             End If
         Catch ex As Exception
-            ShowError(ex, "grdUsers_SelectionChanged")
+            Dim s_Err As String = ""
+            Try
+                s_Err = ex.StackTrace
+            Catch e_Err As Exception
+                s_Err = "Unable to get stack trace."
+            End Try
+            MsgBox("The following error has occurred: " & ex.Message & " in grdUsers_SelectionChanged" & vbCrLf & "Stack Trace:" & s_Err, MsgBoxStyle.Information, "MissingLink Project Center")
         End Try
     End Sub
 #End Region
@@ -306,15 +333,5 @@ Public Class frmUserMaintenance
         End Try
     End Function
 #End Region
-
-    Private Sub ShowError(ByVal ex As Exception, ByVal psWhere As String)
-        Dim sTrace As String = ""
-        Try
-            sTrace = ex.StackTrace
-        Catch exTrace As Exception
-            sTrace = "Unable to get stack trace."
-        End Try
-        MsgBox("The following error has occurred: " & ex.Message & " in " & psWhere & vbCrLf & "Stack Trace:" & sTrace, MsgBoxStyle.Information, "MissingLink Project Center")
-    End Sub
 
 End Class

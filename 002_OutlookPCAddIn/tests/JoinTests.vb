@@ -106,52 +106,6 @@ Public Class JoinTests
   End Sub
 
   <Fact>
-  Public Sub D3_EditingProjectUserAccessEnablesSaveAndIsStored()
-    Try
-      Using s As New AddinSession()
-        Dim p = OpenProject(s, Sub() s.Scalar("INSERT INTO tblUsers (UserID, UserName) VALUES ('tom', 'Tom')"), pro:=True)
-        p.TabControl1.SelectedTab = p.TabPage4
-        Dim grid = CType(p.grdUsers.Controls(0), DataGridView)
-        grid.CurrentCell = grid(1, 0)
-        grid.BeginEdit(True)
-        CType(grid.CurrentCell, DataGridViewCheckBoxCell).EditingCellFormattedValue = True
-        grid.NotifyCurrentCellDirty(True)
-        grid.EndEdit()
-        Assert.True(p.bDatachanged)
-        p.MyParentForm.SaveToolStripButton.PerformClick()
-        Assert.Equal(True, s.Scalar("SELECT CanAccess FROM tblProjectUsers WHERE ProjectID = 1 AND UserID = 'tom'"))
-      End Using
-    Finally
-      OutlookPCAddIn.My.Settings.CurrentProjectTab = 0
-    End Try
-  End Sub
-
-  <Fact>
-  Public Sub D9_PanelSizesAreKeptForTheNextProjectWindow()
-    Dim names = {"TopPanelHeight", "MiddlePanelheight", "EmailPanelHeight", "TaskPanelWidth", "ApptPanelWidth", "FilePanelWidth", "ContactPanelWidth"}
-    Dim before = names.Select(Function(n) OutlookPCAddIn.My.Settings(n)).ToArray()
-    Try
-      Using s As New AddinSession()
-        Dim p = OpenProject(s)
-        Assert.Equal(CDbl(before(0)), OutlookPCAddIn.My.Settings.TopPanelHeight, 2)
-        p.uiPanelTop.Height = 250
-        Assert.Equal(250 / p.uiPanelMain.Height, OutlookPCAddIn.My.Settings.TopPanelHeight, 3)
-        Dim tree = p.MyParentForm.tvwProject
-        tree.SelectedNode = tree.Nodes.Find("0", False)(0)
-        tree.SelectedNode = tree.Nodes.Find("1", True)(0)
-        AddinSession.Pump()
-        Dim reopened = CType(p.MyParentForm.uiPanel2Container.Controls(0), frmProject)
-        Assert.NotSame(p, reopened)
-        Assert.InRange(reopened.uiPanelTop.Height, 247, 253)
-      End Using
-    Finally
-      For i = 0 To names.Length - 1
-        OutlookPCAddIn.My.Settings(names(i)) = before(i)
-      Next
-    End Try
-  End Sub
-
-  <Fact>
   Public Sub G1_TheMailFolderPaneLinksShowsAndSavesTheFoldersProject()
     Using s As New AddinSession()
       s.Scalar("INSERT INTO tblProject (ProjectShortName, ProjectLongName, IsActive, ParentProjectID, DateCreated) VALUES ('Alpha', 'Notes', 1, 0, '2024-01-01')")

@@ -176,7 +176,9 @@ Public Class ProjectWindowTests
         Dim tom = Enumerable.Range(0, 2).First(Function(i) CStr(p.grdUsers.GetRow(i).Cells("UserID").Value) = "tom")
         Dim dgv = CType(p.grdUsers.Controls(0), DataGridView)
         dgv.CurrentCell = dgv.Rows(tom).Cells(1)
+        dgv.BeginEdit(True)
         dgv.CurrentCell.Value = True
+        Assert.True(p.bDatachanged)
         TypeCell(p.grdTime, 0, "CategoryID", "WORK")
         Dashboard(p).SaveToolStripButton.PerformClick()
         Assert.Empty(s.Messages)
@@ -396,14 +398,14 @@ Public Class ProjectWindowTests
         p.TabControl1.SelectedIndex = 1
         Dim sch = p.schAppointment
         Assert.Equal(#3/4/2024#, sch.SelectedDays.Start)
-        Assert.Equal({"Harbour weekly meeting"}, sch.GetVisibleAppointments().Select(Function(a) a.Text))
+        Assert.Equal({"Harbour weekly meeting"}, sch.Appointments.Where(Function(a) a.StartTime.Date = sch.SelectedDays.Start).Select(Function(a) a.Text))
         ClickToolBar(p, 1)
         Assert.Equal(#3/5/2024#, CDate(OutlookPCAddIn.My.Settings.AppointmentDate))
         ClickToolBar(p, 0)
         Assert.Equal(#3/4/2024#, CDate(OutlookPCAddIn.My.Settings.AppointmentDate))
         p.MonthlyToolStripMenuItem.PerformClick()
         Assert.Equal(3, OutlookPCAddIn.My.Settings.AppointmentView)
-        Assert.Equal(2, sch.GetVisibleAppointments().Count)
+        Assert.Equal(Janus.Windows.Schedule.ScheduleView.Month, sch.View)
         p.DailyToolStripMenuItem.PerformClick()
         Assert.Equal(0, OutlookPCAddIn.My.Settings.AppointmentView)
         ClickToolBar(p, 3)

@@ -14,9 +14,7 @@ Public Class ReportTests
       AddProject("Old", active:=False)
       Dim options = RunFromTree(Of frmProjectListingReport)(s, "node_ProjectSummary")
       options.Print_Button.PerformClick()
-      Dim doc = ShownDocument()
-      Assert.Equal({"Alpha", "Alpha child"}, Details(doc, "ProjectName"))
-      Assert.Equal({"Current Projects", "Alpha"}, Details(doc, "ParentProjectName"))
+      Assert.Equal({"Alpha Current Projects [x]", "Alpha child Alpha [x]"}, Body(ShownDocument()))
     End Using
   End Sub
 
@@ -29,15 +27,11 @@ Public Class ReportTests
       AddTask(AddProject("Old", active:=False), "Old task", "Old details", True)
       Dim options = RunFromTree(Of frmRptProjectTaskListing)(s, "node_ProjectTaskList")
       options.Print_Button.PerformClick()
-      Dim doc = ShownDocument()
-      Assert.Equal({"Alpha"}, doc.RecordsOf("GroupHeader").Select(Function(r) r.Fields("ProjectDesc")))
-      Assert.Equal({"Write plan"}, Details(doc, "TaskSummary"))
-      Assert.Equal({"Plan details"}, Details(doc, "TaskDetails"))
+      Dim plan = "Write plan " & Today.ToString("d") & " " & Today.AddDays(7).ToString("d") & " [x]"
+      Assert.Equal({"Project: Alpha", plan, "Plan details"}, Body(ShownDocument()))
       options.cmbShowDetails.SelectedIndex = 1
       options.Print_Button.PerformClick()
-      doc = ShownDocument()
-      Assert.Equal({"Write plan"}, Details(doc, "TaskSummary"))
-      Assert.DoesNotContain("Plan details", doc.Text)
+      Assert.Equal({"Project: Alpha", plan}, Body(ShownDocument()))
     End Using
   End Sub
 
@@ -52,9 +46,10 @@ Public Class ReportTests
       AddAppointment(AddProject("Old", active:=False), "Old review", Today.AddHours(12))
       Dim options = RunFromTree(Of frmRptProjectApptListing)(s, "node_ApptListing")
       options.Print_Button.PerformClick()
-      Dim doc = ShownDocument()
+      Dim d = Today.ToString("d")
       Assert.Empty(s.Messages)
-      Assert.Equal({"Kick-off", "Late call", "Old review"}, Details(doc, "AppointmentSummary"))
+      Assert.Equal({"Project: Alpha", "Kick-off " & d & " " & d, "Late call " & d & " " & Today.AddDays(1).ToString("d"),
+                    "Project: Old", "Old review " & d & " " & d}, Body(ShownDocument()))
     End Using
   End Sub
 
@@ -69,11 +64,9 @@ Public Class ReportTests
       AddTime(beta, "TRAVEL", 8, Today.AddHours(-1))
       Dim options = RunFromTree(Of frmRptTimeSummary)(s, "node_TimeSummary")
       options.Print_Button.PerformClick()
-      Dim doc = ShownDocument()
       Assert.Empty(s.Messages)
-      Assert.Equal({"0.50", "3.50", "3.00"}, Details(doc, "Hours"))
-      Assert.Equal({"4.00", "3.00"}, doc.RecordsOf("GroupFooter").Select(Function(r) r.Fields("Hours")))
-      Assert.Equal("7.00", doc.RecordsOf("ReportFooter").Single().Fields("Hours"))
+      Assert.Equal({"Project: Alpha", "MEETING meeting hours 0.50", "WORK work hours 3.50", "Total Hours: 4.00",
+                    "Project: Beta", "TRAVEL travel hours 3.00", "Total Hours: 3.00", "Report Total: 7.00"}, Body(ShownDocument()))
     End Using
   End Sub
 
@@ -89,11 +82,9 @@ Public Class ReportTests
       options.dtpFromDate.Value = Today.AddDays(-3)
       options.dtpEndDate.Value = Today.AddDays(-1)
       options.Print_Button.PerformClick()
-      Dim doc = ShownDocument()
       Assert.Empty(s.Messages)
-      Assert.Equal({"1.00", "2.00"}, Details(doc, "Hours"))
-      Assert.Equal({Today.AddDays(-3).ToString("d"), Today.AddDays(-1).ToString("d")}, Details(doc, "ActionDate"))
-      Assert.Equal("3.00", doc.RecordsOf("ReportFooter").Single().Fields("Hours"))
+      Assert.Equal({"Project: Alpha", "WORK " & Today.AddDays(-3).ToString("d") & " work hours 1.00",
+                    "WORK " & Today.AddDays(-1).ToString("d") & " work hours 2.00", "Total Hours: 3.00", "Report Total: 3.00"}, Body(ShownDocument()))
     End Using
   End Sub
 
@@ -101,7 +92,7 @@ Public Class ReportTests
   Public Sub I6_CategoryListingRunsStraightFromTheTreeOnADoubleClick()
     Using s As New AddinSession()
       Dim doc = RunFromTree(Of Document)(s, "node_CatListing", doubleClick:=True)
-      Assert.Equal({"ADMIN", "MEETING", "TRAVEL", "WORK"}, Details(doc, "CategoryID").OrderBy(Function(c) c))
+      Assert.Equal({"ADMIN Administration [x]", "MEETING Meetings [x]", "TRAVEL Travel [x]", "WORK Project work [x]"}, Body(doc).OrderBy(Function(c) c))
       Assert.Equal("Time Category Listing Report", AddinSession.OpenForms(Of frmReportViewer)().Single().Text)
     End Using
   End Sub
@@ -120,7 +111,7 @@ Public Class ReportTests
                                       End Sub)
         ClickTool(viewer, "Export Report")
       Next
-      Assert.Contains("Administration", viewer.Viewer1.ShownText)
+      Assert.Contains("Administration", viewer.Viewer1.Document.Text)
       Assert.Equal({"The Export is Complete", "The Export is Complete"}, s.Messages)
       Assert.Contains(">Administration</", File.ReadAllText(xls))
       Assert.StartsWith("%PDF-", File.ReadAllText(pdf))
@@ -174,9 +165,12 @@ Public Class ReportTests
     Return AddinSession.OpenForms(Of frmReportViewer)().Last().Viewer1.Document
   End Function
 
-  ''' <summary>The printed text of one field in every detail row, in print order.</summary>
-  Private Shared Function Details(doc As Document, field As String) As List(Of String)
-    Return doc.RecordsOf("Detail").Select(Function(r) r.Fields(field)).ToList()
+  ''' <summary>The lines of the first page between the column headings' rule and the page footer's,
+  ''' runs of spaces read as one, blank lines and rules left out.</summary>
+  Private Shared Function Body(doc As Document) As List(Of String)
+    Dim lines = doc.Pages(0).Lines.Select(Function(l) Text.RegularExpressions.Regex.Replace(l.Trim(), " +", " ")).ToList()
+    Dim first = lines.FindIndex(Function(l) l.StartsWith("---")), last = lines.FindLastIndex(Function(l) l.StartsWith("---"))
+    Return lines.Skip(first + 1).Take(last - first - 1).Where(Function(l) l <> "" AndAlso Not l.StartsWith("---")).ToList()
   End Function
 
   Private Shared Function Connection() As VistaDB.Provider.VistaDBConnection

@@ -50,7 +50,6 @@ namespace DataDynamics.ActiveReports
 
         public event EventHandler ReportStart;
         public event EventHandler DataInitialize;
-        public event EventHandler ReportEnd;
 
         public void BeginInit() { }
         public void EndInit() { }
@@ -70,7 +69,6 @@ namespace DataDynamics.ActiveReports
             };
             new Renderer(this, GetRows(), runTime).Render(doc);
             Document = doc;
-            ReportEnd?.Invoke(this, EventArgs.Empty);
         }
 
         private List<DataRow> GetRows()
@@ -271,8 +269,7 @@ namespace DataDynamics.ActiveReports
                         string text = c.GetPrintText();
                         rec.Items.Add(new Doc.DocumentItem
                         {
-                            Control = c.Name, Text = text, Left = c.Left, Line = top,
-                            DataField = (c as TextBox)?.DataField ?? (c as CheckBox)?.DataField,
+                            Text = text, Left = c.Left, Line = top,
                         });
                         // The control's own columns, widened into the free space up to its neighbours,
                         // since the fixed pitch is coarser than the proportional fonts it stands for.
@@ -409,7 +406,7 @@ namespace DataDynamics.ActiveReports
             {
                 var c = new Doc.DocumentRecord { Section = r.Section, SectionType = r.SectionType };
                 foreach (Doc.DocumentItem i in r.Items)
-                    c.Items.Add(new Doc.DocumentItem { Control = i.Control, DataField = i.DataField, Text = i.Text, Left = i.Left, Line = i.Line });
+                    c.Items.Add(new Doc.DocumentItem { Text = i.Text, Left = i.Left, Line = i.Line });
                 c.Lines.AddRange(r.Lines);
                 return c;
             }

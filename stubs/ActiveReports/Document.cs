@@ -43,12 +43,6 @@ namespace DataDynamics.ActiveReports.Document
                 return sb.ToString();
             }
         }
-
-        /// <summary>The records printed by sections of one kind: "Detail", "GroupHeader", "PageFooter", ...</summary>
-        public List<DocumentRecord> RecordsOf(string sectionType)
-        {
-            return Records.FindAll(r => r.SectionType == sectionType);
-        }
     }
 
     /// <summary>One page: its number (from 1) and its text lines.</summary>
@@ -62,8 +56,6 @@ namespace DataDynamics.ActiveReports.Document
     /// <summary>One printed control of a record.</summary>
     public class DocumentItem
     {
-        public string Control { get; set; }
-        public string DataField { get; set; }
         public string Text { get; set; }
         /// <summary>Left edge in inches, and the line of its page it stands on (from 0).</summary>
         public float Left { get; set; }
@@ -81,28 +73,6 @@ namespace DataDynamics.ActiveReports.Document
         public bool Repeated { get; set; }
         public List<DocumentItem> Items { get; } = new List<DocumentItem>();
         public List<string> Lines { get; } = new List<string>();
-
-        /// <summary>Printed text by control Name.</summary>
-        public Dictionary<string, string> Values
-        {
-            get
-            {
-                var d = new Dictionary<string, string>();
-                foreach (DocumentItem i in Items) if (i.Control != null) d[i.Control] = i.Text;
-                return d;
-            }
-        }
-
-        /// <summary>Printed text by DataField, for bound text boxes and check boxes ("[x]"/"[ ]").</summary>
-        public Dictionary<string, string> Fields
-        {
-            get
-            {
-                var d = new Dictionary<string, string>(System.StringComparer.OrdinalIgnoreCase);
-                foreach (DocumentItem i in Items) if (!string.IsNullOrEmpty(i.DataField)) d[i.DataField] = i.Text;
-                return d;
-            }
-        }
 
         public override string ToString() => string.Join("\n", Lines);
     }

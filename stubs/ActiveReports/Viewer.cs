@@ -139,9 +139,6 @@ namespace DataDynamics.ActiveReports.Viewer
             }
         }
 
-        /// <summary>The text now in the page area.</summary>
-        public string ShownText => PageBox.Text;
-
         internal bool TocEnabled
         {
             get => tocEnabled;

@@ -13,12 +13,7 @@ namespace LogicNP.CryptoLicensing
     /// <summary>A licence code checked against a validation key; no code is accepted.</summary>
     public class CryptoLicense
     {
-        public CryptoLicense(string licenseCode, string validationKey)
-        {
-            LicenseCode = licenseCode ?? "";
-        }
-
-        public string LicenseCode { get; }
+        public CryptoLicense(string licenseCode, string validationKey) { }
 
         public LicenseStatus Status => LicenseStatus.Invalid;
 
@@ -33,17 +28,15 @@ namespace LogicNP.CryptoLicensing
     /// <summary>Generates licence codes from a licence project; no code is made.</summary>
     public class CryptoLicenseGenerator
     {
-        public string ProjectFile { get; private set; } = "";
-        public string LicenseCode { get; private set; } = "";
         public DateTime DateExpires { get; set; }
         public int Features { get; set; }
 
         /// <summary>The codes made by the last Generate: one empty code.</summary>
         public string[] LicenseCodes { get; private set; } = new string[0];
 
-        public void LoadProject(string projectFile) { ProjectFile = projectFile ?? ""; }
+        public void LoadProject(string projectFile) { }
 
-        public void SetLicenseCode(string licenseCode) { LicenseCode = licenseCode ?? ""; }
+        public void SetLicenseCode(string licenseCode) { }
 
         public void Generate() { LicenseCodes = new[] { "" }; }
     }

@@ -15,25 +15,18 @@ namespace Redemption
 
     public interface RDOSession
     {
-        bool LoggedOn { get; }
         void Logon(object ProfileName = null, object Password = null, object ShowDialog = null, object NewSession = null,
                    object ParentWindowHandle = null, object NoMailbox = null);
-        void Logoff();
     }
 
     public class RDOSessionClass : RDOSession
     {
-        public bool LoggedOn { get; private set; }
-
         /// <summary>Logs on to the running Outlook's store (a COMException when Outlook is not running).</summary>
         public void Logon(object ProfileName = null, object Password = null, object ShowDialog = null, object NewSession = null,
                           object ParentWindowHandle = null, object NoMailbox = null)
         {
             if (OutlookStandIn.Application == null) throw new COMException("No MAPI profile: Outlook is not running.");
-            LoggedOn = true;
         }
-
-        public void Logoff() => LoggedOn = false;
     }
 
     public interface SafeMailItem
@@ -69,7 +62,7 @@ namespace Redemption
 
     public class Attachment
     {
-        public const int PR_ATTACH_SIZE = 0x0E200003, PR_ATTACH_LONG_FILENAME = 0x3707001E, PR_ATTACH_CONTENT_ID = 0x3712001E;
+        public const int PR_ATTACH_CONTENT_ID = 0x3712001E;
         readonly AttachmentClass a;
         internal Attachment(AttachmentClass a) { this.a = a; }
 
@@ -77,15 +70,12 @@ namespace Redemption
         public string FileName => a.FileName;
         public int Size => a.Size;
 
-        /// <summary>A MAPI property of the attachment: the content-id ("" when none), the long file name or the
-        /// size; null for any other tag.</summary>
+        /// <summary>A MAPI property of the attachment: the content-id ("" when none); null for any other tag.</summary>
         public object Fields(int PropTag)
         {
             switch (PropTag)
             {
                 case PR_ATTACH_CONTENT_ID: return a.ContentId;
-                case PR_ATTACH_LONG_FILENAME: return a.FileName;
-                case PR_ATTACH_SIZE: return a.Size;
                 default: return null;
             }
         }

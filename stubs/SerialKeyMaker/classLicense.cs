@@ -16,12 +16,7 @@ namespace PG.SerialKeyMaker.Utility.API
     /// <summary>Serial keys for one application key.</summary>
     public class classLicense
     {
-        public classLicense(string applicationKey)
-        {
-            ApplicationKey = applicationKey ?? "";
-        }
-
-        public string ApplicationKey { get; }
+        public classLicense(string applicationKey) { }
 
         /// <summary>A demo key valid for the given days: none is made, the key is empty.</summary>
         public string MakeDemoKey(string applicationKey, int days) => "";

@@ -103,10 +103,6 @@ namespace VistaDB.Provider
 
         public new VistaDBDataAdapter DataAdapter { get => (VistaDBDataAdapter)base.DataAdapter; set => base.DataAdapter = value; }
 
-        public new VistaDBCommand GetInsertCommand() => (VistaDBCommand)base.GetInsertCommand();
-        public new VistaDBCommand GetUpdateCommand() => (VistaDBCommand)base.GetUpdateCommand();
-        public new VistaDBCommand GetDeleteCommand() => (VistaDBCommand)base.GetDeleteCommand();
-
         protected override void ApplyParameterInfo(DbParameter parameter, DataRow row, StatementType statementType, bool whereClause) { }
         protected override string GetParameterName(int parameterOrdinal) => "@p" + parameterOrdinal;
         protected override string GetParameterName(string parameterName) => "@" + parameterName;

@@ -44,7 +44,6 @@ namespace Janus.Windows.Schedule
     /// </summary>
     public class RecurrencePattern
     {
-        private bool editing;
         private TimeSpan? duration;
 
         public RecurrenceType RecurrenceType { get; set; } = RecurrenceType.Daily;
@@ -61,14 +60,12 @@ namespace Janus.Windows.Schedule
         public TimeSpan StartTime { get; set; }
         public TimeSpan EndTime { get; set; }
         public TimeSpan Duration { get => duration ?? (EndTime - StartTime); set => duration = value; }
-        public bool IsEditing => editing;
 
-        public void BeginEdit() { editing = true; }
+        public void BeginEdit() { }
 
         /// <summary>Ends the edit and puts the pattern in order (interval at least 1, a valid day of month and duration).</summary>
         public void EndEdit()
         {
-            editing = false;
             if (Interval < 1) Interval = 1;
             if (Duration < TimeSpan.Zero) duration = Duration.Add(TimeSpan.FromDays(1));
             if (PatternEndDate < PatternStartDate && RecurrenceEndMode == RecurrenceEndMode.EndByDate) PatternEndDate = PatternStartDate;

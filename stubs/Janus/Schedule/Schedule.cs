@@ -60,8 +60,6 @@ namespace Janus.Windows.Schedule
         public TimeSpan Duration => end - start;
         public RecurrencePattern RecurrencePattern { get; set; }
         public bool IsRecurring => RecurrencePattern != null || master != null;
-        /// <summary>The recurring appointment this is an occurrence of (Nothing for others).</summary>
-        public ScheduleAppointment MasterAppointment => master;
         /// <summary>The bound row (a DataRowView), Nothing for a free-standing appointment.</summary>
         public object DataRow => item ?? master?.item;
         public Schedule Schedule => owner;
@@ -240,9 +238,6 @@ namespace Janus.Windows.Schedule
             l.Sort((a, b) => a.StartTime.CompareTo(b.StartTime));
             return l;
         }
-
-        /// <summary>The appointments the current view shows.</summary>
-        public List<ScheduleAppointment> GetVisibleAppointments() { var v = VisibleDays; return GetAppointments(v.FirstDay, v.LastDay); }
 
         private void Shift(int dir)
         {

@@ -7,7 +7,6 @@ namespace ObroVik.MSO
     [Flags]
     public enum ADXOfficeHostApp
     {
-        ohaNone = 0,
         ohaOutlook = 4,
     }
 
@@ -15,31 +14,21 @@ namespace ObroVik.MSO
     [Flags]
     public enum ADXOlExplorerItemTypes
     {
-        adxOLNone = 0,
         adxOLMailItem = 1,
         adxOLAppointmentItem = 2,
         adxOLContactItem = 4,
         adxOLTaskItem = 8,
-        adxOLJournalItem = 16,
-        adxOLNoteItem = 32,
-        adxOLPostItem = 64,
     }
 
     /// <summary>Which ribbons a ribbon control belongs to (bit set). 16777216 = the Outlook explorer ribbon.</summary>
     [Flags]
     public enum ADXRibbons
     {
-        msrNone = 0,
-        msrOutlookMailRead = 1 << 20,
-        msrOutlookMailCompose = 1 << 21,
-        msrOutlookContact = 1 << 22,
-        msrOutlookTask = 1 << 23,
         msrOutlookExplorer = 1 << 24,
     }
 
     public enum ADXRibbonXControlSize
     {
-        adxRibbonXControlSizeRegular = 0,
         adxRibbonXControlSizeLarge = 1,
     }
 

@@ -12,9 +12,7 @@ namespace ObroVik.OL
         olAppointmentItem = 2,
         olContactItem = 4,
         olTaskItem = 8,
-        olJournalItem = 16,
         olNoteItem = 32,
-        olPostItem = 64,
     }
 
     /// <summary>Item kinds (bit set) whose inspectors get the form; 2690 = mail, appointment, contact, task.</summary>
@@ -22,52 +20,34 @@ namespace ObroVik.OL
     public enum ADXOlInspectorItemTypes
     {
         olUnknownItem = 0,
-        olDistributionListItem = 1,
         olMailItem = 2,
-        olJournalItem = 4,
         olNoteItem = 8,
-        olPostItem = 16,
-        olReportItem = 32,
-        olMeetingItem = 64,
         olAppointmentItem = 128,
-        olDocumentItem = 256,
         olContactItem = 512,
-        olSharingItem = 1024,
         olTaskItem = 2048,
     }
 
     /// <summary>Where an explorer form goes; 5 = in place of the folder view (the web-view layout).</summary>
     public enum ADXOlExplorerLayout
     {
-        Unknown = 0,
-        RightSide = 1,
-        LeftSide = 2,
-        TopSide = 3,
-        BottomSide = 4,
         WebViewPane = 5,
     }
 
     /// <summary>Where an inspector form goes; 2 = the region at the bottom of the inspector.</summary>
     public enum ADXOlInspectorLayout
     {
-        Unknown = 0,
-        RightSide = 1,
         BottomSide = 2,
-        TopSide = 3,
-        LeftSide = 4,
     }
 
     public enum ADXOlSplitterBehavior
     {
         Standard = 0,
-        None = 1,
     }
 
-    /// <summary>What happens to an explorer form that is taken out of view: 0 = disposed, 1/2 = kept for reuse.</summary>
+    /// <summary>What happens to an explorer form that is taken out of view: 0 = disposed, 2 = kept for reuse.</summary>
     public enum ADXOlCachingStrategy
     {
         None = 0,
-        OneInstanceForAllFolders = 1,
         OneInstanceForFolder = 2,
     }
 
@@ -82,13 +62,8 @@ namespace ObroVik.OL
     /// <summary>Arguments of ADXOlFormsManager.ADXBeforeFolderSwitchEx: SrcFolder is the folder being left.</summary>
     public class BeforeFolderSwitchExEventArgs : EventArgs
     {
-        public BeforeFolderSwitchExEventArgs(object srcFolder, object dstFolder)
-        {
-            SrcFolder = srcFolder;
-            DstFolder = dstFolder;
-        }
+        public BeforeFolderSwitchExEventArgs(object srcFolder, object dstFolder) { SrcFolder = srcFolder; }
         public object SrcFolder { get; }
-        public object DstFolder { get; }
     }
 
     /// <summary>Arguments of ADXOlFormsManager.ADXReadingPaneHide (declared; the stand-in has no reading pane).</summary>
