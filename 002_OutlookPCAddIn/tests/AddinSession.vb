@@ -100,6 +100,36 @@ Public NotInheritable Class AddinSession
     Next
   End Sub
 
+  ''' <summary>Clicks a cell of a grid as the mouse does: the button-down and -up messages reach the grid's window.</summary>
+  Public Shared Sub ClickCell(grid As Janus.Windows.GridEX.GridEX, row As Integer, key As String)
+    Dim v = CType(grid.Controls(0), DataGridView)
+    Dim r = v.GetCellDisplayRectangle(v.Columns.Cast(Of DataGridViewColumn)().First(Function(c) CType(c.Tag, Janus.Windows.GridEX.GridEXColumn).Key = key).Index, row, False)
+    Dim at = New IntPtr((r.Y + r.Height \ 2) << 16 Or (r.X + r.Width \ 2))
+    For Each m In {Message.Create(v.Handle, &H201, New IntPtr(1), at), Message.Create(v.Handle, &H202, IntPtr.Zero, at)}
+      GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(v, {m})
+    Next
+    Pump()
+  End Sub
+
+  ''' <summary>Types on the keyboard into the focused control of a form (vbTab: Tab, vbCr: Return): each key's down,
+  ''' character and up messages go through the message loop's pre-processing to the control's window.</summary>
+  Public Shared Sub PressKeys(form As Form, keys As String)
+    For Each k In keys
+      Dim target = Focused(form)
+      For Each msg In {&H100, &H102, &H101} ' WM_KEYDOWN, WM_CHAR, WM_KEYUP
+        Dim m = Message.Create(target.Handle, msg, New IntPtr(If(msg = &H102, AscW(k), AscW(Char.ToUpper(k)))), IntPtr.Zero)
+        If target.PreProcessControlMessage(m) = PreProcessControlState.MessageProcessed Then Exit For
+        GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {m})
+      Next
+      Pump(1)
+    Next
+  End Sub
+
+  Private Shared Function Focused(c As Control) As Control
+    If c.Focused Then Return c
+    Return c.Controls.Cast(Of Control)().Select(Function(child) Focused(child)).FirstOrDefault(Function(f) f IsNot Nothing)
+  End Function
+
   ''' <summary>Clicks the add-in's button or menu item with this caption in the explorer (command
   ''' bar, menu bar, item context menu or ribbon).</summary>
   Public Sub Click(caption As String)

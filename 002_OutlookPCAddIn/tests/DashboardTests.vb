@@ -505,8 +505,8 @@ Public Class DashboardTests
       Dim rows = f.grdDetails.RowCount
       f.grdDetails.MoveTo(f.grdDetails.GetRows().First(Function(r) r.Cells("TagID").Value = "Old"))
       f.grdDetails.GetRow().Delete()
-      Type(f.grdDetails, rows - 1, "TagID", "Client")
-      Type(f.grdDetails, rows - 1, "SystemID", "Email")
+      AddinSession.ClickCell(f.grdDetails, rows - 1, "TagID")
+      AddinSession.PressKeys(f, "Client" & vbTab & "Email" & vbCr)
       Click(f.OK_Button)
       Assert.Equal("Email", s.Scalar("SELECT SystemID FROM tblTag WHERE TagID = 'Client'"))
       Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblTag WHERE TagID = 'Old'"))

@@ -174,9 +174,7 @@ Public Class ProjectWindowTests
         p.TabControl1.SelectedIndex = 3
         Assert.Equal(2, p.grdUsers.RowCount)
         Dim tom = Enumerable.Range(0, 2).First(Function(i) CStr(p.grdUsers.GetRow(i).Cells("UserID").Value) = "tom")
-        Dim dgv = CType(p.grdUsers.Controls(0), DataGridView)
-        dgv.CurrentCell = dgv.Rows(tom).Cells(1)
-        dgv.CurrentCell.Value = True
+        AddinSession.ClickCell(p.grdUsers, tom, "CanAccess")
         TypeCell(p.grdTime, 0, "CategoryID", "WORK")
         Dashboard(p).SaveToolStripButton.PerformClick()
         Assert.Empty(s.Messages)
@@ -361,10 +359,7 @@ Public Class ProjectWindowTests
       chooser.Close()
 
       Dim row = p.grdTask.GetRows().First(Function(r) CStr(r.Cells("TaskSummary").Value) = "Send the budget draft")
-      p.grdTask.MoveTo(row)
-      Dim dgv = CType(p.grdTask.Controls(0), DataGridView)
-      dgv.CurrentCell = dgv.Rows(2).Cells(dgv.Columns.Cast(Of DataGridViewColumn)().First(Function(c) CType(c.Tag, Janus.Windows.GridEX.GridEXColumn).Key = "HasBeenCompleted").Index)
-      dgv.CurrentCell.Value = True
+      AddinSession.ClickCell(p.grdTask, row.Position, "HasBeenCompleted")
       Assert.True(CBool(s.Scalar("SELECT HasBeenCompleted FROM tblTask WHERE TaskSummary = 'Send the budget draft'")))
       Assert.True(budget.Complete)
 

@@ -333,6 +333,8 @@ namespace Janus.Windows.GridEX
             inner.SelectionChanged += (s, e) => Guarded(() => { if (!populating) { SyncCurrentFromInner(); RaiseSelectionChangedIfNew(); } });
             inner.CellValueChanged += (s, e) => Guarded(() => OnInnerCellValueChanged(e));
             inner.CellBeginEdit += (s, e) => Guarded(() => OnInnerCellBeginEdit(e));
+            // a click on a check box commits it (Mono's DataGridView never reports the cell dirty)
+            inner.CellContentClick += (s, e) => Guarded(() => { if (inner.CurrentCell is DataGridViewCheckBoxCell c && c.EditingCellValueChanged) inner.CommitEdit(DataGridViewDataErrorContexts.Commit); });
             inner.CellLeave += (s, e) => Guarded(() => OnInnerCellLeave(e));
             inner.CurrentCellDirtyStateChanged += (s, e) => Guarded(() =>
             {
@@ -800,6 +802,7 @@ namespace Janus.Windows.GridEX
             if (same && (wantLine ? lines != 1 || inner.Rows[inner.Rows.Count - 1].Tag != NewRowLine : lines != 0)) same = false;
             bool p = populating;
             populating = true;
+            int col = inner.CurrentCell?.ColumnIndex ?? -1; // the current cell keeps its column (the row may be rebuilt)
             try
             {
                 if (same)
@@ -827,7 +830,7 @@ namespace Janus.Windows.GridEX
                 var gr = FindGridRow(current);
                 if (gr != null && (inner.CurrentCell == null || inner.CurrentCell.OwningRow != gr))
                 {
-                    TrySetCurrentCell(FirstVisibleCell(gr));
+                    TrySetCurrentCell(col >= 0 && gr.Cells[col].Visible ? gr.Cells[col] : FirstVisibleCell(gr));
                     inner.ClearSelection();
                     gr.Selected = true;
                 }
