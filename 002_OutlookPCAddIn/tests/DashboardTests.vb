@@ -506,9 +506,9 @@ Public Class DashboardTests
       f.grdDetails.MoveTo(f.grdDetails.GetRows().First(Function(r) r.Cells("TagID").Value = "Old"))
       f.grdDetails.GetRow().Delete()
       AddinSession.ClickCell(f.grdDetails, rows - 1, "TagID")
-      AddinSession.PressKeys(f, "Client" & vbTab & "Email" & vbCr)
+      AddinSession.PressKeys(f, "Client" & vbTab & "File" & vbCr)
       Click(f.OK_Button)
-      Assert.Equal("Email", s.Scalar("SELECT SystemID FROM tblTag WHERE TagID = 'Client'"))
+      Assert.Equal("File", s.Scalar("SELECT SystemID FROM tblTag WHERE TagID = 'Client'"))
       Assert.Equal(0L, s.Scalar("SELECT COUNT(*) FROM tblTag WHERE TagID = 'Old'"))
       Assert.True(f.IsDisposed)
     End Using

@@ -122,6 +122,22 @@ namespace Janus.Windows.GridEX
         /// <summary>True while a cell edit or a row added through the new-row line has not been written to the data source.</summary>
         public bool DataChanged => EditPending() || pendingNew != null;
 
+        private string typed = "";
+        private DateTime typedAt;
+
+        /// <summary>Typing in a value list's drop-down picks the first entry that starts with what was typed in a row
+        /// (Mono's drop-down picks by each key's first letter alone).</summary>
+        private void TypeAhead(object sender, KeyPressEventArgs e)
+        {
+            if (char.IsControl(e.KeyChar)) return;
+            typed = (DateTime.Now - typedAt).TotalSeconds < 1 ? typed + e.KeyChar : e.KeyChar.ToString();
+            typedAt = DateTime.Now;
+            var cb = (ComboBox)sender;
+            int i = cb.FindString(typed);
+            if (i >= 0) cb.SelectedIndex = i;
+            e.Handled = true;
+        }
+
         private bool EditPending()
         {
             if (inner.IsCurrentCellDirty) return true;
@@ -336,6 +352,7 @@ namespace Janus.Windows.GridEX
             // a click on a check box commits it (Mono's DataGridView never reports the cell dirty)
             inner.CellContentClick += (s, e) => Guarded(() => { if (inner.CurrentCell is DataGridViewCheckBoxCell c && c.EditingCellValueChanged) inner.CommitEdit(DataGridViewDataErrorContexts.Commit); });
             inner.CellLeave += (s, e) => Guarded(() => OnInnerCellLeave(e));
+            inner.EditingControlShowing += (s, e) => { if (e.Control is ComboBox cb) { cb.KeyPress -= TypeAhead; cb.KeyPress += TypeAhead; typed = ""; } };
             inner.CurrentCellDirtyStateChanged += (s, e) => Guarded(() =>
             {
                 if (inner.IsCurrentCellDirty && (inner.CurrentCell is DataGridViewCheckBoxCell || inner.CurrentCell is DataGridViewComboBoxCell))
