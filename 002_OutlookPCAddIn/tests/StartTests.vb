@@ -74,6 +74,20 @@ Public Class StartTests
   End Sub
 
   <Fact>
+  Public Sub B2_TheDashboardShownAgainAfterAFolderSwitchAndBackLoadsOnce()
+    Using s As New AddinSession()
+      Dim d = s.OpenDashboard()
+      Dim inbox = s.Explorer.CurrentFolder
+      s.Explorer.CurrentFolder = s.Folder(Outlook.OlDefaultFolders.olFolderContacts)
+      s.Explorer.CurrentFolder = inbox
+      s.Click("MissingLink Dashboard")
+      Assert.Same(d, s.Explorer.ViewPanel.Controls(0))
+      Assert.Equal("SyreZa Project Management (Personal Edition)", d.Text)
+      Assert.Single(s.Shown, "frmLicense")
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub B3_AddToMissingLinkFilesTheSelectedItemsIntoTheChosenProject()
     Using s As New AddinSession()
       Dim projectId = NewProject(s, "Harbour")
@@ -149,6 +163,55 @@ Public Class StartTests
         Assert.True(OpensDialog(Of OutlookPCAddIn.frmAbout)(s, strip, "About"))
       Next
       Assert.Empty(s.Messages)
+    End Using
+  End Sub
+
+  ''' <summary>As the host runs it: in the host's Outlook domain, with no .NET entry program.</summary>
+  <Fact>
+  Public Sub B17_AboutShowsTheAddinsVersionAndCopyright()
+    Dim domain = OutlookHost.Program.InOutlookDomain(AddressOf AboutInOutlook)
+    Assert.Equal("Version 3.0.0.0 Copyright © MissingLink", domain.GetData("about"))
+  End Sub
+
+  Private Shared Sub AboutInOutlook()
+    Using s As New AddinSession()
+      s.Answer(Of OutlookPCAddIn.frmAbout)(Sub(f)
+                                             AppDomain.CurrentDomain.SetData("about", f.LabelVersion.Text & " " & f.LabelCopyright.Text)
+                                             f.Close()
+                                           End Sub)
+      s.Click("About")
+    End Using
+  End Sub
+
+  ''' <summary>As the host runs it: Buy Now in the licence dialog that opens with the dashboard (Mono
+  ''' cannot hand the web address to a browser) shows .NET's exception dialog; after Continue the
+  ''' licence dialog is still there, and its OK goes on to the dashboard.</summary>
+  <Fact>
+  Public Sub AnExceptionFromAClickInAModalDialogShowsTheExceptionDialog_ContinueGoesOn()
+    Dim domain = OutlookHost.Program.InOutlookDomain(AddressOf ThrowingClickInOutlook)
+    Assert.Equal({"frmChooseLicense", "frmReleaseNotes", "frmLicense", "ThreadExceptionDialog", "MessageBoxForm"}, domain.GetData("shown"))
+    Assert.Equal("Cannot find the specified file", domain.GetData("exception"))
+    Assert.Equal(True, domain.GetData("licence after Continue"))
+    Assert.Equal(True, domain.GetData("dashboard"))
+  End Sub
+
+  Private Shared Sub ThrowingClickInOutlook()
+    Using s As New AddinSession()
+      Dim licence As OutlookPCAddIn.frmLicense = Nothing
+      s.AnswerLater(Of OutlookPCAddIn.frmLicense)(Sub(f)
+                                                    licence = f
+                                                    ClickAsTheMouseDoes(f.btnBuyNow)
+                                                  End Sub)
+      s.Answer(Of ThreadExceptionDialog)(Sub(f)
+                                           AppDomain.CurrentDomain.SetData("exception", f.Controls.Cast(Of Control)().Single(Function(c) c.Name = "labelException").Text)
+                                           f.DialogResult = DialogResult.Ignore
+                                           licence.BeginInvoke(New Action(Sub()
+                                                                            AppDomain.CurrentDomain.SetData("licence after Continue", licence.Visible)
+                                                                            licence.btnOK.PerformClick()
+                                                                          End Sub))
+                                         End Sub)
+      AppDomain.CurrentDomain.SetData("dashboard", s.OpenDashboard() Is s.Explorer.ViewPanel.Controls(0))
+      AppDomain.CurrentDomain.SetData("shown", s.Shown.ToArray())
     End Using
   End Sub
 
@@ -445,6 +508,18 @@ Public Class StartTests
     tree.SelectedNode = tree.Nodes.Find(CStr(projectId), True)(0)
     If tick IsNot Nothing Then tick.Checked = True
     ok.PerformClick()
+  End Sub
+
+  ''' <summary>Clicks a button as the mouse does: press and release reach it through the message loop
+  ''' (posted with Mono's XplatUI.PostMessage), where an exception from its Click goes to
+  ''' Application.ThreadException.</summary>
+  Private Shared Sub ClickAsTheMouseDoes(button As Button)
+    Dim xplat = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI")
+    Dim msg = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg")
+    Dim post = xplat.GetMethod("PostMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+    For Each m In {&H201, &H202} ' WM_LBUTTONDOWN (left button held), WM_LBUTTONUP, at (5, 5)
+      post.Invoke(Nothing, {button.Handle, [Enum].ToObject(msg, m), New IntPtr(If(m = &H201, 1, 0)), New IntPtr(5 + 5 * &H10000)})
+    Next
   End Sub
 
   ''' <summary>Clicks the item with this caption in a strip or one of its drop-downs.</summary>

@@ -13,7 +13,18 @@ namespace ObroVik.OL
     /// <summary>Base class of the forms the forms manager embeds in Outlook's windows.</summary>
     public class ADXOlForm : Form
     {
+        private bool loaded;
+
         public ADXOlForm() { }
+
+        /// <summary>Load once per instance, as in .NET: Mono raises it again whenever the form's window is made
+        /// anew, as when the forms manager puts a cached instance back into a view.</summary>
+        protected override void OnLoad(EventArgs e)
+        {
+            if (loaded) return;
+            loaded = true;
+            base.OnLoad(e);
+        }
     }
 
     /// <summary>
