@@ -62,7 +62,7 @@ namespace ObroVik.OL
     /// <summary>Arguments of ADXOlFormsManager.ADXBeforeFolderSwitchEx: SrcFolder is the folder being left.</summary>
     public class BeforeFolderSwitchExEventArgs : EventArgs
     {
-        public BeforeFolderSwitchExEventArgs(object srcFolder, object dstFolder) { SrcFolder = srcFolder; }
+        public BeforeFolderSwitchExEventArgs(object srcFolder) { SrcFolder = srcFolder; }
         public object SrcFolder { get; }
     }
 

@@ -86,7 +86,7 @@ namespace ObroVik.OL
             if (explorer != null)
             {
                 unhooks.Add(OutlookBridge.OnBeforeFolderSwitch(explorer, newFolder =>
-                    ADXBeforeFolderSwitchEx?.Invoke(this, new BeforeFolderSwitchExEventArgs(OutlookBridge.CurrentFolder(explorer), newFolder))));
+                    ADXBeforeFolderSwitchEx?.Invoke(this, new BeforeFolderSwitchExEventArgs(OutlookBridge.CurrentFolder(explorer)))));
                 unhooks.Add(OutlookBridge.OnFolderSwitch(explorer, () => PlaceInExplorer(explorer)));
                 unhooks.Add(OutlookBridge.OnExplorerClose(explorer, () => RemoveAll(explorer)));
                 PlaceInExplorer(explorer);
