@@ -100,6 +100,22 @@ Public NotInheritable Class AddinSession
     Next
   End Sub
 
+  ''' <summary>Types a value into a cell of the grid as the user does (a drop-down: picks the item);
+  ''' row = RowCount is the new-record line.</summary>
+  Public Shared Sub TypeCell(grid As Janus.Windows.GridEX.GridEX, row As Integer, key As String, text As String)
+    Dim dgv = CType(grid.Controls(0), DataGridView)
+    Dim col = dgv.Columns.Cast(Of DataGridViewColumn)().First(Function(c) String.Equals(CType(c.Tag, Janus.Windows.GridEX.GridEXColumn).Key, key, StringComparison.OrdinalIgnoreCase))
+    dgv.CurrentCell = dgv.Rows(row).Cells(col.Index)
+    dgv.BeginEdit(True)
+    If TypeOf dgv.EditingControl Is ComboBox Then
+      CType(dgv.EditingControl, ComboBox).SelectedItem = text
+    Else
+      dgv.EditingControl.Text = text
+    End If
+    dgv.EndEdit()
+    Pump(1)
+  End Sub
+
   ''' <summary>Clicks a cell of a grid as the mouse does: the button-down and -up messages reach the grid's window.</summary>
   Public Shared Sub ClickCell(grid As Janus.Windows.GridEX.GridEX, row As Integer, key As String)
     Dim v = CType(grid.Controls(0), DataGridView)

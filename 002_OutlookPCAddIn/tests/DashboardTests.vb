@@ -69,15 +69,6 @@ Public Class DashboardTests
     button.PerformClick()
   End Sub
 
-  ''' <summary>Types a value into a grid cell as a user does (a drop-down: picks the item).</summary>
-  Private Shared Sub Type(grid As Janus.Windows.GridEX.GridEX, row As Integer, column As String, value As String)
-    Dim v = CType(grid.Controls(0), DataGridView)
-    v.CurrentCell = v.Rows(row).Cells(column)
-    v.BeginEdit(True)
-    If TypeOf v.EditingControl Is ComboBox Then CType(v.EditingControl, ComboBox).SelectedItem = value Else v.EditingControl.Text = value
-    v.EndEdit()
-  End Sub
-
   <Fact>
   Public Sub C0_RefusedLicenceOpensTheDashboardWithTreeAndToolbarDisabled()
     Using s As New AddinSession()
@@ -552,9 +543,9 @@ Public Class DashboardTests
       s.Click("Time Entry Categories")
       Dim f = AddinSession.OpenForms(Of frmTimeCategories)().Single()
       Dim rows = f.grdDetails.RowCount
-      Type(f.grdDetails, 0, "Description", "Admin work")
-      Type(f.grdDetails, rows, "CategoryID", "SUPPORT")
-      Type(f.grdDetails, rows, "Description", "Support")
+      AddinSession.TypeCell(f.grdDetails, 0, "Description", "Admin work")
+      AddinSession.TypeCell(f.grdDetails, rows, "CategoryID", "SUPPORT")
+      AddinSession.TypeCell(f.grdDetails, rows, "Description", "Support")
       Click(f.OK_Button)
       Assert.Equal("Admin work", s.Scalar("SELECT Description FROM tblCategory WHERE CategoryID = 'ADMIN'"))
       Assert.Equal("Support", s.Scalar("SELECT Description FROM tblCategory WHERE CategoryID = 'SUPPORT'"))

@@ -23,22 +23,6 @@ Public Class ProjectWindowTests
     Return p.MyParentForm
   End Function
 
-  ''' <summary>Types a value into a cell of the grid as the user does (a drop-down: picks the item);
-  ''' row = RowCount is the new-record line.</summary>
-  Private Shared Sub TypeCell(grid As Janus.Windows.GridEX.GridEX, row As Integer, key As String, text As String)
-    Dim dgv = CType(grid.Controls(0), DataGridView)
-    Dim col = dgv.Columns.Cast(Of DataGridViewColumn)().First(Function(c) String.Equals(CType(c.Tag, Janus.Windows.GridEX.GridEXColumn).Key, key, StringComparison.OrdinalIgnoreCase))
-    dgv.CurrentCell = dgv.Rows(row).Cells(col.Index)
-    dgv.BeginEdit(True)
-    If TypeOf dgv.EditingControl Is ComboBox Then
-      CType(dgv.EditingControl, ComboBox).SelectedItem = text
-    Else
-      dgv.EditingControl.Text = text
-    End If
-    dgv.EndEdit()
-    AddinSession.Pump(1)
-  End Sub
-
   ''' <summary>Double-clicks a control (raises its DoubleClick as the mouse would).</summary>
   Private Shared Sub DoubleClick(c As Control)
     GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
@@ -136,23 +120,23 @@ Public Class ProjectWindowTests
       p.TabControl1.SelectedIndex = 2
       Dim cats = p.grdTime.RootTable.Columns("CategoryID").ValueList
       Assert.Equal(4, cats.Count)
-      TypeCell(p.grdTime, 0, "Description", "Site visit")
-      TypeCell(p.grdTime, 0, "CategoryID", "TRAVEL")
-      TypeCell(p.grdTime, 0, "Duration", "2.5")
-      TypeCell(p.grdTime, 0, "ActionDate", "3/4/2024")
+      AddinSession.TypeCell(p.grdTime, 0, "Description", "Site visit")
+      AddinSession.TypeCell(p.grdTime, 0, "CategoryID", "TRAVEL")
+      AddinSession.TypeCell(p.grdTime, 0, "Duration", "2.5")
+      AddinSession.TypeCell(p.grdTime, 0, "ActionDate", "3/4/2024")
       p.grdTime.UpdateData()
       p.grdTime.Col = 0
       GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p.grdTime, {New KeyEventArgs(Keys.Enter)})
       Assert.Equal(1, p.grdTime.Col)
-      TypeCell(p.grdTime, 1, "Description", "Planning")
-      TypeCell(p.grdTime, 1, "CategoryID", "WORK")
+      AddinSession.TypeCell(p.grdTime, 1, "Description", "Planning")
+      AddinSession.TypeCell(p.grdTime, 1, "CategoryID", "WORK")
       p.grdTime.UpdateData()
       Assert.True(Dashboard(p).SaveToolStripButton.Enabled)
       Dashboard(p).SaveToolStripButton.PerformClick()
       Assert.Empty(s.Messages)
       Assert.Equal(2L, s.Scalar("SELECT COUNT(*) FROM tblProjectTime WHERE ProjectID = " & id & " AND DateEntered IS NOT NULL AND UserID IS NULL"))
       Assert.Equal("TRAVEL|2.5", s.Scalar("SELECT CategoryID || '|' || Duration FROM tblProjectTime WHERE Description = 'Site visit'"))
-      TypeCell(p.grdTime, 0, "Duration", "3")
+      AddinSession.TypeCell(p.grdTime, 0, "Duration", "3")
       p.grdTime.MoveTo(p.grdTime.GetRow(1))
       p.grdTime.GetRow(1).Delete()
       Dashboard(p).SaveToolStripButton.PerformClick()
@@ -176,7 +160,7 @@ Public Class ProjectWindowTests
         Dim tom = Enumerable.Range(0, 2).First(Function(i) CStr(p.grdUsers.GetRow(i).Cells("UserID").Value) = "tom")
         AddinSession.ClickCell(p.grdUsers, tom, "CanAccess")
         Assert.True(p.bDatachanged)
-        TypeCell(p.grdTime, 0, "CategoryID", "WORK")
+        AddinSession.TypeCell(p.grdTime, 0, "CategoryID", "WORK")
         Dashboard(p).SaveToolStripButton.PerformClick()
         Assert.Empty(s.Messages)
         Assert.Equal("sam", s.Scalar("SELECT UserID FROM tblProjectTime"))
@@ -716,7 +700,7 @@ Public Class ProjectWindowTests
       p.txtProjectName.Text = "Harbour 2"
       p.lstAvailableTags.SelectedItem = "DoNotDelete"
       p.btnAddItem.PerformClick()
-      TypeCell(p.grdTime, 0, "Description", "Site visit")
+      AddinSession.TypeCell(p.grdTime, 0, "Description", "Site visit")
       p.grdTime.UpdateData()
       Dashboard(p).SaveToolStripButton.PerformClick()
       Assert.Contains("You must select a valid Category!", s.Messages.Single())
