@@ -9,5 +9,5 @@ dotnet build OutlookPCAddIn.sln -nologo -v q -clp:ErrorsOnly
 export MONO_IOMAP=all
 mono stubs/UpdateServer/bin/Debug/UpdateServer.exe 3.0.0.0 8765 < <(sleep infinity) &
 site=$!
-trap 'kill $site 2>/dev/null' EXIT
+trap 'pkill -P $site; kill $site 2>/dev/null' EXIT
 mono stubs/OutlookHost/bin/Debug/OutlookHost.exe "${1:-stubs/Outlook/example.mailbox}"

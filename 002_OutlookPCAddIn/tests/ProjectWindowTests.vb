@@ -120,10 +120,8 @@ Public Class ProjectWindowTests
       p.TabControl1.SelectedIndex = 2
       Dim cats = p.grdTime.RootTable.Columns("CategoryID").ValueList
       Assert.Equal(4, cats.Count)
-      AddinSession.TypeCell(p.grdTime, 0, "Description", "Site visit")
-      AddinSession.TypeCell(p.grdTime, 0, "CategoryID", "TRAVEL")
-      AddinSession.TypeCell(p.grdTime, 0, "Duration", "2.5")
-      AddinSession.TypeCell(p.grdTime, 0, "ActionDate", "3/4/2024")
+      AddinSession.ClickCell(p.grdTime, 0, "ActionDate")
+      AddinSession.PressKeys(p, "3/4/2024" & vbTab & "TR" & vbTab & "Site visit" & vbTab & "2.5" & vbTab)
       p.grdTime.UpdateData()
       p.grdTime.Col = 0
       GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p.grdTime, {New KeyEventArgs(Keys.Enter)})
@@ -135,7 +133,7 @@ Public Class ProjectWindowTests
       Dashboard(p).SaveToolStripButton.PerformClick()
       Assert.Empty(s.Messages)
       Assert.Equal(2L, s.Scalar("SELECT COUNT(*) FROM tblProjectTime WHERE ProjectID = " & id & " AND DateEntered IS NOT NULL AND UserID IS NULL"))
-      Assert.Equal("TRAVEL|2.5", s.Scalar("SELECT CategoryID || '|' || Duration FROM tblProjectTime WHERE Description = 'Site visit'"))
+      Assert.Equal("2024-03-04|TRAVEL|2.5", s.Scalar("SELECT substr(ActionDate, 1, 10) || '|' || CategoryID || '|' || Duration FROM tblProjectTime WHERE Description = 'Site visit'"))
       AddinSession.TypeCell(p.grdTime, 0, "Duration", "3")
       p.grdTime.MoveTo(p.grdTime.GetRow(1))
       p.grdTime.GetRow(1).Delete()

@@ -845,7 +845,7 @@ namespace Janus.Windows.GridEX
                     }
                 }
                 var gr = FindGridRow(current);
-                if (gr != null && (inner.CurrentCell == null || inner.CurrentCell.OwningRow != gr))
+                if (gr != null && (inner.CurrentCell == null || inner.CurrentCell.OwningRow != gr || col >= 0 && inner.CurrentCell.ColumnIndex != col))
                 {
                     TrySetCurrentCell(col >= 0 && gr.Cells[col].Visible ? gr.Cells[col] : FirstVisibleCell(gr));
                     inner.ClearSelection();
