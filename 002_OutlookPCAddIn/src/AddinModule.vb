@@ -243,7 +243,7 @@ Public Class AddinModule
   ''' </summary>
   Private Sub AddinModule_AddinStartupComplete(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.AddinStartupComplete
     If HostVersion.IndexOf("9.") = 0 Then
-      MsgBox("We don't recommend using the 'ADXOutlookItemEvents' class in Microsoft Outlook 2000.\n\rOutlook 2000 can hang in the background.", MsgBoxStyle.OkOnly, AddinName)
+      MsgBox("We don't recommend using the 'ADXOutlookItemEvents' class in Microsoft Outlook 2000." & vbCrLf & "Outlook 2000 can hang in the background.", MsgBoxStyle.OkOnly, AddinName)
     End If
     itemEvents = New OutlookItemEventsClass1(Me)
     canConnect = True
@@ -291,7 +291,7 @@ Public Class AddinModule
   ''' has completed, or while the sink reports that it is closing.
   ''' </summary>
   Private Sub adxOutlookEvents_InspectorActivate(ByVal sender As Object, ByVal inspector As Object, ByVal folderName As String) Handles adxOutlookEvents.InspectorActivate
-    If canConnect And Not itemEvents.IsClosing Then
+    If canConnect AndAlso Not itemEvents.IsClosing Then
       itemEvents.ConnectTo(inspector.CurrentItem, True)
     End If
   End Sub
@@ -478,6 +478,7 @@ Public Class AddinModule
     Dim oItem As Object = Nothing
     Dim iSkippedCount As Integer = 0
     Dim sMessage As String = ""
+    Dim ofrmUpdates As frmShowUpdates = Nothing
 
     Try
       oExplorer = OutlookApp.ActiveExplorer()
@@ -489,7 +490,7 @@ Public Class AddinModule
         oSelectProject.ShowDialog()
         ' Only an OK result goes on to store anything; cancelling the dialog changes nothing.
         If oSelectProject.DialogResult = DialogResult.OK Then
-          Dim ofrmUpdates As New frmShowUpdates
+          ofrmUpdates = New frmShowUpdates
           ofrmUpdates.Text = "Adding items"
           ofrmUpdates.Label1.Text = "Adding items ..."
           ofrmUpdates.Show()
@@ -497,36 +498,40 @@ Public Class AddinModule
           mb_AddingFromToolbar = True
 
           iCount = 0
+          Dim oItems As New List(Of Object)
+          For i = 1 To oExplorer.Selection.Count
+            oItems.Add(oExplorer.Selection.Item(i))
+          Next i
           ' Selection is indexed from 1. Note items go to AddNoteItems and are never added to
           ' iCount.
-          For i = 1 To oExplorer.Selection.Count
-            oItem = oExplorer.Selection.Item(i)
+          For i = 1 To oItems.Count
+            oItem = oItems(i - 1)
             'Figure out what type of item we have
             'it is mail
             If TypeOf (oItem) Is Outlook.MailItem Then
               ' Only mail honours the delete checkbox. iSkippedCount is passed ByRef so
               ' AddMailItems can count emails already in the database.
-              If AddMailItems(oExplorer.Selection.Item(i), oSelectProject.chkDelete.Checked, oSelectProject.sProjectID, oSelectProject.sImportanceID, iSkippedCount) Then
+              If AddMailItems(oItem, oSelectProject.chkDelete.Checked, oSelectProject.sProjectID, oSelectProject.sImportanceID, iSkippedCount) Then
                 iCount = iCount + 1
               End If
             ElseIf TypeOf oItem Is Outlook.ContactItem Then
-              If AddContactItems(oExplorer.Selection.Item(i), oSelectProject.sProjectID, oSelectProject.sImportanceID) Then
+              If AddContactItems(oItem, oSelectProject.sProjectID, oSelectProject.sImportanceID) Then
                 iCount = iCount + 1
               End If
             ElseIf TypeOf oItem Is Outlook.TaskItem Then
-              If AddTaskItems(oExplorer.Selection.Item(i), oSelectProject.sProjectID, oSelectProject.sImportanceID) Then
+              If AddTaskItems(oItem, oSelectProject.sProjectID, oSelectProject.sImportanceID) Then
                 iCount = iCount + 1
               End If
             ElseIf TypeOf oItem Is Outlook.NoteItem Then
-              AddNoteItems(oExplorer.Selection.Item(i))
+              AddNoteItems(oItem)
             ElseIf TypeOf oItem Is Outlook.AppointmentItem Then
-              If AddAppointmentItems(oExplorer.Selection.Item(i), oSelectProject.sProjectID, oSelectProject.sImportanceID) Then
+              If AddAppointmentItems(oItem, oSelectProject.sProjectID, oSelectProject.sImportanceID) Then
                 iCount = iCount + 1
               End If
             End If
             ' The progress bar gets the percentage of items handled so far. For example, after
             ' item 3 of 4 it shows (3 / 4) * 100 = 75.
-            ofrmUpdates.prgUpdates.Value = (i / oExplorer.Selection.Count) * 100
+            ofrmUpdates.prgUpdates.Value = (i / oItems.Count) * 100
             ofrmUpdates.prgUpdates.Refresh()
 
           Next i
@@ -552,6 +557,10 @@ Public Class AddinModule
       End If
 
     Catch ex As Exception
+      mb_AddingFromToolbar = False
+      If Not ofrmUpdates Is Nothing Then
+        ofrmUpdates.Close()
+      End If
       Dim sTrace As String = ""
       Try
 
@@ -576,10 +585,10 @@ Public Class AddinModule
     Dim bInTransaction As Boolean = False
     Dim bAddEmail As Boolean = True
     Dim sResults As String = ""
+    Dim oConn As VistaDB.Provider.VistaDBConnection = Nothing
 
 
     Try
-      Dim oConn As VistaDB.Provider.VistaDBConnection
       oConn = New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
       oConn.Open()
 
@@ -664,6 +673,9 @@ Public Class AddinModule
       MsgBox("The following error occurred: " & ex.Message & " in AddNewRow adding an email with the following subject: " & pMailItem.Subject & vbCrLf & "Stack Trace:" & sTrace, MsgBoxStyle.Information, "MissingLink Project Center")
       AddMailItems = False
     Finally
+      If Not oConn Is Nothing Then
+        oConn.Dispose()
+      End If
       If Not sTmpFile = "" Then
         System.IO.File.Delete(sTmpFile)
       End If
@@ -685,7 +697,7 @@ Public Class AddinModule
     Dim safeAttach As Global.Redemption.Attachment
     Dim sStore As String
     Dim olSafeItem As Global.Redemption.SafeMailItem
-    Dim oSession As Global.Redemption.RDOSession
+    Dim oSession As Global.Redemption.RDOSession = Nothing
 
     Try
       If pMailItem.Attachments.Count > 0 Then
@@ -732,6 +744,7 @@ Public Class AddinModule
               oFileDetail("DateAdded") = Now
               oFileDetail("ShortDesc") = "Initial creation from email"
               oFileDetail("FileName") = ConvertItemToByte(sTmpFile, False)
+              System.IO.File.Delete(sTmpFile)
 
               oFile.Details.Rows.Add(oFileDetail)
               ' Each attachment record is written through the caller's connection, while
@@ -754,6 +767,10 @@ Public Class AddinModule
       End Try
       MsgBox("The following error occurred: " & ex.Message & " in SaveAttachments" & vbCrLf & "Stack Trace:" & sTrace, MsgBoxStyle.Information, "MissingLink Project Center")
     Finally
+      If Not oSession Is Nothing Then
+        oSession.Logoff()
+        ReleaseComObject(oSession)
+      End If
       If Not sTmpFile = "" Then
         System.IO.File.Delete(sTmpFile)
       End If
@@ -787,11 +804,11 @@ Public Class AddinModule
       ' Company and e-mail address are cut to their first 250 characters.
       oContact.sCompany = Left(pContactItem.CompanyName, 250)
       oContact.sEmailAddress = Left(pContactItem.Email1Address, 250)
-      Dim oConn As VistaDB.Provider.VistaDBConnection
-      oConn = New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
-      oConn.Open()
+      Using oConn As New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
+        oConn.Open()
 
-      oContact.AddNew(oConn)
+        oContact.AddNew(oConn)
+      End Using
 
       AddContactItems = True
 
@@ -914,11 +931,11 @@ Public Class AddinModule
       ' time part.
       oAppointment.sStartTime = Format(pAppointmentItem.Start, "yyyy-MM-dd HH:mm:ss")
       oAppointment.sEndTime = Format(pAppointmentItem.End, "yyyy-MM-dd HH:mm:ss")
-      Dim oConn As VistaDB.Provider.VistaDBConnection
-      oConn = New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
-      oConn.Open()
+      Using oConn As New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
+        oConn.Open()
 
-      oAppointment.AddNew(oConn)
+        oAppointment.AddNew(oConn)
+      End Using
 
       AddAppointmentItems = True
     Catch ex As Exception
@@ -1307,6 +1324,7 @@ Public Class AddinModule
     Dim sDomain As String = ""
     Dim sProxyServer As String = ""
     Dim sSQL As String = ""
+    Dim oConn As VistaDB.Provider.VistaDBConnection = Nothing
 
     Try
 
@@ -1320,7 +1338,7 @@ Public Class AddinModule
       sVersion = Mid(sVersion, InStr(sVersion, ".") + 1)
       iCurrentFixes = CInt(sVersion)
       Dim oRequest As WebRequest = WebRequest.Create(sInfo)
-      Dim oConn As VistaDB.Provider.VistaDBConnection = New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
+      oConn = New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
       oConn.Open()
 
       ' Proxy settings live in the tblCode row with CodeID PROXY and SystemID SETTINGS; without
@@ -1337,9 +1355,9 @@ Public Class AddinModule
       If oTable.Rows.Count > 0 Then
         sSQL = Fld(oTable.Rows(0)("strValue"), "")
         If InStr(sSQL, ";") > 0 Then
-          ' The stored value is cut at fixed character counts. For example,
-          ' "AAAAAAAAA1;BBBBBBBuser;CCCCpw;DDDDDDDdom;EEEEEEEES;" gives proxy flag "1", user
-          ' "user", password "pw", domain "dom" and server "S".
+          ' The stored value is cut at fixed character counts and at the next field's name. For
+          ' example, "UseProxy=1;UserID=user;Pwd=pw;Domain=dom;Address=S;" gives proxy flag "1",
+          ' user "user", password "pw", domain "dom" and server "S".
           sSQL = Mid(sSQL, 10)
           ' Only a "1" in the tenth character turns the proxy on; any other character leaves the
           ' request without one.
@@ -1351,19 +1369,19 @@ Public Class AddinModule
 
           sSQL = Mid(sSQL, 3)
           sSQL = Mid(sSQL, 8)
-          ' Each field ends at the next ";", so a user name, domain or password containing a
-          ' semicolon would be cut short.
-          sUserName = Mid(sSQL, 1, InStr(sSQL, ";") - 1)
+          ' Each field ends where the next field's name starts, so a user name, domain or
+          ' password may contain a semicolon.
+          sUserName = Mid(sSQL, 1, InStr(sSQL, ";Pwd=") - 1)
 
-          sSQL = Mid(sSQL, (InStr(sSQL, ";") + 1))
+          sSQL = Mid(sSQL, (InStr(sSQL, ";Pwd=") + 1))
           sSQL = Mid(sSQL, 5)
-          sPassword = Mid(sSQL, 1, InStr(sSQL, ";") - 1)
+          sPassword = Mid(sSQL, 1, InStr(sSQL, ";Domain=") - 1)
 
-          sSQL = Mid(sSQL, (InStr(sSQL, ";") + 1))
+          sSQL = Mid(sSQL, (InStr(sSQL, ";Domain=") + 1))
           sSQL = Mid(sSQL, 8)
-          sDomain = Mid(sSQL, 1, InStr(sSQL, ";") - 1)
+          sDomain = Mid(sSQL, 1, InStr(sSQL, ";Address=") - 1)
 
-          sSQL = Mid(sSQL, (InStr(sSQL, ";") + 1))
+          sSQL = Mid(sSQL, (InStr(sSQL, ";Address=") + 1))
 
           sSQL = Mid(sSQL, 9)
           ' The last character, the closing ";" in the layout above, is dropped, and what remains
@@ -1415,6 +1433,10 @@ Public Class AddinModule
       MsgBox("The following error occurred attempting to check for updates: " & exp.Message & ", please check that your network connection to the Internet is working.", MsgBoxStyle.Critical, "MissingLink Project Center")
       Return UpdateExistsStatus.UpdateError
 
+    Finally
+      If Not oConn Is Nothing Then
+        oConn.Dispose()
+      End If
     End Try
   End Function
   Private Sub adxOPCMainMenu_LicenseInformation_Click(ByVal sender As System.Object) Handles adxOPCMainMenu_LicenseInformation.Click
@@ -1548,6 +1570,8 @@ Public Class AddinModule
             If oSelection.Count > 0 Then
               ' A new sink object replaces the previous one on each selection change; only item 1
               ' of a multiple selection is watched.
+              If Not (itemEvents Is Nothing) Then _
+                  itemEvents.Dispose()
               itemEvents = New OutlookItemEventsClass1(Me)
               itemEvents.ConnectTo(oSelection.Item(1), True)
             End If

@@ -17,6 +17,7 @@ namespace Redemption
     {
         void Logon(object ProfileName = null, object Password = null, object ShowDialog = null, object NewSession = null,
                    object ParentWindowHandle = null, object NoMailbox = null);
+        void Logoff();
     }
 
     public class RDOSessionClass : RDOSession
@@ -27,6 +28,9 @@ namespace Redemption
         {
             if (OutlookStandIn.Application == null) throw new COMException("No MAPI profile: Outlook is not running.");
         }
+
+        /// <summary>Ends the session; the stand-in's session holds nothing to release.</summary>
+        public void Logoff() { }
     }
 
     public interface SafeMailItem
