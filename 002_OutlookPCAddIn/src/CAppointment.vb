@@ -209,6 +209,10 @@ Public Class CAppointment
                             "The following error has occurred: " & vbCrLf & _
                             ex.Message & vbCrLf & _
                             "Stack Trace:" & strStackTrace)
+    Finally
+      If cn IsNot Nothing Then
+        cn.Close()
+      End If
     End Try
 
     Return bExists
@@ -284,6 +288,10 @@ Public Class CAppointment
                             ex.Message & vbCrLf & _
                             "Stack Trace:" & strStackTrace)
 
+    Finally
+      If cn IsNot Nothing Then
+        cn.Close()
+      End If
     End Try
 
     Return bSuccess
