@@ -318,7 +318,7 @@ Public Class CContact
     Dim iCnt As Integer
     Dim ssql As String
     Dim cmd As VistaDBCommand
-    Dim cn As VistaDBConnection
+    Dim cn As VistaDBConnection = Nothing
     Dim strStackTrace As String
 
     bExists = False
@@ -353,6 +353,10 @@ Public Class CContact
                             "The following error has occurred: " & vbCrLf & _
                             ex.Message & vbCrLf & _
                             "Stack Trace:" & strStackTrace)
+    Finally
+      If cn IsNot Nothing Then
+        cn.Close()
+      End If
     End Try
 
     Return bExists
@@ -363,7 +367,7 @@ Public Class CContact
   ''' contact in one transaction and returns True after Commit.
   ''' </summary>
   Public Function Delete() As Boolean
-    Dim cn As VistaDBConnection
+    Dim cn As VistaDBConnection = Nothing
     Dim ssql As String
     Dim cmd As VistaDBCommand
     Dim trx As VistaDBTransaction
@@ -428,6 +432,10 @@ Public Class CContact
                             ex.Message & vbCrLf & _
                             "Stack Trace:" & strStackTrace)
 
+    Finally
+      If cn IsNot Nothing Then
+        cn.Close()
+      End If
     End Try
 
     Return bSuccess
