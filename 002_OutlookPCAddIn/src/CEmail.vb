@@ -202,7 +202,7 @@ Public Class CEmail
 		Dim iCount As Integer
 		Dim qsql As String
 		Dim cmd As VistaDBCommand
-		Dim cn As VistaDBConnection
+		Dim cn As VistaDBConnection = Nothing
 
 		Try
 			cn = New VistaDBConnection(My.Settings.DefaultConnectionString)
@@ -229,6 +229,10 @@ Public Class CEmail
 			Err.Raise(50001, "MissingLink Project Center", "The following error has occurred: " & vbCrLf & ex.Message & vbCrLf & _
 			"Stack Trace:" & st)
 
+		Finally
+			If cn IsNot Nothing Then
+				cn.Close()
+			End If
 		End Try
 
 		Exists = blnExists
@@ -243,7 +247,7 @@ Public Class CEmail
 		Dim blnSuccessful As Boolean = False
 		Dim sql As String
 		Dim cmd As VistaDBCommand
-		Dim cn As VistaDBConnection
+		Dim cn As VistaDBConnection = Nothing
 		Dim iCount As Integer
 		Dim trans As VistaDBTransaction = Nothing	'Used for the transaction.
 		Dim blnTransStarted As Boolean = False
@@ -306,6 +310,10 @@ Public Class CEmail
 			Err.Raise(50001, "MissingLink Project Center", "The following error has occurred: " & vbCrLf & ex.Message & vbCrLf & _
 			"Stack Trace:" & st)
 
+		Finally
+			If cn IsNot Nothing Then
+				cn.Close()
+			End If
 		End Try
 
 Cleanup:
