@@ -124,7 +124,7 @@ Public Class CFile
 	''' <summary>
 	''' Opens a connection and fills the table with the WHERE 1 = 0 query, which matches no rows, so
 	''' the table gets the column layout of tblFileDetail without loading any data. This connection
-	''' stays with the adapter and is the one Update later uses.
+	''' stays with the adapter, closed after the fill, and is the one Update later opens and uses.
 	''' </summary>
 	Public Sub New()
 		Dim cn As VistaDBConnection
@@ -137,6 +137,7 @@ Public Class CFile
 
 		m_datatable = New DataTable
 		m_adapter.Fill(m_datatable)
+		cn.Close()
 
 	End Sub
 
@@ -210,7 +211,7 @@ Public Class CFile
 		Dim iCount As Integer
 		Dim qsql As String
 		Dim cmd As VistaDBCommand
-		Dim cn As VistaDBConnection
+		Dim cn As VistaDBConnection = Nothing
 
 		Try
 			cn = New VistaDBConnection(My.Settings.DefaultConnectionString)
@@ -237,6 +238,10 @@ Public Class CFile
 			Err.Raise(50001, "MissingLink Project Center", "The following error has occurred: " & vbCrLf & ex.Message & vbCrLf & _
 			"Stack Trace:" & st)
 
+		Finally
+			If cn IsNot Nothing Then
+				cn.Close()
+			End If
 		End Try
 
 		Exists = blnExists
@@ -251,7 +256,7 @@ Public Class CFile
 		Dim blnSuccessful As Boolean = False
 		Dim sql As String
 		Dim cmd As VistaDBCommand
-		Dim cn As VistaDBConnection
+		Dim cn As VistaDBConnection = Nothing
 		Dim iCount As Integer
 		Dim trans As VistaDBTransaction = Nothing	'Used for the transaction.
 		Dim blnTransStarted As Boolean = False
@@ -316,6 +321,10 @@ Public Class CFile
 			Err.Raise(50001, "MissingLink Project Center", "The following error has occurred: " & vbCrLf & ex.Message & vbCrLf & _
 			"Stack trace:" & st)
 
+		Finally
+			If cn IsNot Nothing Then
+				cn.Close()
+			End If
 		End Try
 
 Cleanup:
