@@ -765,6 +765,7 @@ Public Class CHelper
             MsgBox(lError, MsgBoxStyle.Information, "SyreZa Project Center")
 
         Catch ex As Exception
+            If Not oProgressData Is Nothing Then oProgressData.Close()
             Dim lError As String = "The following error has occurred: " & ex.Message & " in BringToCurrent"
 
             Dim strTrace As String = ""
@@ -819,6 +820,8 @@ Public Class CHelper
                                 oNI = oOLApp.CreateItemFromTemplate(sFileName)
                                 'this retrieves parsed info
                                 oDataRow("Company") = oNI.CompanyName
+                                ReleaseComObject(oNI) : oNI = Nothing
+                                ReleaseComObject(oOLApp)
 
                                 'Kill the tmp file
                                 System.IO.File.Delete(sFileName)
@@ -889,6 +892,8 @@ Public Class CHelper
                                 'this retrieves parsed info
                                 oDataRow("TaskStartDate") = IIf(oNI.StartDate = #1/1/4501#, DBNull.Value, oNI.StartDate)
                                 oDataRow("TaskDueDate") = IIf(oNI.DueDate = #1/1/4501#, DBNull.Value, oNI.DueDate)
+                                ReleaseComObject(oNI) : oNI = Nothing
+                                ReleaseComObject(oOLApp)
                                 'Kill the tmp file
                                 System.IO.File.Delete(sFileName)
                             Next
@@ -1040,7 +1045,7 @@ Public Class CHelper
             sConnection &= "\OutlookProjectCenter\" & sWK & ".vdb4"
             Dim conn As New VistaDBConnection(sConnection)
             bIsFound = False
-            conn.Open() : bIsFound = True
+            conn.Open() : bIsFound = True : conn.Close()
         Catch ex As Exception
         End Try
 
@@ -1091,7 +1096,7 @@ Public Class CHelper
         bf.Serialize(ms, x)
 
         ' *** Now capture the stream bytes in the array
-        ReDim SerializeToBytes(CInt(ms.Length))
+        ReDim SerializeToBytes(CInt(ms.Length) - 1)
         ms.Position = 0
         ms.Read(SerializeToBytes, 0, SerializeToBytes.Length)
     End Function
