@@ -152,11 +152,14 @@ Public Class CPredefinedTasks
 
             ' Sends every added, changed and deleted detail row. m_adapter_RowUpdated fires after
             ' each row is written.
+            m_adapter.SelectCommand.Connection = pcn
+            m_builder.RefreshSchema()
+            TaskRelations.Clear()
             m_adapter.Update(m_table)
 
             ' Child rows saved with a parent's temporary id are pointed at the real id. For
             ' example, a parent added as DetailID -1 and saved as 57 turns a child's ParentTaskID
-            ' of -1 into 57. This changes only the database; m_table is not touched.
+            ' of -1 into 57. The database is changed first, then m_table is brought in line.
             For Each task As CTaskRelationship In TaskRelations
                 sql = "UPDATE tblPredefinedTasksDetail SET ParentTaskID = @DatabaseValue WHERE ParentTaskID = @DatatableValue "
                 Using cmd As New VistaDBCommand(sql, pcn)
@@ -165,6 +168,14 @@ Public Class CPredefinedTasks
                     cmd.ExecuteNonQuery()
                 End Using
             Next
+
+            For Each dr As DataRow In m_table.Rows
+                For Each task As CTaskRelationship In TaskRelations
+                    If dr.Item("DetailID") = task.iDatatableTaskID Then dr.Item("DetailID") = task.iDatabaseTaskID
+                    If Not IsDBNull(dr.Item("ParentTaskID")) AndAlso dr.Item("ParentTaskID") = task.iDatatableTaskID Then dr.Item("ParentTaskID") = task.iDatabaseTaskID
+                Next
+            Next
+            m_table.AcceptChanges()
 
         Catch ex As Exception
             Dim sStackTrace As String = ""
