@@ -31,8 +31,8 @@ Public Class CTask
     Private ms_OutlookTaskID As String
     Private mi_TaskOrder As Integer
     ''' <summary>
-    ''' AddNew sends NULL only when this equals 1/1/4501; Save always sends the value as held,
-    ''' whatever it is.
+    ''' AddNew sends NULL only when this equals 1/1/4501; Save sends NULL only when it holds the
+    ''' default Date, and otherwise the value as held.
     ''' </summary>
     Private md_TaskStartDate As Date
     Private md_TaskDueDate As Date
@@ -343,10 +343,10 @@ Public Class CTask
             cm.Parameters.AddWithValue("@TaskSummary", ms_TaskSummary)
             cm.Parameters.AddWithValue("@HasBeenCompleted", mb_HasBeenCompleted)
             cm.Parameters.AddWithValue("@TaskOrder", mi_TaskOrder)
-            ' Unlike AddNew, both dates are sent as held, so the default Date is written as a date
-            ' value rather than NULL.
-            cm.Parameters.AddWithValue("@TaskStartDate", md_TaskStartDate)
-            cm.Parameters.AddWithValue("@TaskDueDate", md_TaskDueDate)
+            ' Unlike AddNew, the default Date is written as NULL and any other date is sent as
+            ' held.
+            cm.Parameters.AddWithValue("@TaskStartDate", IIf(md_TaskStartDate = Nothing, DBNull.Value, md_TaskStartDate))
+            cm.Parameters.AddWithValue("@TaskDueDate", IIf(md_TaskDueDate = Nothing, DBNull.Value, md_TaskDueDate))
             cm.Parameters.AddWithValue("@ParentTaskID", IIf(mi_ParentTaskID = 0, DBNull.Value, mi_ParentTaskID))
             cm.Parameters.AddWithValue("@TaskDetails", ms_TaskDetails)
 
@@ -405,7 +405,7 @@ Public Class CTask
     ''' </summary>
     Public Function Exists() As Boolean
         Dim cm As VistaDB.Provider.VistaDBCommand
-        Dim cn As VistaDB.Provider.VistaDBConnection
+        Dim cn As VistaDB.Provider.VistaDBConnection = Nothing
         Dim ls_SQL As String
         Dim iCount As Integer
         Exists = False
@@ -433,6 +433,10 @@ Public Class CTask
                 sStack = "Unable to get stack trace."
             End Try
             Err.Raise(50001, "SyreZa Project Center", "The following error has occurred: " & vbCrLf & ex.Message & vbCrLf & "Stack Trace:" & sStack)
+        Finally
+            If cn IsNot Nothing Then
+                cn.Close()
+            End If
         End Try
     End Function
 
@@ -441,7 +445,7 @@ Public Class CTask
     ''' DoNotDelete tag. Returns True only after all three deletes commit.
     ''' </summary>
     Public Function Delete() As Boolean
-        Dim cn As VistaDB.Provider.VistaDBConnection
+        Dim cn As VistaDB.Provider.VistaDBConnection = Nothing
         Dim cm As VistaDB.Provider.VistaDBCommand
         Dim ls_SQL As String
         Dim tran As VistaDB.Provider.VistaDBTransaction = Nothing
@@ -506,6 +510,10 @@ Public Class CTask
                 sStack = "Unable to get stack trace."
             End Try
             Err.Raise(50001, "SyreZa Project Center", "The following error has occurred: " & vbCrLf & ex.Message & vbCrLf & "Stack Trace:" & sStack)
+        Finally
+            If cn IsNot Nothing Then
+                cn.Close()
+            End If
         End Try
     End Function
 
