@@ -12,17 +12,20 @@ Public Class frmAssign
         Dim sSQL As String = ""
         Dim lActiveEmail As Boolean = False
         Try
-            ' SelectedItems is checked, but only SelectedItem (the first selected entry) is looked
-            ' up and moved, so with a MultiExtended selection of three users one click moves only
-            ' one.
+            ' Every entry in SelectedItems is looked up and moved on its own, so with a
+            ' MultiExtended selection of three users one click handles all three.
             If lstAvailableUsers.SelectedItems.Count > 0 Then
+                Dim oItems(lstAvailableUsers.SelectedItems.Count - 1) As Object
+                lstAvailableUsers.SelectedItems.CopyTo(oItems, 0)
+                For Each oItem As Object In oItems
+                lActiveEmail = False
                 Using oConn As New VistaDBConnection(My.Settings.DefaultConnectionString)
                     oConn.Open()
                     sSQL = "SELECT UserEmail FROM tblUsers WHERE UserID = @UserID"
                     Using oAdapter As New VistaDBDataAdapter(sSQL, oConn)
                         ' If the selected entry is not a myItem, TryCast yields Nothing and
                         ' reading sUserID throws, which lands in the Catch below.
-                        oAdapter.SelectCommand.Parameters.AddWithValue("@UserID", TryCast(lstAvailableUsers.SelectedItem, myItem).sUserID)
+                        oAdapter.SelectCommand.Parameters.AddWithValue("@UserID", TryCast(oItem, myItem).sUserID)
                         Using oData As New DataTable
                             oAdapter.Fill(oData)
                             ' When no row is found or Fld returns an empty string, lActiveEmail
@@ -35,17 +38,18 @@ Public Class frmAssign
                         End Using
                     End Using
                 End Using
-                ' The Using blocks have already closed the connection here, so Exit Sub leaves
-                ' nothing open.
+                ' The Using blocks have already closed the connection here, so moving on to the
+                ' next user leaves nothing open.
                 If lActiveEmail = False Then
                     MsgBox("The user you selected doesn't have a valid email address", MsgBoxStyle.Information, "SyreZa Project Center")
-                    Exit Sub
+                    Continue For
                 Else
-                    ' The same object is added before it is removed, so SelectedItem still points
-                    ' at it when Remove runs.
-                    lstSelectedUsers.Items.Add(lstAvailableUsers.SelectedItem)
-                    lstAvailableUsers.Items.Remove(lstAvailableUsers.SelectedItem)
+                    ' The same object is added before it is removed, and the loop works on a
+                    ' copy of the selection, so removing it does not disturb the loop.
+                    lstSelectedUsers.Items.Add(oItem)
+                    lstAvailableUsers.Items.Remove(oItem)
                 End If
+                Next
             Else
                 MsgBox("You must select an item from the Available Users before you press add", MsgBoxStyle.Information, "SyreZa Project Center")
             End If
@@ -113,8 +117,12 @@ Public Class frmAssign
         Try
             ' Moving back needs no email check because the user passed that check when added.
             If lstSelectedUsers.SelectedItems.Count > 0 Then
-                lstAvailableUsers.Items.Add(lstSelectedUsers.SelectedItem)
-                lstSelectedUsers.Items.Remove(lstSelectedUsers.SelectedItem)
+                Dim oItems(lstSelectedUsers.SelectedItems.Count - 1) As Object
+                lstSelectedUsers.SelectedItems.CopyTo(oItems, 0)
+                For Each oItem As Object In oItems
+                    lstAvailableUsers.Items.Add(oItem)
+                    lstSelectedUsers.Items.Remove(oItem)
+                Next
             Else
                 MsgBox("You must select an item from the Selected Users list before you press remove", MsgBoxStyle.Information, "SyreZa Project Center")
             End If
