@@ -18,7 +18,7 @@ Public Class frmConfigureUpdates
                 My.Settings.CheckForUpdates = 2
             End If
 
-            Dim sqlConn As New VistaDBConnection(My.Settings.DefaultConnectionString)
+            Using sqlConn As New VistaDBConnection(My.Settings.DefaultConnectionString)
             sqlConn.Open()
 
             txtSQL = "SELECT CodeID, SystemID, strValue FROM tblCode "
@@ -43,6 +43,7 @@ Public Class frmConfigureUpdates
                 sqlTable.Rows.Add(sqlRecord)
             End If
             sqlAdapter.Update(sqlTable)
+            End Using
 
             Me.Close()
         Catch exError As Exception
@@ -78,7 +79,7 @@ Public Class frmConfigureUpdates
                 radManual.Checked = True
             End If
 
-            Dim sqlConn As New VistaDBConnection(My.Settings.DefaultConnectionString)
+            Using sqlConn As New VistaDBConnection(My.Settings.DefaultConnectionString)
             sqlConn.Open()
 
             txtSQL = "SELECT CodeID, SystemID, strValue FROM tblCode "
@@ -98,18 +99,19 @@ Public Class frmConfigureUpdates
                     End If
                     txtConnection = Mid(txtConnection, 3)
                     txtConnection = Mid(txtConnection, 8)
-                    txtUserID.Text = Mid(txtConnection, 1, InStr(txtConnection, ";") - 1)
-                    txtConnection = Mid(txtConnection, InStr(txtConnection, ";") + 1)
+                    txtUserID.Text = Mid(txtConnection, 1, InStr(txtConnection, ";Pwd=") - 1)
+                    txtConnection = Mid(txtConnection, InStr(txtConnection, ";Pwd=") + 1)
                     txtConnection = Mid(txtConnection, 5)
-                    txtPassword.Text = Mid(txtConnection, 1, InStr(txtConnection, ";") - 1)
-                    txtConnection = Mid(txtConnection, InStr(txtConnection, ";") + 1)
+                    txtPassword.Text = Mid(txtConnection, 1, InStr(txtConnection, ";Domain=") - 1)
+                    txtConnection = Mid(txtConnection, InStr(txtConnection, ";Domain=") + 1)
                     txtConnection = Mid(txtConnection, 8)
-                    txtDomain.Text = Mid(txtConnection, 1, InStr(txtConnection, ";") - 1)
-                    txtConnection = Mid(txtConnection, InStr(txtConnection, ";") + 1)
+                    txtDomain.Text = Mid(txtConnection, 1, InStr(txtConnection, ";Address=") - 1)
+                    txtConnection = Mid(txtConnection, InStr(txtConnection, ";Address=") + 1)
                     txtConnection = Mid(txtConnection, 9)
                     txtAddress.Text = Mid(txtConnection, 1, Len(txtConnection) - 1)
                 End If
             End If
+            End Using
 
         Catch exError As Exception
             Dim StackTrace As String = ""
