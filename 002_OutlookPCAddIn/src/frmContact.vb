@@ -339,6 +339,7 @@ Public Class frmContact
                         ' row is inserted for each item in the selected list.
                         sSQL = "DELETE FROM tblContactTag WHERE ContactID = " & mi_ContactID.ToString
                         Using cmd As New VistaDBCommand(sSQL, connection)
+                            cmd.Transaction = trans
                             cmd.ExecuteNonQuery()
                         End Using
 
@@ -422,14 +423,16 @@ Public Class frmContact
             ' created. FileMode.Create overwrites any earlier temp file.
             Dim sTempFile As String = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\MissingLinkProjectCenter\TmpFile.Out"
 
-            Dim fs As New FileStream(sTempFile, FileMode.Create, FileAccess.ReadWrite)
-            Dim binWriter As New BinaryWriter(fs)
+            Using fs As New FileStream(sTempFile, FileMode.Create, FileAccess.ReadWrite)
+            Using binWriter As New BinaryWriter(fs)
 
             ' Writes the stored ActualContact value as the file's contents, which Outlook then
             ' loads as an item template. my_Row is set whenever the form is visible, since
             ' OpenContact shows the form only when the row exists.
             binWriter.Write(my_Row.Item("ActualContact"))
             binWriter.Close()
+            End Using
+            End Using
 
 
             Dim app As New Outlook.ApplicationClass
