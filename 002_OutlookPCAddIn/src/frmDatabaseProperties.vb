@@ -123,6 +123,7 @@ Public Class frmDatabaseProperties
                 If ms_DBOwner <> cmbDBOwner.SelectedValue Then
                     Using conny As New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
                         conny.Open()
+                        Try
                         tran = conny.BeginTransaction
                         m_bTrans = True
 
@@ -146,6 +147,11 @@ Public Class frmDatabaseProperties
                         ' Cleared after commit so that a later exception does not try to roll back
                         ' a finished transaction.
                         m_bTrans = False
+                        Catch When m_bTrans
+                            m_bTrans = False
+                            tran.Rollback()
+                            Throw
+                        End Try
                     End Using
                 End If
             End If
