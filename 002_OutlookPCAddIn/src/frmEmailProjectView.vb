@@ -529,6 +529,7 @@ Public Class frmEmailProjectView
                             strSQL += "   AND UserID = @UserID "
                             strSQL += "   AND OutlookEmailFolderID = @FolderID "
                             Using proAdapter As New VistaDBDataAdapter(strSQL, cn)
+                                proAdapter.SelectCommand.Transaction = t
                                 proAdapter.SelectCommand.Parameters.AddWithValue("@ProjectID", mi_ProjectID)
                                 proAdapter.SelectCommand.Parameters.AddWithValue("@MachineName", Environment.MachineName)
                                 proAdapter.SelectCommand.Parameters.AddWithValue("@UserID", My.Settings.ProUserID)
