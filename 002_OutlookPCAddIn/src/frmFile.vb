@@ -125,8 +125,8 @@ Public Class frmFile
     ''' <summary>
     ''' Binds the version grid, through bsFileDetails, to every tblFileDetail row for mi_FileID. The
     ''' connection closes when the Using ends, so UpdateData later points the kept adapter at its
-    ''' own connection. Errors are only reported in a message box; the caller cannot tell that
-    ''' loading failed.
+    ''' own connection. Errors are reported in a message box and then passed on, so the caller
+    ''' does not show the form.
     ''' </summary>
     Private Sub LoadFileDetails()
         Try
@@ -159,6 +159,7 @@ Public Class frmFile
                 sTrace = "Unable to get stack trace."
             End Try
             MsgBox("The following error has occurred:" & ex.Message & " in LoadFileDetails" & vbCrLf & "Stack Trace:" & sTrace, vbOKOnly + vbInformation, "MissingLink Project Center")
+            Throw
         End Try
     End Sub
 
@@ -477,6 +478,7 @@ Public Class frmFile
                         ' lets the builder's commands run inside the save.
                         _adapterFileDetails.SelectCommand.Connection = connectStr
                         _adapterFileDetails.SelectCommand.Transaction = updateTransaction
+                        _adapterFileDetails.AcceptChangesDuringUpdate = False
                         _adapterFileDetails.Update(_tableFileDetails)
                         'Delete Tags for this File
                         _strSql = "DELETE FROM tblFileTag WHERE FileID = " & mi_FileID.ToString
@@ -512,6 +514,7 @@ Public Class frmFile
 
                         updateTransaction.Commit()
                         bInTransaction = False
+                        _tableFileDetails.AcceptChanges()
                         UpdateData = True
                         Cursor = Cursors.Default
                         UpdateData = True
@@ -679,11 +682,15 @@ Public Class frmFile
                     ' Open the stream and write the file.
                     oStream = New System.IO.FileStream(SaveFileDialog1.FileName, IO.FileMode.Create, _
                                         IO.FileAccess.ReadWrite)
-                    oWriter = New System.IO.BinaryWriter(oStream)
+                    Try
+                        oWriter = New System.IO.BinaryWriter(oStream)
 
-                    oWriter.Write(bsFileDetails.Current("FileName"))
-                    ' Closing the BinaryWriter also closes oStream.
-                    oWriter.Close()
+                        oWriter.Write(bsFileDetails.Current("FileName"))
+                        ' Closing the BinaryWriter also closes oStream.
+                        oWriter.Close()
+                    Finally
+                        oStream.Close()
+                    End Try
                     MsgBox("The file was written successfully!", vbOKOnly + vbInformation, "MissingLink Project Center")
                 End If
             End If
