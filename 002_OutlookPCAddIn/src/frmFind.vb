@@ -120,6 +120,7 @@ Public Class frmFind
         'Date:      6/16/2008
 
         Dim adapter As VistaDBDataAdapter
+        Dim cn As VistaDBConnection = Nothing
         ' Records whether a condition has already been written after WHERE, so the next condition
         ' is prefixed with AND. It is reset to False before each type's query.
         Dim bWhereHasBeenStarted As Boolean = False
@@ -149,7 +150,7 @@ Public Class frmFind
             Dim strTags As String = ""
 
             'Create the connection object
-            Dim cn As New VistaDBConnection(My.Settings.DefaultConnectionString)
+            cn = New VistaDBConnection(My.Settings.DefaultConnectionString)
             cn.Open()
 
             ' Email search matches the text anywhere in SentTo, SentFrom, EmailBody, Subject or
@@ -485,6 +486,7 @@ Public Class frmFind
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            If cn IsNot Nothing Then cn.Close()
 
             Dim strStackTrace As String = ""
 
@@ -803,13 +805,14 @@ Public Class frmFind
     ''' one-row query it runs.
     ''' </summary>
     Private Sub btnView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView.Click
+        Dim cn As VistaDBConnection = Nothing
 
         Try
 
             ' RowCount is zero before the first search, or after a search with no matches, and in
             ' that case the user is told to search first.
             If grdResults.RowCount > 0 Then
-                Dim cn As New VistaDBConnection(My.Settings.DefaultConnectionString)
+                cn = New VistaDBConnection(My.Settings.DefaultConnectionString)
                 Dim rowResults As DataRow
                 Dim iKeyID As Integer
                 Dim iProjectID As Integer
@@ -848,6 +851,7 @@ Public Class frmFind
                                 "MissingLink Project Center")
             End If
         Catch ex As Exception
+            If cn IsNot Nothing Then cn.Close()
             Dim strStackTrace As String = ""
 
             Try
