@@ -57,7 +57,7 @@ Public Class frmListUsers
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        If m_UserTable.Rows.Count > 0 Then
+        If m_UserTable IsNot Nothing AndAlso m_UserTable.Rows.Count > 0 Then
             ' The grid's current row wraps a DataRowView of m_UserTable, so UserID is read from
             ' the bound row rather than from a grid cell.
             ms_UserID = CType(grdUsers.CurrentRow.DataRow, DataRowView)("UserID")
