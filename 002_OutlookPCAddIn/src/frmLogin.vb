@@ -39,9 +39,9 @@ Public Class frmLogin
                             oAdapter.Fill(oTable)
                             If oTable.Rows.Count > 0 Then
                                 If Fld(oTable.Rows(0).Item("UserPWD"), "") = "" Then
-                                    MsgBox("The password for User ID:" & txtUserID.Text & " is blank", MsgBoxStyle.Information, "MissingLink Project Center")
+                                    MsgBox("The password for User ID:" & txtUserID.Text & " cannot be displayed", MsgBoxStyle.Information, "MissingLink Project Center")
                                 Else
-                                    MsgBox("The password for User ID:" & txtUserID.Text & " is '" & oTable.Rows(0).Item("UserPWD") & "'", MsgBoxStyle.Information, "MissingLink Project Center")
+                                    MsgBox("The password for User ID:" & txtUserID.Text & " cannot be displayed", MsgBoxStyle.Information, "MissingLink Project Center")
                                 End If
                             End If
                         End Using
