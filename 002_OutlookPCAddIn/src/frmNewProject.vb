@@ -79,7 +79,7 @@ Public Class frmNewProject
         Try
 
             'Open Connection
-            Dim oConnection As New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
+            Using oConnection As New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
             oConnection.Open()
 
 
@@ -141,6 +141,7 @@ Public Class frmNewProject
             End If
 
 
+            End Using
             Return True
         Catch oErr As Exception
             Dim sStackTrace As String = ""
@@ -206,9 +207,9 @@ Public Class frmNewProject
                             oCNewTask.iProjectID = mi_ProjectID
                             oCNewTask.bTask = ConvertItemToByte(sFilename, False)
                             oCNewTask.sOutlookTaskID = CStr(IIf((oOutlookTask.EntryID Is Nothing), "", oOutlookTask.EntryID))
-                            oCNewTask.sTaskSummary = oTaskRow("TaskSubject")
-                            oCNewTask.sTaskDesc = oTaskRow("TaskDetails")
-                            oCNewTask.sTaskDetails = oTaskRow("TaskDetails")
+                            oCNewTask.sTaskSummary = Fld(oTaskRow("TaskSubject"), "")
+                            oCNewTask.sTaskDesc = Fld(oTaskRow("TaskDetails"), "")
+                            oCNewTask.sTaskDetails = Fld(oTaskRow("TaskDetails"), "")
                             oCNewTask.bHasBeenCompleted = False
                             ' Tasks keep the template's row order, numbered from 0 upward.
                             oCNewTask.iTaskOrder = iCounter
@@ -248,7 +249,7 @@ Public Class frmNewProject
                     sList = Mid(sList, 1, Len(sList) - 1) 'remove last comoma
                     ' Example: template rows 10 (no parent) and 11 (parent 10) are inserted as
                     ' tasks 500 and 501. Task 501 starts with ParentTaskID 10. The pass for the
-                    ' pair (500, 10) then changes it to 500.
+                    ' pair (500, 10) then marks it as -500, and the last update makes it 500.
                     For Each oCT1 In oTaskCol
                         sSQL = "UPDATE tblTask "
                         sSQL += " SET ParentTaskID = @ParentTaskID "
@@ -256,11 +257,15 @@ Public Class frmNewProject
                         sSQL += "   AND TaskID IN (" + sList + ")"
 
                         Using oCmd As New VistaDB.Provider.VistaDBCommand(sSQL, oConnection)
-                            oCmd.Parameters.AddWithValue("@ParentTaskID", oCT1.iDatabaseTaskID)
+                            oCmd.Parameters.AddWithValue("@ParentTaskID", -oCT1.iDatabaseTaskID)
                             oCmd.Parameters.AddWithValue("@PredefinedParentTaskID", oCT1.iDatatableTaskID)
                             oCmd.ExecuteNonQuery()
                         End Using
                     Next
+                    sSQL = "UPDATE tblTask SET ParentTaskID = 0 - ParentTaskID WHERE ParentTaskID < 0 AND TaskID IN (" + sList + ")"
+                    Using oCmd As New VistaDB.Provider.VistaDBCommand(sSQL, oConnection)
+                        oCmd.ExecuteNonQuery()
+                    End Using
                 End If
             End Using
 
