@@ -95,13 +95,14 @@ Public Class frmPredefinedTasks
 
         Try
             ' Leaves iPredefinedTaskID unset; only the change path sets it before ShowDialog.
-            Dim frmPredefinedTasksDetail As New frmPredefinedTasksDetail()
+            Using frmPredefinedTasksDetail As New frmPredefinedTasksDetail()
             Dim result As DialogResult = frmPredefinedTasksDetail.ShowDialog
 
             ' Cancelling the dialog skips the reload, so the grid keeps its current rows.
             If result = DialogResult.OK Then
                 RefreshData()
             End If
+            End Using
         Catch ex As Exception
             Dim sTrace As String = ""
             Try
@@ -124,13 +125,14 @@ Public Class frmPredefinedTasks
                 ' Reads the key from the focused row, e.g. a row with PredefinedTaskID 7 opens the
                 ' detail form with 7.
                 Dim nTaskID As Integer = CType(CType(grdTasks.CurrentRow.DataRow, Data.DataRowView)("PredefinedTaskID"), Integer)
-                Dim frmTasksDetail As New frmPredefinedTasksDetail()
+                Using frmTasksDetail As New frmPredefinedTasksDetail()
                 frmTasksDetail.iPredefinedTaskID = nTaskID
                 Dim result As DialogResult = frmTasksDetail.ShowDialog
 
                 If result = DialogResult.OK Then
                     RefreshData()
                 End If
+                End Using
 
             Else
                 MsgBox("You have to Add a new Predefined Task before you select Change", MsgBoxStyle.Information, "SyreZa Project Center")
