@@ -35,7 +35,12 @@ Public Class frmPredefinedTasksDetail
         If mb_Datachanged Then
             Select Case MsgBox("Do you want to save your changes?", MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, "SyreZa Project Center")
                 Case MsgBoxResult.Yes
-                    SaveChanges()
+                    Try
+                        SaveChanges()
+                    Catch ex As Exception
+                        MsgBox("The following error has occurred: " & ex.Message, MsgBoxStyle.Information, "SyreZa Project Center")
+                        e.Cancel = True
+                    End Try
                 Case MsgBoxResult.Cancel
                     e.Cancel = True
             End Select
@@ -275,13 +280,14 @@ Public Class frmPredefinedTasksDetail
                 newRow("TaskSubject") = "None"
                 dt.Rows.Add(newRow)
 
-                ' GetChildRecords returns only the direct child rows of the current row. Those
-                ' rows, plus the current row itself, are kept out of the parent list, so a task
-                ' cannot be made its own parent or the child of one of its direct children.
+                ' GetChildRecords returns only the direct child rows of the current row, so the
+                ' rows below them are collected through ChildIDs. All of them, plus the current
+                ' row itself, are kept out of the parent list, so a task cannot be made its own
+                ' parent or the child of one of its descendants.
                 row = grdTasks.CurrentRow.GetChildRecords
 
                 For Each chr In row
-                    sChildIDs = sChildIDs & DirectCast(chr.DataRow, DataRowView)("DetailID") & ","
+                    sChildIDs = sChildIDs & DirectCast(chr.DataRow, DataRowView)("DetailID") & "," & ChildIDs(chr)
                 Next
                 sChildIDs = sChildIDs & DirectCast(grdTasks.CurrentRow.DataRow, DataRowView)("DetailID") & ","
 
@@ -312,7 +318,7 @@ Public Class frmPredefinedTasksDetail
                     mb_Datachanged = True
                     task("TaskSubject") = frmTask.sTaskSubject
                     task("TaskDetails") = frmTask.sTaskDetail
-                    task("ParentTaskID") = frmTask.iParentID
+                    If frmTask.iParentID = 0 Then task("ParentTaskID") = DBNull.Value Else task("ParentTaskID") = frmTask.iParentID
 
                 End If
             Else
@@ -331,6 +337,17 @@ Public Class frmPredefinedTasksDetail
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Returns the IDs of all rows below the given grid row, each followed by a comma.
+    ''' </summary>
+    Private Function ChildIDs(ByVal parent As Janus.Windows.GridEX.GridEXRow) As String
+        Dim sIDs As String = ""
+        For Each chr As Janus.Windows.GridEX.GridEXRow In parent.GetChildRecords
+            sIDs = sIDs & DirectCast(chr.DataRow, DataRowView)("DetailID") & "," & ChildIDs(chr)
+        Next
+        Return sIDs
+    End Function
 
     ''' <summary>
     ''' A double-click opens the same editor as the Change button, with the same checks.
