@@ -228,6 +228,7 @@ Partial Public Class frmProject
                                 myFile.AddNew(vcon)
 
                             End If
+                            drop.Dispose()
                         Next
                     End Using
                     ' Runs only when every file got through, because an exception jumps straight
