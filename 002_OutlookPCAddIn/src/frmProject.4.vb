@@ -496,6 +496,7 @@ Partial Public Class frmProject
 
         Dim sSQL As String = ""
         Dim g_olApplication As AddinModule
+        Dim row As DataRow
 
         Try
             g_olApplication = AddinModule.CurrentInstance
