@@ -27,6 +27,7 @@ Partial Public Class frmProject
 
         Dim sSql As String = ""
         Dim task As Outlook.TaskItem = Nothing
+        Dim row As DataRow
         Try
             Dim currentAddin As AddinModule = AddinModule.CurrentInstance
 
@@ -34,7 +35,7 @@ Partial Public Class frmProject
             ' whether or not the database steps succeed.
             task = CType(currentAddin.OutlookApp.CreateItem(Outlook.OlItemType.olTaskItem), Outlook.TaskItem)
 
-            Dim connection As New VistaDBConnection(My.Settings.DefaultConnectionString)
+            Using connection As New VistaDBConnection(My.Settings.DefaultConnectionString)
             connection.Open()
 
             'This portion writes the code for the project to the db.
@@ -72,6 +73,8 @@ Partial Public Class frmProject
             ' This is the same upsert pattern as above, this time for the Description row. The
             ' earlier adapter and table are replaced rather than reused.
             sSql += " WHERE CodeID = 'Project' AND SystemID = 'Description' "
+            builder.Dispose()
+            adapter.Dispose()
             adapter = New VistaDBDataAdapter(sSql, connection)
             builder = New VistaDBCommandBuilder(adapter)
             table = New DataTable
@@ -90,6 +93,9 @@ Partial Public Class frmProject
                 row("strvalue") = BuildTreeNodeList(mi_ProjectID, My.Settings.DefaultConnectionString)
             End If
             adapter.Update(table)
+            builder.Dispose()
+            adapter.Dispose()
+            End Using
 
             ' Display runs only after both writes succeed. If either database step throws, the
             ' task is never shown and the Catch reports the error instead.
