@@ -92,7 +92,7 @@ Public Class frmProjectDetail
     ''' </summary>
     Private Sub btnSelectProject_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSelectProject.Click
         Try
-            Dim frmProject As New frmSelectProjectToMove
+            Using frmProject As New frmSelectProjectToMove
             frmProject.ShowDialog()
             If frmProject.DialogResult = Windows.Forms.DialogResult.OK Then
                 mi_ProjectID = frmProject.sProjectID
@@ -102,6 +102,7 @@ Public Class frmProjectDetail
                 PopulateSubTasks("", 0)
                 chkAdd.Checked = True
             End If
+            End Using
             MarkDataChanged()
         Catch ex As Exception
             ' Reading StackTrace has its own Try so the message box still appears if that read
@@ -548,11 +549,11 @@ Public Class frmProjectDetail
                             Me.mi_ProjectID = dt.Rows(0).Item("ProjectID")
                             Me.txtProject.Text = BuildTreeNodeList(Me.mi_ProjectID, My.Settings.DefaultConnectionString)
                             Me.cmbImportance.SelectedValue = CStr(dt.Rows(0).Item("ImportanceID"))
-                            ' IIf yields Object, which is converted on the call. With
-                            ' gbIsProfessionalVersion the task is excluded by TaskID, otherwise by
-                            ' entry ID with 0 for the task ID. Example: TaskKey 15 in that mode
+                            ' IIf yields Object, which is converted on the call. The task is
+                            ' excluded by its stored TaskID, and outside gbIsProfessionalVersion
+                            ' also by entry ID. Example: TaskKey 15 in that mode
                             ' gives PopulateSubTasks("", 15).
-                            PopulateSubTasks(IIf(gbIsProfessionalVersion, "", psEntryID), IIf(gbIsProfessionalVersion, TaskKey, 0))
+                            PopulateSubTasks(IIf(gbIsProfessionalVersion, "", psEntryID), CInt(dt.Rows(0).Item("TaskID")))
                             ' When Fld returns "" for ParentTaskID, the first combo entry is
                             ' chosen; otherwise the combo is set to the stored parent's TaskID.
                             If Fld(dt.Rows(0).Item("ParentTaskID"), "") = "" Then
@@ -844,6 +845,10 @@ Public Class frmProjectDetail
             cmd.ExecuteNonQuery()
         Catch ex As Exception
         End Try
+        If Not cn Is Nothing Then
+            cn.Dispose()
+            cn = Nothing
+        End If
 
         Dim sEntryID As String
 
@@ -968,7 +973,9 @@ Public Class frmProjectDetail
 
             ' Example: descendants "8, 12, 9, " lose the trailing ", " to give "8, 12, 9", which
             ' is added as NOT IN (8, 12, 9).
-            sm_remove = GetSubTasks(piTaskID)
+            If piTaskID <> 0 Then
+                sm_remove = GetSubTasks(piTaskID)
+            End If
             If sm_remove <> "" Then
                 sm_remove = Mid(sm_remove, 1, Len(sm_remove) - 2)
                 sm_SQL = sm_SQL & "   AND TaskID NOT IN (" & sm_remove & ")"
