@@ -80,7 +80,10 @@ Public Class frmProjectListingReport
                 End If
             Else
                 sSQL &= " WHERE "
-                sSQL &= GetTreeNodes(tvwProject.Nodes(0))
+                Dim sTerms As String = GetTreeNodes(tvwProject.Nodes(0))
+                ' With no project checked, the condition 1 = 0 is used, so the report has no rows.
+                If sTerms = "" Then sTerms = "1 = 0 OR "
+                sSQL &= sTerms
                 ' Cuts off the last four characters, the trailing " OR ", so "WHERE P.ProjectID =
                 ' 5 OR " becomes "WHERE P.ProjectID = 5".
                 sSQL = Mid(sSQL, 1, Len(sSQL) - 4)
