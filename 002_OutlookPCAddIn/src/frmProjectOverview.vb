@@ -222,6 +222,7 @@ Public Class frmProjectOverview
         Dim conn As VistaDB.Provider.VistaDBConnection
         Try
             conn = New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
+            Using conn
             conn.Open()
             ' ProjectID is in the select list because the command builder needs the key column to
             ' build the UPDATE's WHERE clause.
@@ -240,6 +241,7 @@ Public Class frmProjectOverview
                 dt.Rows(0).Item("IsNodeExpanded") = IIf(IsExpanded, 1, 0)
             End If
             da.Update(dt)
+            End Using
 
         Catch ex As Exception
             Dim stackTrace As String = ""
@@ -295,9 +297,12 @@ Public Class frmProjectOverview
                                 Me.DiscardToolStripButton.Enabled = False
                             End If
                         End If
-                        ' Clear detaches the detail form without disposing it, and because the
+                        ' The detail form is disposed and the container cleared, and because the
                         ' count is then zero the next project selection builds a new frmProject
                         ' through LoadPanel.
+                        If Me.uiPanel2Container.Controls.Count > 0 Then
+                            Me.uiPanel2Container.Controls(0).Dispose()
+                        End If
                         Me.uiPanel2Container.Controls.Clear()
                         ' Items 5 to 9 are, by position in ToolStrip1, the New Email, New Contact,
                         ' New File, New Task and New Appointment buttons; they need a hosted
@@ -626,8 +631,8 @@ Public Class frmProjectOverview
     End Sub
 
     ''' <summary>
-    ''' Sets bFound to True when psProjectID appears among the projects whose ParentProjectID is
-    ''' piTargetProjectID, that is among the direct children of the selected project. bFound is only
+    ''' Sets bFound to True when psProjectID appears among the projects below piTargetProjectID,
+    ''' following ParentProjectID down through every level of the selected project. bFound is only
     ''' ever set True here, so the caller must pass it in as False.
     ''' </summary>
     Private Sub CheckForSubProject(ByRef bFound As Boolean, ByVal piTargetProjectID As Integer, ByVal psProjectID As Integer)
@@ -650,6 +655,8 @@ Public Class frmProjectOverview
                             ' numerically with psProjectID.
                             If drFound("ProjectID") = psProjectID Then
                                 bFound = True
+                            ElseIf Not bFound Then
+                                CheckForSubProject(bFound, CInt(drFound("ProjectID")), psProjectID)
                             End If
                         Next
                     End Using
@@ -668,7 +675,7 @@ Public Class frmProjectOverview
 
     ''' <summary>
     ''' Moves the selected project under a project chosen in frmSelectProjectToMove. The checks run
-    ''' in order: same project (ignored), destination among its direct children (refused),
+    ''' in order: same project (ignored), destination among its descendants (refused),
     ''' destination under the other root (refused with a direction-specific message); only then is
     ''' ParentProjectID written and the node moved in the tree.
     ''' </summary>
@@ -711,6 +718,7 @@ Public Class frmProjectOverview
 
 
                         conn = New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
+                        Using conn
                         conn.Open()
                         Dim sSQL As String = "SELECT ProjectID, ParentProjectID "
 
@@ -730,6 +738,7 @@ Public Class frmProjectOverview
                         ' Update sends the UPDATE built by the command builder from the SELECT,
                         ' which is why ProjectID is selected alongside ParentProjectID.
                         da.Update(dt)
+                        End Using
                         'Update the tree with the new information.
                         Dim aTargetNode() As TreeNode
                         ' The moved node is re-parented with its subtree and appended after the
@@ -840,7 +849,7 @@ Public Class frmProjectOverview
     ''' </summary>
     Private Sub DeleteStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteStripMenuItem.Click
         Dim cmd As VistaDB.Provider.VistaDBCommand
-        Dim conn As VistaDB.Provider.VistaDBConnection
+        Dim conn As VistaDB.Provider.VistaDBConnection = Nothing
         Dim sSQL As String = ""
         Dim iCnt As Integer
         Dim bTransactionStarted As Boolean = False
@@ -1104,6 +1113,8 @@ Public Class frmProjectOverview
                 stackTrace = "Unable to get stack trace."
             End Try
             MsgBox("The following error has occurred: " & vbCr & ex.Message & " in Project.Delete" & vbCrLf & "Stack Trace:" & stackTrace, MsgBoxStyle.Information, "SyreZa Project Center")
+        Finally
+            If conn IsNot Nothing Then conn.Close()
         End Try
 
     End Sub
@@ -1445,7 +1456,7 @@ Public Class frmProjectOverview
         If draggedNode.Name <> "0" And draggedNode.Name <> "-1" Then
             'Confirm that the node at the drop location is not the dragged node or a descendant
             'of the dragged node.
-            If targetNode IsNot Nothing AndAlso Not draggedNode.Equals(targetNode) AndAlso Not ContainsNode(draggedNode, targetNode) Then
+            If targetNode IsNot Nothing AndAlso Not draggedNode.Equals(targetNode) AndAlso Not ContainsNode(draggedNode, targetNode) AndAlso GetParent(draggedNode) = GetParent(targetNode) Then
                 'do not change around the current project node or the archive node
                 'Remove the node from its current location.
                 draggedNode.Remove()
@@ -1497,6 +1508,7 @@ Public Class frmProjectOverview
 
 
             End If
+            mb_StopLoad = False
         Else
             mb_StopLoad = False
         End If
@@ -1682,6 +1694,7 @@ Public Class frmProjectOverview
         Dim conn As VistaDB.Provider.VistaDBConnection
         Try
             conn = New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
+            Using conn
             conn.Open()
             sSQL = "SELECT ProjectID, NodeIndex FROM tblProject WHERE ProjectID = @ProjectID"
 
@@ -1694,6 +1707,7 @@ Public Class frmProjectOverview
                 dt.Rows(0).Item("NodeIndex") = piIndex
             End If
             da.Update(dt)
+            End Using
 
         Catch ex As Exception
             Dim stackTrace As String = ""
@@ -1887,10 +1901,10 @@ Public Class frmProjectOverview
         Dim cmd As VistaDB.Provider.VistaDBCommand
         Dim cmdb As VistaDB.Provider.VistaDBCommandBuilder
         Dim da As VistaDB.Provider.VistaDBDataAdapter
-        Dim conn As VistaDB.Provider.VistaDBConnection
+        Dim conn As VistaDB.Provider.VistaDBConnection = Nothing
         Dim iCounter As Integer = 1
         Dim iParentProjectID As Integer = 0
-        Dim drs As VistaDB.Provider.VistaDBDataReader
+        Dim drs As VistaDB.Provider.VistaDBDataReader = Nothing
         Dim sSQL As String
         Try
             If MsgBox("Are you sure you want to resort your projects alphabetically?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle), "SyreZa Project Center") = MsgBoxResult.Yes Then
@@ -1908,6 +1922,7 @@ Public Class frmProjectOverview
                     iParentProjectID = drs("ParentProjectID")
 
                 End If
+                drs.Close()
 
                 sSQL = "SELECT ProjectID, NodeIndex FROM tblProject WHERE ParentProjectID = @ParentProjectID ORDER BY ProjectShortName "
                 da = New VistaDB.Provider.VistaDBDataAdapter(sSQL, conn)
@@ -1935,6 +1950,9 @@ Public Class frmProjectOverview
                 stackTrace = "Unable to get stack trace."
             End Try
             MsgBox("The following error has occurred: " & ex.Message & " in ResortAlphabetically" & vbCrLf & " Stack Trace:" & stackTrace, MsgBoxStyle.Information, "SyreZa Project Center")
+        Finally
+            If drs IsNot Nothing Then drs.Close()
+            If conn IsNot Nothing Then conn.Close()
         End Try
     End Sub
 
