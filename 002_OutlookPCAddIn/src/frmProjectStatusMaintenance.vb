@@ -14,7 +14,7 @@ Imports Janus.Windows.GridEX
 ''' </summary>
 Public Class frmProjectStatusMaintenance
     ''' <summary>
-    ''' True while added or deleted rows have not been saved. FormClosing reads it to decide whether
+    ''' True while added, edited or deleted rows have not been saved. FormClosing reads it to decide whether
     ''' to ask about saving, and SaveChanges sets it again if any row failed.
     ''' </summary>
     Dim mb_DataChanged As Boolean
@@ -266,6 +266,7 @@ Public Class frmProjectStatusMaintenance
                 ' Editing writes straight into the bound DataRow, making that row Modified for the
                 ' next SaveChanges.
                 newRow = (CType(grdStatus.CurrentRow.DataRow, DataRowView).Row)
+                mb_DataChanged = True
             End If
 
             newRow("ProjectStatusID") = txtStatusID.Text
