@@ -29,7 +29,7 @@ Public Class frmReportViewer
     Private Sub ExportReport()
 
         Try
-            Dim frmExpOpts As New frmExportOptions
+            Using frmExpOpts As New frmExportOptions
 
             ' Any result other than OK, such as Cancel, ends the export before a file is written.
             If (frmExpOpts.ShowDialog() <> System.Windows.Forms.DialogResult.OK) Then Exit Sub
@@ -44,6 +44,7 @@ Public Class frmReportViewer
                     Dim pdfEx As New DataDynamics.ActiveReports.Export.Pdf.PdfExport
                     pdfEx.Export(Me.Viewer1.Document, frmExpOpts.sFileName)
             End Select
+            End Using
             MsgBox("The Export is Complete", MsgBoxStyle.Information, "SyreZa Project Center")
         Catch ex As Exception
             Dim sStackTrace As String = ""
