@@ -24,7 +24,7 @@ Public Class frmReports
             ' Names are upper-cased before matching, so "node_TimeDetail" becomes
             ' "NODE_TIMEDETAIL" and runs RunTimeDetail; the group nodes "Node0" and "Node1" match
             ' no case and fall to the prompt.
-            Select Case node.Name.ToUpper
+            Select Case If(node Is Nothing, "", node.Name.ToUpper)
                 Case "NODE_CATLISTING"
                     RunCategoryListing()
                 Case "NODE_TIMESUMMARY"
@@ -42,7 +42,7 @@ Public Class frmReports
             End Select
             Exit Try
         Catch ex As Exception
-
+            MsgBox("The following error occurred: " & ex.Message & " in OK_Button_Click", MsgBoxStyle.Information, "SyreZa Project Center")
         End Try
     End Sub
 
