@@ -84,19 +84,23 @@ Public Class frmRptProjectApptListing
       Else
 
         lSQL &= " WHERE ("
-        lSQL &= GetTreeNodes(tvwProject.Nodes(0))
+        Dim lsNodes As String = GetTreeNodes(tvwProject.Nodes(0))
 
         ' Removes the trailing " OR " (four characters) left by GetTreeNodes before the bracket is
-        ' closed.
-        lSQL = Mid(lSQL, 1, Len(lSQL) - 4)
+        ' closed. With no checked node the condition matches no project.
+        If lsNodes <> "" Then
+          lSQL &= Mid(lsNodes, 1, Len(lsNodes) - 4)
+        Else
+          lSQL &= "1 = 0"
+        End If
         lSQL &= ")"
       End If
 
       ' Index 0 is "Start Date", so any other selection filters on EndTime.
       If Me.cmbDate.SelectedIndex = 0 Then
-        lSQL &= " AND StartTime >= @FromDate AND StartTime <= @ToDate "
+        lSQL &= " AND StartTime >= @FromDate AND StartTime < @ToDate "
       Else
-        lSQL &= " AND EndTime >= @FromDate AND EndTime <= @ToDate "
+        lSQL &= " AND EndTime >= @FromDate AND EndTime < @ToDate "
       End If
 
       lSQL &= " ORDER BY P.ProjectShortName "
@@ -104,9 +108,9 @@ Public Class frmRptProjectApptListing
       Dim da1 As New VistaDB.Provider.VistaDBDataAdapter(lSQL, My.Settings.DefaultConnectionString)
 
       da1.SelectCommand.Parameters.AddWithValue("@FromDate", Format(dtpStartDate.Value, "yyyy-MM-dd"))
-      ' Appending 23:59 makes the end date inclusive, so picking the same day in both pickers
-      ' covers that day from midnight to 23:59.
-      da1.SelectCommand.Parameters.AddWithValue("@ToDate", Format(dtpEndDate.Value, "yyyy-MM-dd") & " 23:59")
+      ' The upper bound is midnight after the end date and is excluded, so picking the same day
+      ' in both pickers covers that whole day.
+      da1.SelectCommand.Parameters.AddWithValue("@ToDate", Format(dtpEndDate.Value.AddDays(1), "yyyy-MM-dd"))
 
       Dim dt1 As New DataTable
 
