@@ -74,7 +74,10 @@ Public Class frmRptProjectTaskListing
                 End If
             Else
                 sSQL &= " WHERE ("
-                sSQL &= GetTreeNodes(tvwProject.Nodes(0)) 'get project nodes.
+                Dim sNodes As String = GetTreeNodes(tvwProject.Nodes(0)) 'get project nodes.
+                ' With no project checked, the always-false condition gives an empty report.
+                If sNodes = "" Then sNodes = "1 = 0 OR "
+                sSQL &= sNodes
                 ' Removes the four characters of the trailing " OR " and closes the group, so "
                 ' WHERE (P.ProjectID = 3 OR " becomes " WHERE (P.ProjectID = 3)".
                 sSQL = Mid(sSQL, 1, Len(sSQL) - 4) & ")"
