@@ -88,9 +88,9 @@ Public Class frmRptTimeDetail
                 End If
             Else
                 sSQL &= " WHERE ("
-                sSQL &= GetTreeNodes(tvwProject.Nodes(0))
-                ' Removes the last four characters, the " OR " left by GetTreeNodes, before the
-                ' bracket is closed.
+                sSQL &= GetTreeNodes(tvwProject.Nodes(0)) & "1 = 0 OR "
+                ' Removes the last four characters, the " OR " after the closing "1 = 0" term,
+                ' before the bracket is closed.
                 sSQL = Mid(sSQL, 1, Len(sSQL) - 4)
                 sSQL &= ") "
             End If
@@ -99,11 +99,11 @@ Public Class frmRptTimeDetail
             If radDateRecorded.Checked Then
                 'Date the hours were recorded or entered
                 sSQL &= " AND ActionDate >= @FromDate "
-                sSQL &= " AND ActionDate <= @ToDate "
+                sSQL &= " AND ActionDate < @ToDate "
             Else
                 'Date the hours were first entered into the system
                 sSQL &= " AND DateEntered >= @FromDate "
-                sSQL &= " AND DateEntered <= @ToDate "
+                sSQL &= " AND DateEntered < @ToDate "
 
             End If
 
@@ -115,9 +115,9 @@ Public Class frmRptTimeDetail
             daList = New VistaDBDataAdapter(sSQL, My.Settings.DefaultConnectionString)
 
             daList.SelectCommand.Parameters.AddWithValue("@FromDate", Format(dtpFromDate.Value, "yyyy-MM-dd"))
-            ' Appending " 23:59" to the end date's text stretches the upper bound past midnight,
-            ' so entries later on that day still fall within the range.
-            daList.SelectCommand.Parameters.AddWithValue("@ToDate", Format(dtpEndDate.Value, "yyyy-MM-dd") & " 23:59")
+            ' The upper bound is midnight after the end date and is excluded, so every entry
+            ' on the end date still falls within the range.
+            daList.SelectCommand.Parameters.AddWithValue("@ToDate", Format(dtpEndDate.Value.AddDays(1), "yyyy-MM-dd"))
 
             dtList = New DataTable()
 
