@@ -75,10 +75,15 @@ Public Class frmRptTimeSummary
                 lsSQL &= " WHERE ("
                 ' Starts from the root "Current Projects" node, so that node's own check box never
                 ' adds a clause.
-                lsSQL &= GetTreeNodes(tvwProject.Nodes(0))
+                Dim lsProjects As String = GetTreeNodes(tvwProject.Nodes(0))
                 ' Drops the last four characters, the trailing " OR " left by GetTreeNodes, so
                 ' "...= 3 OR P.ProjectID = 7 OR " ends as "...= 7" before the closing parenthesis.
-                lsSQL = Mid(lsSQL, 1, Len(lsSQL) - 4)
+                ' With no node checked, the condition matches no rows.
+                If lsProjects = "" Then
+                    lsSQL &= "1 = 0"
+                Else
+                    lsSQL &= Mid(lsProjects, 1, Len(lsProjects) - 4)
+                End If
                 lsSQL &= ")"
             End If
 
@@ -86,19 +91,19 @@ Public Class frmRptTimeSummary
             ' otherwise.
             If radDateRecorded.Checked = True Then
                 lsSQL &= " AND ActionDate >= @FromDate "
-                lsSQL &= " AND ActionDate <= @ToDate "
+                lsSQL &= " AND ActionDate < @ToDate "
             Else
                 lsSQL &= " AND DateEntered >= @FromDate "
-                lsSQL &= " AND DateEntered <= @ToDate "
+                lsSQL &= " AND DateEntered < @ToDate "
             End If
             lsSQL &= " GROUP BY P.ProjectID, P.projectShortName, CategoryID, Description "
             lsSQL &= " ORDER BY P.ProjectShortName"
 
             Dim dadReport As New VistaDB.Provider.VistaDBDataAdapter(lsSQL, My.Settings.DefaultConnectionString)
             dadReport.SelectCommand.Parameters.AddWithValue("@FromDate", Format(dtpFromDate.Value, "yyyy-MM-dd"))
-            ' The start date is sent with no time and the end date with " 23:59", so entries made
-            ' during the end day up to 23:59 are still included.
-            dadReport.SelectCommand.Parameters.AddWithValue("@ToDate", Format(dtpEndDate.Value, "yyyy-MM-dd") & " 23:59")
+            ' The start date is sent with no time and the upper bound is midnight after the end
+            ' date, excluded, so every entry made during the end day is still included.
+            dadReport.SelectCommand.Parameters.AddWithValue("@ToDate", Format(dtpEndDate.Value.AddDays(1), "yyyy-MM-dd"))
 
             Dim lodRpt As New DataTable
             dadReport.Fill(lodRpt)
