@@ -43,16 +43,17 @@ Public Class frmSelectContactProject
             sSQL += " FROM tblContact "
             sSQL += " WHERE OutlookContactID = @OutlookContactID"
 
-            Dim Connection As New VistaDBConnection(My.Settings.DefaultConnectionString)
-            Connection.Open()
-            Dim Adapter As New VistaDBDataAdapter(sSQL, Connection)
-            ' A contact ID left as Nothing is sent as an empty string rather than a null
-            ' parameter.
-            Adapter.SelectCommand.Parameters.AddWithValue("@OutlookContactID", If(ms_OutlookContactID, ""))
-            table = New System.Data.DataTable()
+            Using Connection As New VistaDBConnection(My.Settings.DefaultConnectionString)
+                Connection.Open()
+                Dim Adapter As New VistaDBDataAdapter(sSQL, Connection)
+                ' A contact ID left as Nothing is sent as an empty string rather than a null
+                ' parameter.
+                Adapter.SelectCommand.Parameters.AddWithValue("@OutlookContactID", If(ms_OutlookContactID, ""))
+                table = New System.Data.DataTable()
 
-            'fill tables with results
-            Adapter.Fill(table)
+                'fill tables with results
+                Adapter.Fill(table)
+            End Using
 
             Dim Row As DataRow
             For Each Row In table.Rows
