@@ -124,6 +124,7 @@ Public Class frmSelectFileToAdd
                     End If
 
                     mb_Exit = False
+                    mb_InLoop = True
                     ' Reads in 100000-byte chunks and copies each one to its offset in bArrayTot.
                     ' Because the upper bound is fs.Length, a file whose length is a multiple of
                     ' 100000 gets one extra pass in which ReadBytes returns an empty array.
@@ -136,6 +137,7 @@ Public Class frmSelectFileToAdd
                             bArrayTot(lcounter + lcounter2) = bArray(lcounter2)
                         Next
 
+                        Application.DoEvents()
                         If mb_Exit = True Then
                             Exit Sub
                         End If
@@ -179,6 +181,7 @@ Public Class frmSelectFileToAdd
         Finally
             ' Runs on every exit, including the early Exit Sub paths, so an opened file is closed
             ' on all of them.
+            mb_InLoop = False
             If (Not fs Is Nothing) Then
                 If fs.CanRead Then
                     fs.Close()
