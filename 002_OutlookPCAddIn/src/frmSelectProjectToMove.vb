@@ -79,7 +79,7 @@ Public Class frmSelectProjectToMove
 
         Try
             'Find the first parentID
-            Dim vdConn As New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
+            Using vdConn As New VistaDB.Provider.VistaDBConnection(My.Settings.DefaultConnectionString)
             vdConn.Open()
 
             'Return the first ParentID
@@ -147,6 +147,7 @@ Public Class frmSelectProjectToMove
                 Me.tvwProject.EndUpdate()
             End If
             vdConn.Close()
+            End Using
         Catch ex As Exception
             Dim sTrace As String = ""
             Try
@@ -357,6 +358,7 @@ Public Class frmSelectProjectToMove
 
             MsgBox("The following error has occurred: " & ex.Message & " in LookuParentNodes" & vbCrLf & _
                    "Stack Trace:" & sTrace, MsgBoxStyle.Information, "SyreZa Project Center")
+            bFound = True
         End Try
     End Sub
 End Class
