@@ -63,6 +63,9 @@ Public Class frmTag
 
                     ' One message box per failed row, so three failed rows produce three dialogs.
                     MsgBox(l_s_Error, MsgBoxStyle.Information, "MissingLink Project Center")
+                    If l_dr_Row.RowState = DataRowState.Unchanged Then
+                        l_dr_Row.ClearErrors()
+                    End If
                 End If
             Next
 
@@ -118,6 +121,7 @@ Public Class frmTag
 
     Private Sub frmTag_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim l_s_SQL As String = ""
+        Dim cn As VistaDBConnection = Nothing
         Try
             ' SystemID shows as a drop-down of four fixed entries whose stored value equals its
             ' display text.
@@ -129,7 +133,7 @@ Public Class frmTag
                 .Add(New GridEXValueListItem("Contact", "Contact"))
             End With
 
-            Dim cn As New VistaDBConnection(My.Settings.DefaultConnectionString)
+            cn = New VistaDBConnection(My.Settings.DefaultConnectionString)
             cn.Open()
 
             l_s_SQL = "SELECT * FROM tblTag"
@@ -153,6 +157,10 @@ Public Class frmTag
 
             MsgBox("The following error has occurred:" & vbCrLf & er_Error.Message & " in Tag.Load" & vbCrLf & _
                     "Stack Trace:" & l_s_StackTrace, MsgBoxStyle.Information, "MissingLink Project Center")
+        Finally
+            If cn IsNot Nothing Then
+                cn.Close()
+            End If
         End Try
 
     End Sub
@@ -212,6 +220,9 @@ Public Class frmTag
         ' remaining rows instead of throwing; SaveChanges later finds these rows through
         ' HasErrors.
         If e.Status = UpdateStatus.ErrorsOccurred Then
+            If e.Row.RowState = DataRowState.Deleted Then
+                e.Row.RejectChanges()
+            End If
             e.Row.RowError = e.Errors.Message
             e.Status = UpdateStatus.SkipCurrentRow
         End If
