@@ -421,6 +421,7 @@ Public Class frmTask
                         SQL = "DELETE FROM tblTaskTag WHERE TaskID = " & mi_TaskID.ToString
 
                         Using o_SaveCommand As VistaDBCommand = New VistaDBCommand(SQL, o_Connection)
+                            o_SaveCommand.Transaction = tranUpdate
                             o_SaveCommand.ExecuteNonQuery()
                         End Using
 
@@ -491,9 +492,12 @@ Public Class frmTask
             UpdateData = False
         End Try
 
-        ' This block runs after the database step whatever its outcome. Any error here, including
+        ' This block runs only after the database step has committed. Any error here, including
         ' a missing Outlook item or a missing row, is swallowed and does not change the value
         ' already returned.
+        If UpdateData = False Then
+            Return False
+        End If
         Try
 
             Dim my_AddinModule As AddinModule = CType(ObroVik.MSO.ADXAddinModule.CurrentInstance, AddinModule)
@@ -628,8 +632,14 @@ Public Class frmTask
                     objBinaryWriter = New BinaryWriter(objFileStream)
                     ' The stored task copy is written to the temporary file so Outlook can load it
                     ' as a template.
-                    objBinaryWriter.Write(my_Row("ActualTask"))
-                    objBinaryWriter.Close()
+                    Try
+                        objBinaryWriter.Write(my_Row("ActualTask"))
+                        objBinaryWriter.Close()
+                    Catch
+                        objBinaryWriter.Close()
+                        System.IO.File.Delete(sTempOutlookFile)
+                        Throw
+                    End Try
 
                     Dim app As New Outlook.Application
                     ' A new item is created from the saved copy and shown to the user. It is a new
@@ -638,8 +648,8 @@ Public Class frmTask
 
                     task.Display()
 
-                    ' The temporary file is deleted once the item exists. If any step above fails,
-                    ' the delete is skipped and the file stays behind.
+                    ' The temporary file is deleted once the item exists. If creating the item
+                    ' fails, the delete is skipped and the file stays behind.
                     System.IO.File.Delete(sTempOutlookFile)
 
                 End If
@@ -692,6 +702,7 @@ Public Class frmTask
             For iCounter = Me.lstAvailableTags.SelectedItems.Count - 1 To 0 Step -1
                 Me.lstAvailableTags.Items.Remove(Me.lstAvailableTags.SelectedItems.Item(iCounter))
             Next iCounter
+            mb_Datachanged = True
 
         Catch ex As Exception
             Dim s_Err As String = ""
@@ -722,6 +733,7 @@ Public Class frmTask
             For iCounter = Me.lstSelectedTags.SelectedItems.Count - 1 To 0 Step -1
                 Me.lstSelectedTags.Items.Remove(Me.lstSelectedTags.SelectedItems.Item(iCounter))
             Next iCounter
+            mb_Datachanged = True
 
         Catch ex As Exception
             Dim s_Err As String = ""
@@ -758,6 +770,10 @@ Public Class frmTask
     End Sub
 
     Private Sub dtpStartDate_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dtpStartDate.ValueChanged
+        mb_Datachanged = True
+    End Sub
+
+    Private Sub chkCompleted_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCompleted.CheckedChanged
         mb_Datachanged = True
     End Sub
 #End Region
