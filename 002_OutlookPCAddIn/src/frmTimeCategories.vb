@@ -84,7 +84,7 @@ Public Class frmTimeCategories
     Dim m_table As DataTable
 
     Private Sub frmTag_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-      Dim m_conn As VistaDBConnection
+      Dim m_conn As VistaDBConnection = Nothing
       Dim m_cmdBuilder As VistaDBCommandBuilder
       Dim strSQL As String = ""
       Try
@@ -118,6 +118,11 @@ Public Class frmTimeCategories
                ex.Message & " in Tag.Load" & vbCrLf & _
                "Stack Trace: " & s, MsgBoxStyle.Information, "SyreZa Project Center")
 
+      Finally
+        ' The adapter reopens and closes the connection itself when Update runs.
+        If m_conn IsNot Nothing Then
+          m_conn.Close()
+        End If
       End Try
 
     End Sub
