@@ -660,6 +660,7 @@ Partial Public Class frmProject
         Dim adxApp As AddinModule
         Dim myItem As Outlook.ContactItem
         Dim conn2 As VistaDB.Provider.VistaDBConnection
+        Dim row As DataRow
         Try
 
             adxApp = AddinModule.CurrentInstance
@@ -673,8 +674,8 @@ Partial Public Class frmProject
 
             ad = New VistaDB.Provider.VistaDBDataAdapter(sSQL, conn2)
             builder = New VistaDB.Provider.VistaDBCommandBuilder(ad)
-            ' Unlike AddNewEmail, this writes into the form-level table and row fields, replacing
-            ' whatever they held before.
+            ' Unlike AddNewEmail, this writes into the form-level table field, replacing whatever
+            ' it held before.
             table = New DataTable
             ad.Fill(table)
 
