@@ -200,6 +200,12 @@ Public Class DashboardTests
       d.FileToolStripButton.PerformClick()
       Assert.Equal(a, AddinSession.OpenForms(Of frmFile)().Single().iProjectID)
       Console.WriteLine(String.Join("|", s.Messages)) : Assert.Empty(s.Messages)
+      Dim p = CType(d.uiPanel2Container.Controls(0), frmProject)
+      p.txtProjectName.Text = "Alpha 2"
+      s.AnswerMessage("discard", DialogResult.Yes)
+      d.DiscardToolStripButton.PerformClick()
+      Assert.Equal({"Do you want to discard your changes?"}, s.Messages)
+      Assert.Equal("Alpha", p.txtProjectName.Text)
     End Using
   End Sub
 
@@ -297,6 +303,15 @@ Public Class DashboardTests
                                           End Sub)
       d.MoveStripMenuItem.PerformClick()
       Assert.Equal("You cannot move the selected project to a sub project of itself.", s.Messages.Last())
+      Assert.Equal(0, CInt(s.Scalar("SELECT ParentProjectID FROM tblProject WHERE ProjectID = " & a)))
+      ' Beta, now under Child, is a grandchild of Alpha.
+      s.Messages.Clear()
+      s.Answer(Of frmSelectProjectToMove)(Sub(f)
+                                            f.tvwProject.SelectedNode = f.tvwProject.Nodes.Find(CStr(b), True)(0)
+                                            f.OK_Button.PerformClick()
+                                          End Sub)
+      d.MoveStripMenuItem.PerformClick()
+      Assert.Equal({"You cannot move the selected project to a sub project of itself."}, s.Messages)
       Assert.Equal(0, CInt(s.Scalar("SELECT ParentProjectID FROM tblProject WHERE ProjectID = " & a)))
     End Using
   End Sub
@@ -570,6 +585,14 @@ Public Class DashboardTests
       f.btnOK.PerformClick()
       Assert.Equal("IN PROGRESS,ON HOLD,OPEN,REVIEW|Waiting,In review", s.Scalar("SELECT group_concat(ProjectStatusID) FROM (SELECT * FROM tblProjectStatus ORDER BY ProjectStatusID)") & "|" &
                    s.Scalar("SELECT group_concat(Description) FROM (SELECT * FROM tblProjectStatus WHERE ProjectStatusID IN ('REVIEW', 'ON HOLD') ORDER BY ProjectStatusID)"))
+      s.Click("Project Status")
+      f = AddinSession.OpenForms(Of frmProjectStatusMaintenance)().Single()
+      f.grdStatus.MoveTo(f.grdStatus.GetRows().First(Function(r) r.Cells("ProjectStatusID").Value = "OPEN"))
+      f.txtDesc.Text = "Started"
+      f.btnSave.PerformClick()
+      s.AnswerMessage("save your changes", DialogResult.Yes)
+      f.btnClose.PerformClick()
+      Assert.Equal("Started", s.Scalar("SELECT Description FROM tblProjectStatus WHERE ProjectStatusID = 'OPEN'"))
     End Using
   End Sub
 End Class

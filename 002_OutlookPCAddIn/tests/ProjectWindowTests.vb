@@ -604,6 +604,12 @@ Public Class ProjectWindowTests
       Assert.True(budget.Complete)
       Assert.Equal(#3/20/2024#, budget.DueDate.Date)
       Assert.Equal("Urgent", p.grdTask.GetRow(0).Cells("ImportanceID").Value)
+      p.OpenToolStripMenuItem1.PerformClick()
+      f = AddinSession.OpenForms(Of frmTask)().Single()
+      f.chkCompleted.Checked = False
+      s.AnswerMessage("save your changes", DialogResult.Yes)
+      f.Close()
+      Assert.Equal(0L, CLng(s.Scalar("SELECT HasBeenCompleted FROM tblTask")))
     End Using
   End Sub
 

@@ -350,7 +350,10 @@ Public Class StartTests
     Using s As New AddinSession()
       Dim template = CInt(s.Scalar("INSERT INTO tblPredefinedTasks (PredefinedDescription) VALUES ('Kick-off'); SELECT last_insert_rowid()"))
       Dim first = CInt(s.Scalar("INSERT INTO tblPredefinedTasksDetail (PredefinedTaskID, TaskSubject, TaskDetails, TaskOrder) VALUES (" & template & ", 'Agenda', 'Draft it', 0); SELECT last_insert_rowid()"))
-      s.Scalar("INSERT INTO tblPredefinedTasksDetail (PredefinedTaskID, TaskSubject, TaskDetails, TaskOrder, ParentTaskID) VALUES (" & template & ", 'Invite', 'Send it', 1, " & first & ")")
+      Dim second = CInt(s.Scalar("INSERT INTO tblPredefinedTasksDetail (PredefinedTaskID, TaskSubject, TaskDetails, TaskOrder, ParentTaskID) VALUES (" & template & ", 'Invite', 'Send it', 1, " & first & "); SELECT last_insert_rowid()"))
+      s.Scalar("INSERT INTO tblPredefinedTasksDetail (PredefinedTaskID, TaskSubject, TaskDetails, TaskOrder, ParentTaskID) VALUES (" & template & ", 'Book room', 'Room 2', 2, " & second & ")")
+      ' A task already stored makes the new tasks' ids differ from the template's.
+      s.Scalar("INSERT INTO tblTask (ProjectID, TaskSummary) VALUES (0, 'Earlier')")
       s.Explorer.SelectItems(FirstItem(s, Outlook.OlDefaultFolders.olFolderInbox))
       s.AnswerLater(Of OutlookPCAddIn.frmSelectProject)(Sub(f)
                                                           f.btnAddNew.PerformClick()
@@ -373,6 +376,8 @@ Public Class StartTests
       Assert.Equal("Send it", invite.Body)
       Dim agendaId = CLng(s.Scalar("SELECT TaskID FROM tblTask WHERE ProjectID = " & projectId & " AND OutlookTaskID = '" & agenda.EntryID & "'"))
       Assert.Equal(agendaId, CLng(s.Scalar("SELECT ParentTaskID FROM tblTask WHERE OutlookTaskID = '" & invite.EntryID & "'")))
+      Dim bookRoom = tasks.Single(Function(t) t.Subject = "Book room")
+      Assert.Equal(CLng(s.Scalar("SELECT TaskID FROM tblTask WHERE OutlookTaskID = '" & invite.EntryID & "'")), CLng(s.Scalar("SELECT ParentTaskID FROM tblTask WHERE OutlookTaskID = '" & bookRoom.EntryID & "'")))
       Assert.Contains("P: Harbour", s.Outlook.Session.Categories.Cast(Of Outlook.Category)().Select(Function(c) c.Name))
       Assert.Empty(s.Messages)
     End Using
