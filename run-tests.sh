@@ -15,11 +15,11 @@ export XDG_DATA_HOME="$(mktemp -d)"          # this run's own LocalApplicationDa
 # Mono's file dialog remembers its last folder in ~/.mono/mwf_config; a folder left there by an earlier run and
 # since deleted makes the dialog hang, so every run starts without it.
 rm -f "$HOME/.mono/mwf_config"
-[ -f 002_OutlookPCAddIn/install-data.sh ] && { bash 002_OutlookPCAddIn/install-data.sh || exit 1; }
+[ -f OutlookPCAddIn/install-data.sh ] && { bash OutlookPCAddIn/install-data.sh || exit 1; }
 dotnet build OutlookPCAddIn.sln -nologo -v q -clp:ErrorsOnly || exit 1
 passed=0; failed=0; status=0
-for project in 001_ObroVikToolbarControls/tests/ObroVik.ToolbarControls.Tests.csproj \
-               002_OutlookPCAddIn/tests/OutlookPCAddIn.Tests.vbproj; do
+for project in ObroVik.ToolbarControls/tests/ObroVik.ToolbarControls.Tests.csproj \
+               OutlookPCAddIn/tests/OutlookPCAddIn.Tests.vbproj; do
   for try in 1 2; do
     results="$(mktemp -d)"
     xvfb-run -a dotnet test "$project" --no-build -nologo --logger trx --results-directory "$results" \

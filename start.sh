@@ -4,7 +4,7 @@
 # Usage: bash start.sh [mailbox file]   (default stubs/Outlook/example.mailbox)
 set -eu
 cd "$(dirname "$0")"
-bash 002_OutlookPCAddIn/install-data.sh
+bash OutlookPCAddIn/install-data.sh
 dotnet build OutlookPCAddIn.sln -nologo -v q -clp:ErrorsOnly
 export MONO_IOMAP=all
 mono stubs/UpdateServer/bin/Debug/UpdateServer.exe 3.0.0.0 8765 < <(sleep infinity) &

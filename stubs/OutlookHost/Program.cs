@@ -104,8 +104,8 @@ namespace OutlookHost
             return new[]
             {
                 Path.Combine(exeDir, AddinFile),
-                Path.Combine(repo, "002_OutlookPCAddIn", "src", "bin", "Debug", AddinFile),
-                Path.Combine(repo, "002_OutlookPCAddIn", "src", "bin", "Release", AddinFile),
+                Path.Combine(repo, "OutlookPCAddIn", "src", "bin", "Debug", AddinFile),
+                Path.Combine(repo, "OutlookPCAddIn", "src", "bin", "Release", AddinFile),
             }.FirstOrDefault(File.Exists);
         }
 
