@@ -92,10 +92,10 @@ Public Class frmProjectDetail
     ''' </summary>
     Private Sub btnSelectProject_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSelectProject.Click
         Try
-            Using frmProject As New frmSelectProjectToMove
-            frmProject.ShowDialog()
-            If frmProject.DialogResult = Windows.Forms.DialogResult.OK Then
-                mi_ProjectID = frmProject.sProjectID
+            Using oSelectProject As New frmSelectProjectToMove
+            oSelectProject.ShowDialog()
+            If oSelectProject.DialogResult = Windows.Forms.DialogResult.OK Then
+                mi_ProjectID = oSelectProject.sProjectID
                 Me.txtProject.Text = BuildTreeNodeList(mi_ProjectID, My.Settings.DefaultConnectionString)
                 ' An empty entry ID and a task ID of 0 mean no task is excluded from the parent
                 ' list by identity.

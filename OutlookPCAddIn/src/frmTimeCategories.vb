@@ -9,7 +9,7 @@ Public Class frmTimeCategories
     Private mb_Datachanged As Boolean = False
     ''' <summary>
     ''' Writes every pending insert, update and delete in m_table through the commands derived in
-    ''' frmTag_Load. On failure it shows the error and returns False, so both callers keep the
+    ''' frmTimeCategories_Load. On failure it shows the error and returns False, so both callers keep the
     ''' dialog open.
     ''' </summary>
     Private Function SaveChanges() As Boolean
@@ -77,13 +77,13 @@ Public Class frmTimeCategories
     End Sub
 
     ''' <summary>
-    ''' Both are set in frmTag_Load and used by SaveChanges. If Load failed they stay Nothing, and
+    ''' Both are set in frmTimeCategories_Load and used by SaveChanges. If Load failed they stay Nothing, and
     ''' the save then throws and is caught.
     ''' </summary>
     Dim m_adapter As VistaDBDataAdapter
     Dim m_table As DataTable
 
-    Private Sub frmTag_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmTimeCategories_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
       Dim m_conn As VistaDBConnection = Nothing
       Dim m_cmdBuilder As VistaDBCommandBuilder
       Dim strSQL As String = ""
