@@ -38,11 +38,7 @@ Public Class frmLogin
                         Using oTable As New DataTable
                             oAdapter.Fill(oTable)
                             If oTable.Rows.Count > 0 Then
-                                If Fld(oTable.Rows(0).Item("UserPWD"), "") = "" Then
-                                    MsgBox("The password for User ID:" & txtUserID.Text & " cannot be displayed", MsgBoxStyle.Information, "MissingLink Project Center")
-                                Else
-                                    MsgBox("The password for User ID:" & txtUserID.Text & " cannot be displayed", MsgBoxStyle.Information, "MissingLink Project Center")
-                                End If
+                                MsgBox("The password for User ID:" & txtUserID.Text & " cannot be displayed", MsgBoxStyle.Information, "MissingLink Project Center")
                             End If
                         End Using
                     End Using
