@@ -1,7 +1,7 @@
 Imports OutlookPCAddIn
 
 ''' <summary>D, G: the project window's menu items, grid edits and panel sizes, and the mail-folder
-''' pane, as issue 9 joined them.</summary>
+''' pane, as the program joins them.</summary>
 Public Class JoinTests
 
   <Fact>
