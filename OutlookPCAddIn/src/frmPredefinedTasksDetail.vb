@@ -266,8 +266,6 @@ Public Class frmPredefinedTasksDetail
                 ' below looks for ",id,", so ID 3 does not match inside 13.
                 Dim sChildIDs As String = ","
                 Dim dt As DataTable
-                Dim chr As Janus.Windows.GridEX.GridEXRow
-                Dim row As Janus.Windows.GridEX.GridEXRow()
 
 
                 frmTask = New frmPredefinedTask
@@ -280,15 +278,10 @@ Public Class frmPredefinedTasksDetail
                 newRow("TaskSubject") = "None"
                 dt.Rows.Add(newRow)
 
-                ' GetChildRecords returns only the direct child rows of the current row, so the
-                ' rows below them are collected through ChildIDs. All of them, plus the current
+                ' ChildIDs collects every row below the current row. All of them, plus the current
                 ' row itself, are kept out of the parent list, so a task cannot be made its own
                 ' parent or the child of one of its descendants.
-                row = grdTasks.CurrentRow.GetChildRecords
-
-                For Each chr In row
-                    sChildIDs = sChildIDs & DirectCast(chr.DataRow, DataRowView)("DetailID") & "," & ChildIDs(chr)
-                Next
+                sChildIDs = sChildIDs & ChildIDs(grdTasks.CurrentRow)
                 sChildIDs = sChildIDs & DirectCast(grdTasks.CurrentRow.DataRow, DataRowView)("DetailID") & ","
 
                 For Each parentTask As DataRow In m_PredefinedTask.table.Rows
@@ -340,6 +333,7 @@ Public Class frmPredefinedTasksDetail
 
     ''' <summary>
     ''' Returns the IDs of all rows below the given grid row, each followed by a comma.
+    ''' GetChildRecords gives only the direct child rows, so each is walked in turn.
     ''' </summary>
     Private Function ChildIDs(ByVal parent As Janus.Windows.GridEX.GridEXRow) As String
         Dim sIDs As String = ""
