@@ -298,8 +298,8 @@ Public Class frmPredefinedTasksDetail
 
                 frmTask.TaskList = dt
                 task = DirectCast(grdTasks.CurrentRow.DataRow, DataRowView).Row
-                frmTask.sTaskDetail = task("TaskDetails")
-                frmTask.sTaskSubject = task("TaskSubject")
+                frmTask.sTaskDetail = Fld(task("TaskDetails"), "")
+                frmTask.sTaskSubject = Fld(task("TaskSubject"), "")
 
                 ' The editor starts with the task's current parent. The 0 given here lines up with
                 ' the "None" entry of the picker.

@@ -268,6 +268,8 @@ Partial Public Class frmProject
             End Try
             MsgBox("The following error has occured " & ex.Message & " in Project.EmailMoveProject" & Microsoft.VisualBasic.ControlChars.NewLine & "Stack Trace:" & st, _
             MsgBoxStyle.Information, "MissingLink Project Center")
+        Finally
+            If conn2 IsNot Nothing Then conn2.Close()
         End Try
 
     End Sub
@@ -277,9 +279,9 @@ Partial Public Class frmProject
     ''' only the file grid afterwards.
     ''' </summary>
     Private Sub MoveToProjectToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MoveToProjectToolStripMenuItem2.Click
+        Dim conn2 As VistaDB.Provider.VistaDBConnection
         Try
             Dim frm As frmSelectProjectToMove
-            Dim conn2 As VistaDB.Provider.VistaDBConnection
             Dim ad As VistaDB.Provider.VistaDBDataAdapter
             Dim builder As VistaDB.Provider.VistaDBCommandBuilder
 
@@ -326,6 +328,8 @@ Partial Public Class frmProject
             End Try
             MsgBox("The following error has occured " & ex.Message & " in Project.FileMoveProject" & Microsoft.VisualBasic.ControlChars.NewLine & "Stack Trace:" & st, _
             MsgBoxStyle.Information, "MissingLink Project Center")
+        Finally
+            If conn2 IsNot Nothing Then conn2.Close()
         End Try
 
     End Sub
@@ -335,9 +339,9 @@ Partial Public Class frmProject
     ''' row. A contact moved this way drops out of this project's contact grid once it is reloaded.
     ''' </summary>
     Private Sub MoveToProjectToolStripMenuItem3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MoveToProjectToolStripMenuItem3.Click
+        Dim conn2 As VistaDB.Provider.VistaDBConnection
         Try
             Dim frm As frmSelectProjectToMove
-            Dim conn2 As VistaDB.Provider.VistaDBConnection
             Dim ad As VistaDB.Provider.VistaDBDataAdapter
             Dim builder As VistaDB.Provider.VistaDBCommandBuilder
 
@@ -384,6 +388,8 @@ Partial Public Class frmProject
             End Try
             MsgBox("The following error has occured " & ex.Message & " in Project.ContactMoveProject" & Microsoft.VisualBasic.ControlChars.NewLine & "Stack Trace:" & st, _
             MsgBoxStyle.Information, "MissingLink Project Center")
+        Finally
+            If conn2 IsNot Nothing Then conn2.Close()
         End Try
 
     End Sub
@@ -564,6 +570,7 @@ Partial Public Class frmProject
     ''' from the New Email menu item.
     ''' </summary>
     Public Sub AddNewEmail()
+        Dim conn2 As VistaDB.Provider.VistaDBConnection
         Try
 
             Dim adxApp As AddinModule = AddinModule.CurrentInstance
@@ -571,7 +578,6 @@ Partial Public Class frmProject
             Dim ad As VistaDB.Provider.VistaDBDataAdapter
             Dim builder As VistaDB.Provider.VistaDBCommandBuilder
             Dim table As DataTable
-            Dim conn2 As VistaDB.Provider.VistaDBConnection
             ' These locals shadow the form's table and row fields, so this method leaves those
             ' fields untouched.
             Dim row As DataRow
@@ -645,6 +651,8 @@ Partial Public Class frmProject
                 st = "Unable to get stack trace."
             End Try
             MsgBox("The following error has occurred: " & vbCrLf & ex.Message & " in Project.CreateNewMailItem" & Microsoft.VisualBasic.ControlChars.NewLine & "Stack Trace:" & st, MsgBoxStyle.Information, "MissingLink Project Center")
+        Finally
+            If conn2 IsNot Nothing Then conn2.Close()
         End Try
 
     End Sub
@@ -733,6 +741,8 @@ Partial Public Class frmProject
                 st = "Unable to get stack trace."
             End Try
             MsgBox("The following error has occurred: " & vbCrLf & ex.Message & " in Project.CreateNewContactItem" & Microsoft.VisualBasic.ControlChars.NewLine & "Stack Trace:" & st, MsgBoxStyle.Information, "MissingLink Project Center")
+        Finally
+            If conn2 IsNot Nothing Then conn2.Close()
         End Try
     End Sub
 

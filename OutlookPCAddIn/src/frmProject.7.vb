@@ -138,11 +138,11 @@ Partial Public Class frmProject
     ''' replaced, and the adapter's Update writes it back before the task grid reloads.
     ''' </summary>
     Private Sub MoveToProjectToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MoveToProjectToolStripMenuItem1.Click
+        Dim TaskConnection As VistaDBConnection
         Try
             Dim TaskAdapter As VistaDBDataAdapter
             Dim TaskBuilder As VistaDBCommandBuilder
             Dim TaskTable As DataTable
-            Dim TaskConnection As VistaDBConnection
             Dim TaskSQL As String
             Dim objForm As New frmSelectProjectToMove
 
@@ -187,6 +187,8 @@ Partial Public Class frmProject
                 stacktrace = "Unable to get stack trace."
             End Try
             MsgBox("The following error has occured " & ex.Message & " in Project.TaskMoveProject" & vbCrLf & "Stack Trace:" & stacktrace, MsgBoxStyle.Information, "SyreZa Project Center")
+        Finally
+            If TaskConnection IsNot Nothing Then TaskConnection.Close()
         End Try
     End Sub
 
@@ -276,7 +278,7 @@ Partial Public Class frmProject
                             Using cTable As New DataTable
                                 cAdapter.Fill(cTable)
                                 If cTable.Rows.Count > 0 Then
-                                    sOutlookID = cTable.Rows(0).Item("OutlookTaskID")
+                                    sOutlookID = Fld(cTable.Rows(0).Item("OutlookTaskID"), "")
                                     ' Writes whichever column was edited, so one handler serves
                                     ' both completion and task order changes.
                                     cTable.Rows(0).Item(grdTask.CurrentColumn.DataMember) = grdTask.GetValue(grdTask.CurrentColumn)
@@ -381,6 +383,7 @@ Partial Public Class frmProject
     ''' appointments. Only SelectedAppointments(0) is moved, even when several are selected.
     ''' </summary>
     Private Sub ToolStripMenuItem11_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem11.Click
+        Dim AppointmentConnection As VistaDBConnection
         Try
             If schAppointment.SelectedAppointments.Count = 0 Then
                 MsgBox("You must select an appointment first.", MsgBoxStyle.Information, "SyreZa Project Center")
@@ -390,7 +393,6 @@ Partial Public Class frmProject
             Dim AppointmentAdapter As VistaDBDataAdapter
             Dim AppointmentBuilder As VistaDBCommandBuilder
             Dim AppointmentTable As DataTable
-            Dim AppointmentConnection As VistaDBConnection
             Dim AppointmentSQL As String
             Dim objForm As New frmSelectProjectToMove
 
@@ -429,6 +431,8 @@ Partial Public Class frmProject
                 stacktrace = "Unable to get stack trace."
             End Try
             MsgBox("The following error has occured " & ex.Message & " in Project.AppointmentMoveProject" & vbCrLf & "Stack Trace:" & stacktrace, MsgBoxStyle.Information, "SyreZa Project Center")
+        Finally
+            If AppointmentConnection IsNot Nothing Then AppointmentConnection.Close()
         End Try
     End Sub
 

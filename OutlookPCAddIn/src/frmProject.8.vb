@@ -101,9 +101,9 @@ Partial Public Class frmProject
                                 lcloCTask.bTask = ConvertItemToByte(tmpFile, False) 'blob of the task
                                 ' Falls back to an empty string when the item has no EntryID.
                                 lcloCTask.sOutlookTaskID = IIf(Not lclTaskItem.EntryID Is Nothing, lclTaskItem.EntryID, "")
-                                lcloCTask.sTaskSummary = dr("TaskSubject")
-                                lcloCTask.sTaskDesc = dr("TaskDetails")
-                                lcloCTask.sTaskDetails = dr("TaskDetails")
+                                lcloCTask.sTaskSummary = Fld(dr("TaskSubject"), "")
+                                lcloCTask.sTaskDesc = Fld(dr("TaskDetails"), "")
+                                lcloCTask.sTaskDetails = Fld(dr("TaskDetails"), "")
                                 lcloCTask.bHasBeenCompleted = False
                                 lcloCTask.iTaskOrder = lcliCurTaskOrder
                                 ' The start and due dates are both set to the same fixed date

@@ -317,7 +317,7 @@ Public Class ProjectWindowTests
       Dim id = NewProject("Harbour")
       Dim other = NewProject("Lighthouse")
       s.Scalar("INSERT INTO tblPredefinedTasks (PredefinedDescription) VALUES ('Kick-off')")
-      s.Scalar("INSERT INTO tblPredefinedTasksDetail (PredefinedTaskID, TaskSubject, TaskDetails, TaskOrder, ParentTaskID) VALUES (1, 'Plan', 'Plan it', 0, NULL), (1, 'Book room', 'Room 2', 1, 1)")
+      s.Scalar("INSERT INTO tblPredefinedTasksDetail (PredefinedTaskID, TaskSubject, TaskDetails, TaskOrder, ParentTaskID) VALUES (1, 'Plan', 'Plan it', 0, NULL), (1, 'Book room', NULL, 1, 1)")
       Dim budget = CType(OutlookItem(s, Outlook.OlDefaultFolders.olFolderTasks, 1), Outlook.TaskItem)
       s.FileItems(id, budget)
       Dim p = s.OpenProject(id)
@@ -345,6 +345,10 @@ Public Class ProjectWindowTests
       AddinSession.ClickCell(p.grdTask, row.Position, "HasBeenCompleted")
       Assert.True(CBool(s.Scalar("SELECT HasBeenCompleted FROM tblTask WHERE TaskSummary = 'Send the budget draft'")))
       Assert.True(budget.Complete)
+      ' A task whose Outlook item id is not stored yet is ticked in the database alone.
+      s.Scalar("UPDATE tblTask SET OutlookTaskID = NULL WHERE TaskSummary = 'Book room'")
+      AddinSession.ClickCell(p.grdTask, p.grdTask.GetRows().First(Function(r) CStr(r.Cells("TaskSummary").Value) = "Book room").Position, "HasBeenCompleted")
+      Assert.True(CBool(s.Scalar("SELECT HasBeenCompleted FROM tblTask WHERE TaskSummary = 'Book room'")))
 
       p.grdTask.MoveTo(p.grdTask.GetRows().First(Function(r) CStr(r.Cells("TaskSummary").Value) = "Book room"))
       AnswerMoveTo(s, other)
