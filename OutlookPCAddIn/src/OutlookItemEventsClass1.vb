@@ -969,11 +969,13 @@ Public Class OutlookItemEventsClass1
                         End Select
                     Case Outlook.OlRecurrenceType.olRecursWeekly
                         ' An interval of 0 only sets the weekday daily mode. Otherwise the Weekly
-                        ' type is set and the Outlook day mask is copied into DayOfWeek as it is.
+                        ' type and interval are set and the Outlook day mask is copied into
+                        ' DayOfWeek as it is.
                         If lApptRecPat.Interval = 0 Then
                             lRecPat.DailyRecurrenceMode = DailyRecurrenceMode.Weekday
                         Else
                             lRecPat.RecurrenceType = RecurrenceType.Weekly
+                            lRecPat.Interval = lApptRecPat.Interval
                             lRecPat.DayOfWeek = lApptRecPat.DayOfWeekMask
                         End If
                     Case Outlook.OlRecurrenceType.olRecursYearly

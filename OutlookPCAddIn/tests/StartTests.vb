@@ -272,6 +272,7 @@ Public Class StartTests
         Dim item = s.Outlook.CreateItem(kind)
         item.Display()
         If kind = Outlook.OlItemType.olContactItem Then item.FirstName = "Ben" Else item.Subject = "Harbour " & kind.ToString()
+        If kind = Outlook.OlItemType.olAppointmentItem Then item.GetRecurrencePattern().Interval = 2
         ProjectPanel(s).txtLongFileDesc.Text = "noted"
         SaveInInspector(s)
         s.Outlook.ActiveInspector().Window.Close()
@@ -281,6 +282,8 @@ Public Class StartTests
       Assert.Equal(projectId, s.Scalar("SELECT ProjectID FROM tblContact WHERE FirstName = 'Ben' AND ContactDesc = 'noted'"))
       Assert.Equal(projectId, s.Scalar("SELECT ProjectID FROM tblTask WHERE TaskSummary = 'Harbour olTaskItem' AND TaskOrder = 1"))
       Assert.Equal(projectId, s.Scalar("SELECT ProjectID FROM tblAppointment WHERE AppointmentSummary = 'Harbour olAppointmentItem'"))
+      ' Every second week stays every second week.
+      Assert.Contains("Interval=2;", CStr(s.Scalar("SELECT RecurrencePatternInfo FROM tblAppointment")))
 
       ' Opened again, the item's window shows the project it is filed in.
       items(2).Display()
