@@ -102,14 +102,17 @@ Public Class CPredefinedTasks
     ''' <summary>
     ''' The order matters. The header is written first so a new task has an id, and that id is
     ''' stamped on added detail rows. The adapter then writes the detail rows, recording id pairs as
-    ''' it goes. Finally, parent references are rewritten. Errors are shown in a message box and not
+    ''' it goes. Finally, parent references are rewritten. All of it is one transaction on the
+    ''' caller's connection, rolled back on an error. Errors are shown in a message box and not
     ''' rethrown, so callers cannot detect failure.
     ''' </summary>
     Public Sub Save(ByVal pcn As VistaDBConnection)
 
         Dim sql As String = ""
+        Dim objTransaction As VistaDBTransaction
 
         Try
+            objTransaction = pcn.BeginTransaction
 
             ' A task id of 0 means the header is not in the database yet; any other value updates
             ' the existing description.
@@ -176,8 +179,12 @@ Public Class CPredefinedTasks
                 Next
             Next
             m_table.AcceptChanges()
+            objTransaction.Commit()
 
         Catch ex As Exception
+            If pcn.TransactionMode = (VistaDBTransaction.TransactionMode.On) Then
+                objTransaction.Rollback()
+            End If
             Dim sStackTrace As String = ""
             Try
                 sStackTrace = ex.StackTrace
