@@ -473,7 +473,8 @@ Public Class CHelper
         'declare local variables
         Try
             My.Settings.ProUserID = psUserID
-            My.Settings.ProUserPwd = psPWD
+            ' The password is kept encrypted for this Windows user (DPAPI), never as plain text.
+            My.Settings.ProUserPwd = Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(psPWD), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
             My.Settings.Save()
             'make sure that you pick up the values
             GetUserLoginInformation()

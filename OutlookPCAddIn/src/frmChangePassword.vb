@@ -49,8 +49,8 @@ Public Class frmChangePassword
             End Using
 
 
-            My.Settings.ProUserPwd = txtPWD.Text
-            My.Settings.Save()
+            Dim oHelper As New CHelper
+            oHelper.SetUserLoginInformation(My.Settings.ProUserID, txtPWD.Text)
 
             MsgBox("Your password has been successfully changed", MsgBoxStyle.Information, "MissingLink Project Center")
 

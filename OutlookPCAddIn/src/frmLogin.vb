@@ -175,9 +175,18 @@ Public Class frmLogin
         Try
             Dim oUser As New CUser
             If oUser.Find(Me.txtUserID.Text) Then
-                oUser.sUserPWD = "!assw0rd"
+                ' A random password, sent only to the user's own e-mail address; the user is not
+                ' changed when the mail cannot be sent.
+                Dim abPwd(8) As Byte
+                System.Security.Cryptography.RandomNumberGenerator.Create().GetBytes(abPwd)
+                oUser.sUserPWD = Convert.ToBase64String(abPwd)
+                omail = CType(CType(AddinModule.CurrentInstance, AddinModule).OutlookApp.CreateItem(Outlook.OlItemType.olMailItem), Outlook.MailItem)
+                omail.To = oUser.sUserEmail
+                omail.Subject = "MissingLink Project Center password"
+                omail.Body = "The password for User ID " & oUser.sUserID & " has been reset to: " & oUser.sUserPWD
+                CType(omail, Outlook._MailItem).Send()
                 oUser.Update()
-                MsgBox("The password for this user has been reset.", MsgBoxStyle.Information, "MissingLink Project Center")
+                MsgBox("The password for this user has been reset and e-mailed to the user.", MsgBoxStyle.Information, "MissingLink Project Center")
             Else
                 MsgBox("You must enter a valid User ID before you select the Reset my Password link!", MsgBoxStyle.Information, "MissingLink Project Center")
             End If

@@ -149,6 +149,8 @@ Public Class DataTests
           End Sub)
         Assert.Equal({"You have entered an invalid User ID or Password!"}, s.Messages.Take(1))
         Assert.Equal("ann", OutlookPCAddIn.My.Settings.ProUserID)
+        Assert.DoesNotContain("secret", OutlookPCAddIn.My.Settings.ProUserPwd)
+        Assert.NotEqual("", OutlookPCAddIn.My.Settings.ProUserPwd)
         Assert.Equal("Ann Lee", ModHelper.gsUserName)
         Assert.True(ModHelper.gbIsDBOwner)
       Finally
@@ -189,18 +191,27 @@ Public Class DataTests
   Public Sub K3_ResetMyPasswordSetsOnlyTheTypedUsersPassword()
     Using s As New AddinSession()
       AddUsers(s)
+      s.Scalar("UPDATE tblUsers SET UserEmail = 'bob@example.com' WHERE UserID = 'bob'")
       Try
         OpenDashboardAsProfessional(s,
           Sub(f)
             f.txtUserID.Text = "nobody"
             ClickLink(f.lnkForgotPassword)
+            f.txtUserID.Text = "ann"
+            ClickLink(f.lnkForgotPassword)
             f.txtUserID.Text = "bob"
             ClickLink(f.lnkForgotPassword)
             f.Cancel_Button.PerformClick()
           End Sub)
-        Assert.Equal({"You must enter a valid User ID before you select the Reset my Password link!",
-                      "The password for this user has been reset."}, s.Messages.Take(2))
-        Assert.Equal("!assw0rd", s.Scalar("SELECT UserPWD FROM tblUsers WHERE UserID = 'bob'"))
+        Assert.Equal("You must enter a valid User ID before you select the Reset my Password link!", s.Messages(0))
+        ' ann has no e-mail address, so the mail cannot go and her password stays.
+        Assert.StartsWith("The following error has occurred:", s.Messages(1))
+        Assert.Equal("The password for this user has been reset and e-mailed to the user.", s.Messages(2))
+        Dim pwd = CStr(s.Scalar("SELECT UserPWD FROM tblUsers WHERE UserID = 'bob'"))
+        Assert.DoesNotContain(pwd, {"bobpw", "!assw0rd"})
+        Dim sent = CType(s.Folder(Outlook.OlDefaultFolders.olFolderSentMail).Items(1), Outlook.MailItem)
+        Assert.Equal("bob@example.com", sent.To)
+        Assert.EndsWith(": " & pwd, sent.Body)
         Assert.Equal("secret", s.Scalar("SELECT UserPWD FROM tblUsers WHERE UserID = 'ann'"))
       Finally
         ResetProfessional()
